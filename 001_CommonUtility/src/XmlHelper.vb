@@ -1,0 +1,94 @@
+Imports System.Xml
+
+Public Class XmlHelper
+	#Region "刪除節點"
+	Public Shared Sub Delete(ByVal path As String, ByVal node As String, ByVal attribute As String)
+		Try
+			Dim xmlDocument As New XmlDocument()
+			xmlDocument.Load(path)
+			Dim xmlNode As XmlNode = xmlDocument.SelectSingleNode(node)
+			Dim xmlElement As XmlElement = DirectCast(xmlNode, XmlElement)
+			Dim flag As Boolean = Not attribute.Equals("")
+			If flag Then
+				xmlElement.RemoveAttribute(attribute)
+			Else
+				xmlNode.ParentNode.RemoveChild(xmlNode)
+			End If
+
+			xmlDocument.Save(path)
+		Catch ex As Exception
+		End Try
+	End Sub
+	#End Region
+
+	#Region "插入節點"
+	Public Shared Sub Insert(ByVal path As String, ByVal node As String, ByVal element As String, ByVal attribute As String, ByVal value As String)
+		Try
+			Dim xmlDocument As New XmlDocument()
+			xmlDocument.Load(path)
+			Dim xmlNode As XmlNode = xmlDocument.SelectSingleNode(node)
+			Dim flag As Boolean = Not element.Equals("")
+			If flag Then
+				Dim xmlElement As XmlElement = xmlDocument.CreateElement(element)
+				Dim flag2 As Boolean = Not attribute.Equals("")
+				If flag2 Then
+					xmlElement.SetAttribute(attribute, value)
+				Else
+					xmlElement.InnerText = value
+				End If
+
+				xmlNode.AppendChild(xmlElement)
+			Else
+				Dim flag3 As Boolean = Not attribute.Equals("")
+				If flag3 Then
+					Dim xmlElement As XmlElement = DirectCast(xmlNode, XmlElement)
+					xmlElement.SetAttribute(attribute, value)
+				End If
+			End If
+
+			xmlDocument.Save(path)
+		Catch ex As Exception
+		End Try
+	End Sub
+	#End Region
+
+	#Region "讀取節點"
+	Public Shared Function Read(ByVal path As String, ByVal node As String, ByVal attribute As String) As String
+		Dim result As String
+		Dim text As String = ""
+		Try
+			Dim xmlDocument As New XmlDocument()
+			xmlDocument.Load(path)
+			Dim xmlNode As XmlNode = xmlDocument.SelectSingleNode(node)
+			Dim flag As Boolean = Not attribute.Equals("")
+			If flag Then
+				text = xmlNode.Attributes(attribute).Value
+			Else
+				text = xmlNode.InnerText
+			End If
+		Catch ex As Exception
+		End Try
+		result = text
+		Return result
+	End Function
+	#End Region
+
+	#Region "更新節點"
+	Public Shared Sub Update(ByVal path As String, ByVal node As String, ByVal attribute As String, ByVal value As String)
+		Try
+			Dim xmlDocument As New XmlDocument()
+			xmlDocument.Load(path)
+			Dim xmlElement As XmlElement = DirectCast(xmlDocument.SelectSingleNode(node), XmlElement)
+			Dim flag As Boolean = Not attribute.Equals("")
+			If flag Then
+				xmlElement.SetAttribute(attribute, value)
+			Else
+				xmlElement.InnerText = value
+			End If
+
+			xmlDocument.Save(path)
+		Catch ex As Exception
+		End Try
+	End Sub
+	#End Region
+End Class

@@ -1,0 +1,8 @@
+using System.Security.Principal;
+
+namespace OptiVideoConverter.Common
+{
+    internal partial class WindowsIdentity
+    {
+    }
+}

@@ -1,0 +1,280 @@
+using System;
+using System.Drawing;
+using System.Runtime.CompilerServices;
+using System.Threading;
+using System.Windows.Forms;
+using CommonUtility;
+using Converter;
+using VideoConverter.Controls;
+
+namespace VideoConverter {
+public partial class ConvertItem : UserControl {
+
+    /// <summary>
+    /// Wrapper properties below detach their handlers from the old control before attaching to the
+    /// new one, so reassigning a field never leaves a stale subscription or doubles a handler.
+    /// </summary>
+    internal virtual CustTableLayoutPanel pnlcmbs {
+        get {
+            return GtFajV8Vpm;
+        }
+        [MethodImpl(MethodImplOptions.Synchronized)]
+        set {
+            if (GtFajV8Vpm != null) {
+                GtFajV8Vpm.MouseEnter -= pnlcmbs_MouseEnter;
+            }
+            GtFajV8Vpm = value;
+            if (GtFajV8Vpm != null) {
+                GtFajV8Vpm.MouseEnter += pnlcmbs_MouseEnter;
+            }
+        }
+    }
+
+    /// <summary>
+    /// The size button shares the panel's hover handler, so hovering it counts as hovering the
+    /// combo area.
+    /// </summary>
+    internal virtual VideoConverter.Controls.ImageButton btnSize {
+        get {
+            return NxYa9sXGGr;
+        }
+        [MethodImpl(MethodImplOptions.Synchronized)]
+        set {
+            if (NxYa9sXGGr != null) {
+                NxYa9sXGGr.Click -= btnSize_Click;
+                NxYa9sXGGr.MouseEnter -= pnlcmbs_MouseEnter;
+            }
+            NxYa9sXGGr = value;
+            if (NxYa9sXGGr != null) {
+                NxYa9sXGGr.Click += btnSize_Click;
+                NxYa9sXGGr.MouseEnter += pnlcmbs_MouseEnter;
+            }
+        }
+    }
+
+    internal virtual ImageComboBox cmbSubtitle {
+        get {
+            return SOTa65KuCy;
+        }
+        [MethodImpl(MethodImplOptions.Synchronized)]
+        set {
+            if (SOTa65KuCy != null) {
+                SOTa65KuCy.MouseEnter -= pnlcmbs_MouseEnter;
+                SOTa65KuCy.SelectedItemChanged -= cmbSubtitle_SelectedItemChanged;
+            }
+            SOTa65KuCy = value;
+            if (SOTa65KuCy != null) {
+                SOTa65KuCy.MouseEnter += pnlcmbs_MouseEnter;
+                SOTa65KuCy.SelectedItemChanged += cmbSubtitle_SelectedItemChanged;
+            }
+        }
+    }
+
+    internal virtual ImageComboBox cmbAudio {
+        get {
+            return llraMt2pUt;
+        }
+        [MethodImpl(MethodImplOptions.Synchronized)]
+        set {
+            if (llraMt2pUt != null) {
+                llraMt2pUt.MouseEnter -= pnlcmbs_MouseEnter;
+                llraMt2pUt.SelectedItemChanged -= cmbAudio_SelectedItemChanged;
+            }
+            llraMt2pUt = value;
+            if (llraMt2pUt != null) {
+                llraMt2pUt.MouseEnter += pnlcmbs_MouseEnter;
+                llraMt2pUt.SelectedItemChanged += cmbAudio_SelectedItemChanged;
+            }
+        }
+    }
+
+    internal virtual System.Windows.Forms.Label lbremainingTime {
+        get {
+            return iCtaODc9ff;
+        }
+        [MethodImpl(MethodImplOptions.Synchronized)]
+        set {
+            iCtaODc9ff = value;
+        }
+    }
+
+    internal virtual System.Windows.Forms.Label lbFileName {
+        get {
+            return dCra7Mnjor;
+        }
+        [MethodImpl(MethodImplOptions.Synchronized)]
+        set {
+            if (dCra7Mnjor != null) {
+                dCra7Mnjor.MouseEnter -= lbFileName_MouseEnter;
+            }
+            dCra7Mnjor = value;
+            if (dCra7Mnjor != null) {
+                dCra7Mnjor.MouseEnter += lbFileName_MouseEnter;
+            }
+        }
+    }
+
+    /// <summary>
+    /// The remove button and its panel share the file name's hover handler, so the whole
+    /// name-and-remove strip reacts as one hover area.
+    /// </summary>
+    internal virtual ImageButtonEx btnRemove {
+        get {
+            return YfIaYeOCOc;
+        }
+        [MethodImpl(MethodImplOptions.Synchronized)]
+        set {
+            if (YfIaYeOCOc != null) {
+                YfIaYeOCOc.MouseEnter -= lbFileName_MouseEnter;
+                YfIaYeOCOc.Click -= btnRemove_Click;
+            }
+            YfIaYeOCOc = value;
+            if (YfIaYeOCOc != null) {
+                YfIaYeOCOc.MouseEnter += lbFileName_MouseEnter;
+                YfIaYeOCOc.Click += btnRemove_Click;
+            }
+        }
+    }
+
+    internal virtual System.Windows.Forms.Panel PnlRemove {
+        get {
+            return tVOawhi8Hy;
+        }
+        [MethodImpl(MethodImplOptions.Synchronized)]
+        set {
+            if (tVOawhi8Hy != null) {
+                tVOawhi8Hy.MouseEnter -= lbFileName_MouseEnter;
+            }
+            tVOawhi8Hy = value;
+            if (tVOawhi8Hy != null) {
+                tVOawhi8Hy.MouseEnter += lbFileName_MouseEnter;
+            }
+        }
+    }
+
+    internal virtual System.Windows.Forms.ToolTip ToolTip1 {
+        get {
+            return U39acMMNNo;
+        }
+        [MethodImpl(MethodImplOptions.Synchronized)]
+        set {
+            U39acMMNNo = value;
+        }
+    }
+
+    public event EventHandler DeleteItem {
+        add {
+            VqOa1pf1q9 += value;
+        }
+        remove {
+            VqOa1pf1q9 -= value;
+        }
+    }
+
+    public TaskItem TaskItem_ {
+        get {
+            return WhUaz45DV8;
+        }
+        set {
+            WhUaz45DV8 = value;
+        }
+    }
+
+    /// <summary>
+    /// Lazily creates one shared entry on first access; the synchronized getter keeps two threads
+    /// from both building one. This instance is separate from entries built through the
+    /// constructor.
+    /// </summary>
+    public static ConvertItem Instance {
+        [MethodImpl(MethodImplOptions.Synchronized)]
+        get {
+            if (G1o4ZcQqk3 == null) {
+                G1o4ZcQqk3 = new ConvertItem();
+            }
+            return G1o4ZcQqk3;
+        }
+    }
+
+    public ConvertItem(string filePath = null) {
+        // This call is required by the designer.
+        InitializeComponent();
+        // Add any initialization after the InitializeComponent() call.
+
+        this.TaskItem_ = new TaskItem(filePath);
+        this.TaskItem_.OutProfile = ConverterManager.Instance.CurProfile;
+
+        // Thumbnail and progress events may arrive off the UI thread, so control updates are
+        // marshalled through InvokeIfRequired.
+        this.TaskItem_.ThumbChanged += (sender, e) => {
+            InvokeIfRequired(() => {
+                imgThumb.Image = this.TaskItem_.Thumb;
+            });
+        };
+
+        this.TaskItem_.ProgressChanged += (sender, e) => {
+            var t = (TaskItem)sender;
+            InvokeIfRequired(() => {
+                // LastTime is formatted as a TimeSpan, so 1h 5m 9s shows as "01:05:09"; the hours
+                // field wraps past a day.
+                lbremainingTime.Text = t.LastTime.ToString(@"hh\:mm\:ss");
+                // Percent is truncated to an int for the bar, so 42.7 shows as 42 while the label
+                // shows the full value.
+                pg.Value = (int)t.Percent;
+                lbPercent.Text = t.Percent.ToString() + "%";
+            });
+        };
+
+        // The remove button is disabled while a file is running or paused and enabled again once
+        // it is stopped or converted. Stopping also resets the bar to zero.
+        this.TaskItem_.ConvertStateChanged += (sender, e) => {
+            switch (TaskItem_.ConvertState) {
+            case ConvertStates.Stoped:
+                pg.Value = 0;
+                btnRemove.Enabled = true;
+                break;
+            case ConvertStates.Running:
+                btnRemove.Enabled = false;
+                break;
+            case ConvertStates.Converted:
+                btnRemove.Enabled = true;
+                break;
+            case ConvertStates.Pause:
+                btnRemove.Enabled = false;
+                break;
+            default:
+                break;
+            }
+        };
+
+        this.DoubleBuffered = false;
+
+        // Transparent back colour is allowed and Opaque is off, so the background is painted
+        // normally beneath child controls.
+        this.SetStyle(ControlStyles.SupportsTransparentBackColor | ControlStyles.Selectable, true);
+        this.SetStyle(ControlStyles.Opaque, false);
+
+        this.BorderStyle = BorderStyle.None;
+        this.Margin = new Padding(3);
+        this.Padding = Padding.Empty;
+        // Fixed dark background and a 1170 by 150 size give every entry in the list the same look
+        // and height.
+        this.BackColor = Color.FromArgb(48, 56, 66);
+        this.Height = 150;
+        this.Width = 1170;
+
+        // Body images and text are set before the background thread starts, so the entry is
+        // complete when first shown.
+        InitBodyImages();
+
+        SetLang();
+
+        // Slower setup runs on a separate thread so that building the entry does not block the UI.
+        new Thread(new ThreadStart(BackgroundInit)).Start();
+
+        // Subscribing to a static event keeps this entry reachable until it unsubscribes, and
+        // SetLang runs again on each language change.
+        LangHelper.LangChanged += SetLang;
+    }
+
+}
+}

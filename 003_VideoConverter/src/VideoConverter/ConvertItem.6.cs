@@ -1,0 +1,507 @@
+namespace VideoConverter
+{
+    using AppCore;
+    using AppCore.Profile;
+    using AssemConverter.Media.FFMpeg;
+    using CommonUtility;
+    using Controls.GControl;
+    using Framework;
+    using Framework.Extension;
+    using Controls;
+    using System;
+    using System.Collections.Generic;
+    using System.ComponentModel;
+    using System.Drawing;
+    using System.Globalization;
+    using System.Linq;
+    using System.Runtime.CompilerServices;
+    using System.Windows.Forms;
+    using VideoConverter.ProfileManager;
+
+    public partial class ConvertItem : UserControl
+    {
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void cmbAudio_SelectedItemChanged(object sender, global::Controls.GControl.GComboBox<object>.SelectedItemChangedEventArgs<object> e)
+        {
+            // A combo entry is either a source stream (StreamInfo) or an external track
+            // (ProfileAudio); the two casts are tested separately and each branch clears the other
+            // kind of choice.
+            global::VideoConverter.ProfileManager.StreamInfo stream = e.NewValue as global::VideoConverter.ProfileManager.StreamInfo;
+            if (stream != null)
+            {
+                this.TaskItem_.Task.audio_stream = stream.Index;
+                // Choosing a source stream drops any external audio file, so the task never
+                // carries both an index and an external track.
+                this.TaskItem_.Task.external_audioinfo = null;
+                // Marks the task as modified so the new audio choice is taken into account.
+                this.TaskItem_.Task.change = true;
+            }
+            global::VideoConverter.ProfileManager.ProfileAudio profileAudio = e.NewValue as global::VideoConverter.ProfileManager.ProfileAudio;
+            if (profileAudio != null)
+            {
+                // An IsNew entry is the "load a file" placeholder rather than a real track, so it
+                // opens a file dialog instead of assigning anything.
+                if (!profileAudio.IsNew)
+                {
+                    // An index of -1 means no source stream; the external file given next supplies
+                    // the audio instead.
+                    this.TaskItem_.Task.audio_stream = -1;
+                    this.TaskItem_.Task.external_audioinfo = (global::AssemConverter.Media.FFMpeg.ExternalAudioInfo)profileAudio.AudioInfo;
+                    this.TaskItem_.Task.change = true;
+                }
+                else
+                {
+                    string[] audio1_exts = new string[]
+                    {
+                        "AAC",
+                        "MP3",
+                        "WMA",
+                        "WAV",
+                        "AC3",
+                        "DTS",
+                        "TRUEHD",
+                        "FLAC",
+                        "M4A",
+                        "OGG"
+                    };
+                    // This one-character string is both the join separator and the split character
+                    // set, so the list is built and cut on ';' alone.
+                    string audio2_exts = ";";
+                    string seed = string.Empty;
+                    Func<string, string, string> func;
+                    if ((func = ConvertItem.ac.hp) == null)
+                    {
+                        func = (ConvertItem.ac.hp = new Func<string, string, string>(ConvertItem.ac.hf.id));
+                    }
+                    // The names are aggregated into one string, trimmed of outer ';', split again
+                    // dropping empty pieces, and de-duplicated, so a repeated or empty entry
+                    // appears once or not at all.
+                    IEnumerable<string> distinctExts = audio1_exts.Aggregate(seed, func).Trim(";".ToCharArray()).Split(audio2_exts.ToCharArray(), StringSplitOptions.RemoveEmptyEntries).Distinct<string>();
+                    Func<string, bool> func2;
+                    if ((func2 = ConvertItem.ac.hq) == null)
+                    {
+                        func2 = (ConvertItem.ac.hq = new Func<string, bool>(ConvertItem.ac.hf.ie));
+                    }
+                    IEnumerable<string> filteredExts = distinctExts.Where(func2);
+                    Func<string, string> keySelector;
+                    if ((keySelector = ConvertItem.ac.hr) == null)
+                    {
+                        keySelector = (ConvertItem.ac.hr = new Func<string, string>(ConvertItem.ac.hf.ig));
+                    }
+                    // Sorted without regard to case, then joined with ';' into the extension list
+                    // for the filter.
+                    string audio2_exts2 = string.Join(audio2_exts, filteredExts.OrderBy(keySelector, StringComparer.OrdinalIgnoreCase));
+                    OpenFileDialog ofdExtAudio = new OpenFileDialog
+                    {
+                        RestoreDirectory = true,
+                        Multiselect = false,
+                        SupportMultiDottedExtensions = true
+                    };
+                    Func<string, string, string> filterFunc;
+                    if ((filterFunc = ConvertItem.ac.hs) == null)
+                    {
+                        filterFunc = (ConvertItem.ac.hs = new Func<string, string, string>(ConvertItem.ac.hf.ih));
+                    }
+                    // The filter has the form "label(*.list)|*.list", so the display text and the
+                    // pattern share the same joined extension string; the third format argument is
+                    // not referenced by the format.
+                    ofdExtAudio.Filter = string.Format("{0}(*.{1})|*.{1}", LangHelper.GetLang("*Select audio stream file", "SelectAudio"), audio2_exts2, audio1_exts.Aggregate(string.Empty, filterFunc).Trim(";".ToCharArray()));
+                    // Without automatic upgrade the dialog keeps the older look.
+                    ofdExtAudio.AutoUpgradeEnabled = false;
+                    try
+                    {
+                        // The dialog is owned by this control's form. On cancel the combo returns
+                        // to the previous entry so the placeholder never stays selected.
+                        if (ofdExtAudio.ShowDialog(base.FindForm()) != DialogResult.OK)
+                        {
+                            this.cmbAudio.SelectedItem = RuntimeHelpers.GetObjectValue(e.OldValue);
+                        }
+                        else
+                        {
+                            ConvertItem.ah closure = new ConvertItem.ah();
+                            string fileName = ofdExtAudio.FileName;
+                            global::VideoConverter.ProfileManager.ExternalAudioInfo audioInfo = new global::VideoConverter.ProfileManager.ExternalAudioInfo();
+                            audioInfo.AudioPath = fileName;
+                            // A negative duration marks a file that could not be read as media; it
+                            // is rejected below and the previous choice is restored.
+                            audioInfo.Duration = CommonClass.GetMediaDuration(fileName, true);
+                            closure.it = audioInfo;
+                            if (closure.it.Duration < 0L)
+                            {
+                                this.cmbAudio.SelectedItem = RuntimeHelpers.GetObjectValue(e.OldValue);
+                            }
+                            else
+                            {
+                                // Existing entries matching the new file are removed before it is
+                                // added, so loading the same file again leaves one entry.
+                                this.cmbAudio.Items.OfType<global::VideoConverter.ProfileManager.ProfileAudio>().Where(new Func<global::VideoConverter.ProfileManager.ProfileAudio, bool>(closure.iu)).ToArray<global::VideoConverter.ProfileManager.ProfileAudio>().ForEach(new Action<global::VideoConverter.ProfileManager.ProfileAudio>(this.RemoveAudioItem));
+                                // The new track goes in at index 0 and is selected there. That
+                                // selection raises this handler again, now with a non-new
+                                // ProfileAudio, which writes the track into the task.
+                                this.cmbAudio.Items.Insert(0, new global::VideoConverter.ProfileManager.ProfileAudio(closure.it));
+                                this.cmbAudio.SelectedIndex = 0;
+                            }
+                        }
+                    }
+                    finally
+                    {
+                        // Disposed in finally so the dialog is released even when reading or
+                        // inserting throws.
+                        if (ofdExtAudio != null)
+                        {
+                            ofdExtAudio.Dispose();
+                        }
+                    }
+                }
+            }
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void cmbSubtitle_SelectedItemChanged(object sender, global::Controls.GControl.GComboBox<object>.SelectedItemChangedEventArgs<object> e)
+        {
+            // The same scheme as the audio combo: a StreamInfo picks an embedded subtitle stream
+            // and a ProfileSubtitle is an external file or the load placeholder.
+            global::VideoConverter.ProfileManager.StreamInfo stream = e.NewValue as global::VideoConverter.ProfileManager.StreamInfo;
+            if (stream != null)
+            {
+                // Unlike the audio branch, a source stream choice here leaves any earlier sub_info
+                // on the task as it is.
+                this.TaskItem_.Task.subtitle_stream = stream.Index;
+                this.TaskItem_.Task.change = true;
+            }
+            global::VideoConverter.ProfileManager.ProfileSubtitle profileSub = e.NewValue as global::VideoConverter.ProfileManager.ProfileSubtitle;
+            if (profileSub != null)
+            {
+                if (!profileSub.IsNew)
+                {
+                    // An index of -1 means no source subtitle stream; sub_info supplies the
+                    // external subtitle.
+                    this.TaskItem_.Task.subtitle_stream = -1;
+                    this.TaskItem_.Task.sub_info = (global::AssemConverter.Media.FFMpeg.SubtitleInfo)profileSub.SubInfo;
+                    this.TaskItem_.Task.change = true;
+                }
+                else
+                {
+                    OpenFileDialog openFileDialog2 = new OpenFileDialog
+                    {
+                        RestoreDirectory = true,
+                        Multiselect = false,
+                        SupportMultiDottedExtensions = true
+                    };
+                    Func<string, string, string> func;
+                    if ((func = ConvertItem.ac.ht) == null)
+                    {
+                        func = (ConvertItem.ac.ht = new Func<string, string, string>(ConvertItem.ac.hf.ii));
+                    }
+                    // The translated filter and the fallback pattern are aggregated and trimmed of
+                    // ';' at the ends.
+                    openFileDialog2.Filter = new string[]
+                    {
+                        LangHelper.GetLang("Subtitles files(*.ass;*.ssa;*.srt;*.scc;*.stl;*.dfxp;*.ttml;*.xml;*.sami;*.smi;*.ttxt;*.powerdivx;*.vobsub)|*.ass;*.ssa;*.srt;*.scc;*.stl;*.dfxp;*.xml;*.sami;*.smi;*.ttxt;*.powerdivx;*.idx|*|*.*", "SelectSubtitlesFile"),
+                        "*.ass;*.ssa;*.srt;*.scc;*.stl;*.dfxp;*.xml;*.sami;*.smi;*.ttxt;*.powerdivx;*.idx|*.*"
+                    }.Aggregate(string.Empty, func).Trim(";".ToCharArray());
+                    openFileDialog2.AutoUpgradeEnabled = false;
+                    try
+                    {
+                        if (openFileDialog2.ShowDialog(base.FindForm()) != DialogResult.OK)
+                        {
+                            this.cmbSubtitle.SelectedItem = RuntimeHelpers.GetObjectValue(e.OldValue);
+                        }
+                        else
+                        {
+                            // The default font size is computed only after a file is accepted, so
+                            // cancelling costs no measurement.
+                            ConvertItem.ai closure = new ConvertItem.ai();
+                            Graphics g = base.CreateGraphics();
+                            float size;
+                            try
+                            {
+                                // The font size is fitted to the output width out_reso_w, searched
+                                // between 1 and 1000 in steps of 0.1, using the sample text "S".
+                                size = GraphicsExt.GetNearestFontSize(g, AppCore.PFonts.DefaultSubtitleFontFamily, (float)this.TaskItem_.Task.out_reso_w, "S", 0.1f, 1f, 1000f);
+                            }
+                            finally
+                            {
+                                if (g != null)
+                                {
+                                    // The Graphics from CreateGraphics holds a device context, so
+                                    // it is released in finally even when measuring throws.
+                                    g.Dispose();
+                                }
+                            }
+                            global::VideoConverter.ProfileManager.SubtitleInfo subtitleInfo = new global::VideoConverter.ProfileManager.SubtitleInfo();
+                            subtitleInfo.SubtitlesPath = openFileDialog2.FileName;
+                            FontParam fontParam = default(FontParam);
+                            // 1033 is the en-US language identifier, so the font name is stored in
+                            // English whatever the UI language is.
+                            fontParam.pFontname = AppCore.PFonts.DefaultSubtitleFontFamily.GetName(1033);
+                            // Written with the invariant culture, so a size such as 24.5 stays
+                            // "24.5" and never becomes "24,5" under a comma-decimal locale.
+                            fontParam.pFontSize = size.ToString(CultureInfo.InvariantCulture);
+                            subtitleInfo.SubtitleParams = fontParam;
+                            closure.iv = subtitleInfo;
+                            // As with audio, earlier entries for the same file are removed first,
+                            // and the new entry at index 0 re-enters this handler as a non-new
+                            // item.
+                            this.cmbSubtitle.Items.OfType<global::VideoConverter.ProfileManager.ProfileSubtitle>().Where(new Func<global::VideoConverter.ProfileManager.ProfileSubtitle, bool>(closure.iw)).ToArray<global::VideoConverter.ProfileManager.ProfileSubtitle>().ForEach(new Action<global::VideoConverter.ProfileManager.ProfileSubtitle>(this.RemoveSubtitleItem));
+                            this.cmbSubtitle.Items.Insert(0, new global::VideoConverter.ProfileManager.ProfileSubtitle(closure.iv));
+                            this.cmbSubtitle.SelectedIndex = 0;
+                        }
+                    }
+                    finally
+                    {
+                        if (openFileDialog2 != null)
+                        {
+                            openFileDialog2.Dispose();
+                        }
+                    }
+                }
+            }
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void OnDeleteClick(object sender, EventArgs e)
+        {
+            // The delete is abandoned when this check fails, before any prompt is shown.
+            if (!VC8TuNYlppQ8Llmr6W6(this))
+            {
+                return;
+            }
+            // The prompt appears only when the ConfirmOnDelete setting is on; any answer except
+            // Yes cancels.
+            if (ConverterConfig.ConfirmOnDelete && FormMsgBox.Show(this.FindForm(), LangHelper.GetLang("*Confirm Delete", "IDS_delete_confirm_title"), LangHelper.GetLang("*Are you sure you want to delete this item?", "IDS_delete_confirm_content"), MessageBoxButtons.YesNo, MessageBoxIcon.Question) != DialogResult.Yes)
+            {
+                return;
+            }
+            // The handler is copied to a local first so a subscriber removed between the null
+            // check and the call cannot cause a null invocation.
+            EventHandler handler = this.VqOa1pf1q9;
+            if (handler != null)
+            {
+                handler(this, new EventArgs());
+            }
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void OnPlayClick(object sender, EventArgs e)
+        {
+            this.ShowPlayerForm(this.TaskItem_, true);
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void ShowEditForm(TaskItem task, string tabPage = "")
+        {
+            if (task == null || task.Task == null)
+            {
+                return;
+            }
+            ConvertItem.aj closure = new ConvertItem.aj
+            {
+                iy = this,
+                ix = base.FindForm()
+            };
+            // Without a parent form there is no owner for the modal dialog, so nothing opens.
+            if (closure.ix == null)
+            {
+                return;
+            }
+            FormEdit formEdit = new FormEdit(task);
+            formEdit.FormClosed += new FormClosedEventHandler(closure.iz);
+            // Key events on the owner form are suspended while the dialog is open; the FormClosed
+            // handler runs when it closes.
+            XConsole.SuspendKeyEvent(closure.ix, false);
+            formEdit.TabPageSelected = tabPage;
+            formEdit.ShowDialog(closure.ix);
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void ShowPlayerForm(TaskItem task, bool play = true)
+        {
+            // FindForm is called again below; only the null check happens here.
+            if (task == null || task.Task == null || base.FindForm() == null)
+            {
+                return;
+            }
+            ConvertItem.ak closure = new ConvertItem.ak
+            {
+                ja = base.FindForm()
+            };
+            FormPlayer formPlayer = new FormPlayer
+            {
+                PlayTask = task
+            };
+            formPlayer.FormClosed += new FormClosedEventHandler(closure.jb);
+            XConsole.SuspendKeyEvent(closure.ja, false);
+            formPlayer.ShowDialog(closure.ja);
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void ShowTrimForm(TaskItem task)
+        {
+            if (task == null || task.Task == null)
+            {
+                return;
+            }
+            ConvertItem.al closure = new ConvertItem.al
+            {
+                jc = base.FindForm()
+            };
+            if (closure.jc == null)
+            {
+                return;
+            }
+            FormTrim formTrim = new FormTrim(task);
+            formTrim.FormClosed += new FormClosedEventHandler(closure.jd);
+            XConsole.SuspendKeyEvent(closure.jc, false);
+            formTrim.ShowDialog(closure.jc);
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void OnTrimClick(object sender, EventArgs e)
+        {
+            this.ShowTrimForm(this.TaskItem_);
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void OnSizeClick(object sender, EventArgs e)
+        {
+            this.ShowEditForm(this.TaskItem_, "Size");
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void OnAdvancedClick(object sender, EventArgs e)
+        {
+            this.ShowEditForm(this.TaskItem_, "Advanced");
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void InvokeFirstHandler(object sender, EventArgs args)
+        {
+            // Invoke runs the call on the UI thread and blocks until it finishes, so this handler
+            // may be raised from a worker thread.
+            base.Invoke(new Action(this.fdQaXT4sAu), new object[0]);
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void RunSecondHandler(object sender, EventArgs args)
+        {
+            this.G7bamxxCg7();
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void InvokeThirdHandler(object sender, EventArgs args)
+        {
+            base.Invoke(new Action(this.dWEaTpuRel), new object[0]);
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void RefreshTaskItem()
+        {
+            // Both refreshes use TaskItem_; the second is the one RefreshTaskDisplay calls alone.
+            this.AAnaN8vjng(this.TaskItem_);
+            this.DaZa89bwHU(this.TaskItem_);
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void RefreshTaskDisplay()
+        {
+            this.DaZa89bwHU(this.TaskItem_);
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void HandleEventFinished(object sender, EventArgs args)
+        {
+            this.Ik4ahmwfNk();
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void StartConvertThis()
+        {
+            ConverterManager.StartConvertOne(this);
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void RemoveAudioItem(global::VideoConverter.ProfileManager.ProfileAudio audio)
+        {
+            this.cmbAudio.Items.Remove(audio);
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void RemoveSubtitleItem(global::VideoConverter.ProfileManager.ProfileSubtitle subtitle)
+        {
+            this.cmbSubtitle.Items.Remove(subtitle);
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        internal static void DisposeObject(object target)
+        {
+            ((IDisposable)target).Dispose();
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        internal static void DisposeContainer(object target, bool disposing)
+        {
+            ((ContainerControl)target).Dispose(disposing);
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        internal static bool AlwaysTrue()
+        {
+            return true;
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        internal static bool AlwaysFalse()
+        {
+            return false;
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        internal static void SuspendControlLayout(object target)
+        {
+            ((Control)target).SuspendLayout();
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        internal static void BeginInitComponent(object target)
+        {
+            ((ISupportInitialize)target).BeginInit();
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        internal static void SuspendChildLayout(object target)
+        {
+            ((Control)target).SuspendLayout();
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        internal static void SetAnchor(object target, AnchorStyles anchor)
+        {
+            ((Control)target).Anchor = anchor;
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        internal static Color GetTransparentColor()
+        {
+            return Color.Transparent;
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        internal static void SetBackColor(object target, Color color)
+        {
+            ((Control)target).BackColor = color;
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        internal static object GetControls(object target)
+        {
+            return ((Control)target).Controls;
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        internal static void AddControl(object collection, object control)
+        {
+            ((Control.ControlCollection)collection).Add((Control)control);
+        }
+    }
+}

@@ -1,0 +1,263 @@
+using System;
+using System.ComponentModel;
+using System.Drawing;
+using System.Runtime.CompilerServices;
+using System.Windows.Forms;
+using AbstractConverter;
+using AppCore;
+using CommonUtility;
+using Framework;
+using Framework.Extension;
+using log4net;
+using Microsoft.VisualBasic.CompilerServices;
+using ProfileImages;
+using VideoConverter.Properties;
+
+namespace VideoConverter
+{
+	public partial class ConverterPage : MainPage
+	{
+		internal virtual ToolStripMenuItemEx miAddFolder
+		{
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			get
+			{
+				return i9slzS8Rb1;
+			}
+			[MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.Synchronized)]
+			set
+			{
+				// Click is detached from the old item before the field changes and attached to the
+				// new one afterwards, so a replaced menu item never keeps firing miAddFolder_Click
+				// and the handler is never added twice.
+				EventHandler handler = new EventHandler(miAddFolder_Click);
+				ToolStripMenuItemEx toolStripMenuItemEx = i9slzS8Rb1;
+				if (toolStripMenuItemEx != null)
+				{
+					toolStripMenuItemEx.Click -= handler;
+				}
+				i9slzS8Rb1 = value;
+				toolStripMenuItemEx = i9slzS8Rb1;
+				if (toolStripMenuItemEx != null)
+				{
+					toolStripMenuItemEx.Click += handler;
+				}
+			}
+		}
+
+		public ConvertStatusBar Statusbar
+		{
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			get
+			{
+				return A50CI0Jy9g;
+			}
+			[MethodImpl(MethodImplOptions.NoInlining)]
+			set
+			{
+				A50CI0Jy9g = value;
+			}
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void InitializeLayout()
+		{
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void InitializeProfilePopup()
+		{
+			am state = new am();
+			state.jg = this;
+			ProfileBox profileBox = new ProfileBox();
+			profileBox.Dock = DockStyle.Fill;
+			profileBox.Padding = new Padding(1);
+			profileBox.CurProfile = ConverterManager.Instance.CurProfile;
+			PopupEx popup = new PopupEx(profileBox);
+			popup.SeamlessGlassRendering = false;
+			popup.ShowingAnimation = PopupEx.PopupAnimations.BottomToTop | PopupEx.PopupAnimations.Slide;
+			popup.HidingAnimation = PopupEx.PopupAnimations.TopToBottom | PopupEx.PopupAnimations.Slide;
+			state.jf = popup;
+			state.jf.Host.BackColor = Color.FromArgb(46, 43, 44);
+			// Each time the popup hides, ProfilePopup_Hiding recomputes its height and position.
+			state.jf.Hiding += new CancelEventHandler(ProfilePopup_Hiding);
+			// The profile box's Click_ goes to a handler on the am state object, which holds this
+			// page (jg) and the popup (jf).
+			profileBox.Click_ += new EventHandler(state.jh);
+			btnProfile.DropDownMenu = state.jf;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void ProfilePopup_Hiding(object a, CancelEventArgs e)
+		{
+			PopupEx popupPanel = a as PopupEx;
+			if (popupPanel == null)
+			{
+				return;
+			}
+			Point pagePoint = PointToClient(Point.Empty);
+			Point point = btnProfile.PointToClient(Point.Empty);
+			int oldHeight = popupPanel.Content.Height;
+			// The popup content is at least 520 pixels tall, and otherwise grows to the vertical
+			// gap between the page origin and the profile button, so a taller window gives a
+			// taller list.
+			popupPanel.Content.Height = MathExt.Clamp<int>(checked(point.Y - pagePoint.Y), 520, int.MaxValue);
+			// A positive delta means the content shrank. Shifting the location down by the same
+			// amount keeps the popup's bottom edge where it was, since the popup slides up from
+			// below the button.
+			int delta = checked(oldHeight - popupPanel.Content.Height);
+			Point defaultLocation = popupPanel.DefaultLocation;
+			defaultLocation.Offset(0, delta);
+			popupPanel.Location = defaultLocation;
+			// Location and DisplayLocation are both set so the move and the show animation agree
+			// on where the popup sits.
+			popupPanel.DisplayLocation = defaultLocation;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		public void LastConvertOptionChanged()
+		{
+			// Queued items are only updated while the list page is visible. While it is hidden, no
+			// item gets the new profile from this call.
+			if (this.ConvertPage != null && this.ConvertPage.Visible)
+			{
+				foreach (ConvertItem current in this.ConvertPage.ItemsList)
+				{
+					// The profile is assigned first, so the refresh, profile-changed and
+					// aspect-ratio calls that follow see the new output profile.
+					current.TaskItem_.OutProfile = ConverterManager.Instance.CurProfile;
+					current.Updates();
+					current.OnProfileChanged();
+					current.ShowAspectRatioChanged();
+				}
+			}
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		public void LastConvertMergeChanged(bool merge)
+		{
+			if (this.ConvertPage != null && this.ConvertPage.Visible)
+			{
+				foreach (ConvertItem current in this.ConvertPage.ItemsList)
+				{
+					// While merging is on, the per-item Convert buttons are disabled, so items
+					// cannot be converted one by one.
+					current.btnConvert.Enabled = !merge;
+				}
+			}
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void ApplySkin()
+		{
+			btnConvert.CornerRadius = new ArcRadiusF(2f);
+			BtnAddFile.CornerRadius = new ArcRadiusF(6f);
+			btnAddFileMiddle.CornerRadius = new ArcRadiusF(21.5f);
+			btnConvert.NormalImage = Resources.btnConvert;
+			this.ConvertPage.BackgroundImage = (Image)Resources.ResourceManager.GetObject("string_3960");
+			pnlBottom.BackgroundImage = (Image)Resources.ResourceManager.GetObject("string_7362");
+			BtnAddFile.NormalImage = Resources.Open;
+			BtnAddFile.HoverImage = Resources.Open_hover;
+			btnAddFileMiddle.NormalImage = Resources.Open;
+			btnAddFileMiddle.HoverImage = Resources.Open_hover;
+			btnBrowse.ImageNormal = Resources.btnOpenNormal;
+			btnBrowse.ImageHover = Resources.btnOpenHover;
+			btnBrowse.ImageDown = Resources.btnOpenDown;
+			btnProfile.NormalImage = Resources.btnOpenNormal;
+			btnProfile.HoverImage = Resources.btnOpenHover;
+			btnProfile.DownImage = Resources.btnOpenNormalInverse;
+			btnProfile.NormalDropDownButtonImage = Resources.btnOpenInverse;
+			btnProfile.HoverDropDownButtonImage = Resources.btnOpenHoverInverse;
+			btnProfile.DownDropDownButtonImage = Resources.btnOpenDownInverse;
+			// The skin starts in the empty state: the centred add-file prompt is shown and the
+			// item list page is hidden.
+			lbAddFileMiddle.Visible = true;
+			btnAddFileMiddle.Visible = true;
+			this.ConvertPage.Visible = false;
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		public void UpdateLanguage()
+		{
+			BtnAddFile.Text = LanguageManager.GetText("string_7380", "string_7402");
+			BtnAddFile.Refresh();
+			BtnEdit.Text = LanguageManager.GetText("string_7424", "string_6276");
+			lbAddFileMiddle.Text = LanguageManager.GetText("string_7436", "string_7460");
+			btnAddFileMiddle.Text = LanguageManager.GetText("string_7380", "string_7402");
+			lbMerge.Text = LanguageManager.GetText("string_7502", "string_6358");
+			lbProfile.Text = string.Concat(LanguageManager.GetText("string_7530", "string_7564"), "string_7582");
+			lbSaveto.Text = string.Concat(LanguageManager.GetText("string_7590", "string_7620"), "string_7636");
+			btnBrowse.ToolTip1.Text = LanguageManager.GetText("string_7642", "string_7686");
+			btnSettings.Text = LanguageManager.GetText("string_7750", "string_6676");
+			btnOpenOutPath.Text = LanguageManager.GetText("string_7770", "string_6598");
+			btnConvert.Text = LanguageManager.GetText("string_7782", "string_6776");
+			miPlay.Text = LanguageManager.GetText("string_7808", "string_6848");
+			miEdit.Text = LanguageManager.GetText("string_7424", "string_6276");
+			miTrim.Text = LanguageManager.GetText("string_4026", "string_7820");
+			miRemove.Text = LanguageManager.GetText("string_7832", "string_6944");
+			miClear.Text = LanguageManager.GetText("string_7848", "string_6978");
+			miMediaInformation.Text = LanguageManager.GetText("string_7862", "string_7048");
+			miOpenFileLocation.Text = LanguageManager.GetText("string_7900", "string_7126");
+			// The layout is recomputed after the captions change, because the label widths used
+			// for positioning depend on the translated text.
+			UpdateLayout();
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		protected override void OnLoad(EventArgs e)
+		{
+			base.OnLoad(e);
+			SizeChanged += new EventHandler(ConverterPage_SizeChanged);
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void UpdateLayout()
+		{
+			SuspendLayout();
+			Rectangle bounds = Bounds;
+			int left = bounds.Left;
+			bounds = Bounds;
+			// Content starts 95 pixels below the page top and ends at the bottom panel, so
+			// pnlBottom must already be placed.
+			int top = checked(bounds.Top + 95);
+			bounds = Bounds;
+			pnlContent.Bounds = Rectangle.FromLTRB(left, top, bounds.Right, pnlBottom.Top);
+			pnlBottom.Padding = new Padding(0, 1, 0, 0);
+			// The prompt label is centred horizontally and set a third of the way down. For
+			// example, content 900x600 with a 300-wide label gives Left 300 and Top 200.
+			lbAddFileMiddle.Left = checked((int)Math.Round((double)pnlContent.Width / 2.0 - (double)lbAddFileMiddle.Width / 2.0));
+			lbAddFileMiddle.Top = checked((int)Math.Round((double)pnlContent.Height / 3.0));
+			// The button sits a quarter of the label's width in from its left edge, 10 pixels
+			// below it.
+			btnAddFileMiddle.Left = checked((int)Math.Round((double)lbAddFileMiddle.Left + (double)lbAddFileMiddle.Width / 4.0));
+			btnAddFileMiddle.Top = checked(lbAddFileMiddle.Top + lbAddFileMiddle.Height + 10);
+			// The merge switch sits 40 pixels left of Convert, and its label 10 pixels left of the
+			// switch.
+			UcSwitchMerge.Left = checked(btnConvert.Left - UcSwitchMerge.Width - 40);
+			UcSwitchMerge.Top = checked((int)Math.Round((double)btnConvert.Top + (double)UcSwitchMerge.Height / 2.0));
+			lbMerge.Top = checked(UcSwitchMerge.Top + 5);
+			lbMerge.Left = checked(UcSwitchMerge.Left - lbMerge.Width - 10);
+			this.ConvertPage.Dock = DockStyle.Fill;
+			ResumeLayout();
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		private void AddFolder_Click(object sender, EventArgs e)
+		{
+			// The path is cleared before the early return, so a stale folder is never reused.
+			NativeFolderBrowserDialog.SelectedPath = "";
+			if (sJLCgCZeQ8)
+			{
+				return;
+			}
+			DialogResult dialogResult = NativeFolderBrowserDialog.ShowDialog();
+			// OnBrowse runs whether or not the dialog was confirmed. Folders are added only on OK.
+			OnBrowse();
+			if (dialogResult != DialogResult.OK)
+			{
+				return;
+			}
+			AddFolders(NativeFolderBrowserDialog.SelectedPaths, true);
+		}
+	}
+}

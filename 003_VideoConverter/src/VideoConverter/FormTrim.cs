@@ -1,0 +1,9 @@
+using Framework.Controls;
+using VideoConverter.Controls;
+
+namespace VideoConverter
+{
+    public partial class FormTrim : FormSkinFramePop
+    {
+    }
+}

@@ -1,0 +1,6 @@
+namespace lluGSQ4VVZC4MXxa9gT
+{
+    internal partial class TsYVAeiw6u
+    {
+    }
+}
