@@ -91,7 +91,7 @@ namespace AssemConverter.Media.FFMpeg
 
         private static StreamInfo ToStreamInfo(XmlNode s)
         {
-            var language = s.SelectSingleNode("tags/tag[@key='language']");
+            var language = s.SelectSingleNode("tag[@key='language']");
             return new StreamInfo
             {
                 stream_index = FFTool.AttrInt(s, "index"),
@@ -105,7 +105,7 @@ namespace AssemConverter.Media.FFMpeg
         private static RotateFlipType Rotation(XmlNode video)
         {
             double degrees = 0;
-            var tag = video.SelectSingleNode("tags/tag[@key='rotate']");
+            var tag = video.SelectSingleNode("tag[@key='rotate']");
             var matrix = video.SelectSingleNode("side_data_list/side_data[@rotation]");
             if (tag != null)
                 degrees = FFTool.AttrDouble(tag, "value");

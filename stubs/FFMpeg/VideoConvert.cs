@@ -116,10 +116,15 @@ namespace AssemConverter.Media.FFMpeg
             string v = video ? "[0:" + t.video_stream + "]" : null;
             string a = audio ? (external != null ? "[" + audioInput + ":a:0]" : "[0:" + t.audio_stream + "]") : null;
             bool trimAudio = audio && external == null;
+            // The picture edits and the burned subtitles go before the cuts, so the subtitles keep
+            // the source timing and are drawn upright on the edited picture.
+            var pre = video ? PictureFilters(t) : new List<string>();
             if (subtitles != null)
+                pre.Add(subtitles);
+            if (pre.Count > 0)
             {
-                graph.Add(v + subtitles + "[vsub]");
-                v = "[vsub]";
+                graph.Add(v + string.Join(",", pre) + "[vpre]");
+                v = "[vpre]";
             }
             if (clips.Count > 0 && !inputSeek)
             {
@@ -163,8 +168,7 @@ namespace AssemConverter.Media.FFMpeg
 
             if (video)
             {
-                var vf = PictureFilters(t);
-                vf.AddRange(SizeFilters(t));
+                var vf = SizeFilters(t);
                 if (t.pts_rate > 0 && Math.Abs(t.pts_rate - 1.0) > 1e-6)
                     vf.Add("setpts=PTS/" + FFTool.Num(t.pts_rate));
                 if (vf.Count > 0)
