@@ -4,6 +4,7 @@
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;
+using System.Drawing;
 using System.Globalization;
 using System.IO;
 using System.Linq;
@@ -312,7 +313,10 @@ namespace AssemConverter.Media.FFMpeg
         private static List<string> SizeFilters(ConvertTask t)
         {
             var vf = new List<string>();
-            if (t.crop_rect.IsEmpty && t.transpose % 2 == 0 && t.in_reso_w > 0 && t.in_reso_h > 0
+            // aspect_ratio is measured on the stored picture, so it is applied only while the
+            // picture is neither cropped nor turned (ffmpeg turns a tagged source by itself).
+            bool turned = t.transpose % 2 != 0 || t.in_rotate == RotateFlipType.Rotate90FlipNone || t.in_rotate == RotateFlipType.Rotate270FlipNone;
+            if (t.crop_rect.IsEmpty && !turned && t.in_reso_w > 0 && t.in_reso_h > 0
                 && double.TryParse(t.aspect_ratio, NumberStyles.Float, CultureInfo.InvariantCulture, out double aspect) && aspect > 0
                 && Math.Abs(aspect - (double)t.in_reso_w / t.in_reso_h) > 0.01)
                 vf.Add("scale=trunc(ih*" + FFTool.Num(aspect) + "/2)*2:ih,setsar=1");
