@@ -33,6 +33,7 @@ Public Module Fonts
     Property FixedFont12 As Font
     Property FixedFont13 As Font
 
+    Private Const TEXT_FONTFAMILY As String = "Segoe UI"
     Private fontFamily As String
 
     ''' <summary>

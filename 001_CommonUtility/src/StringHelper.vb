@@ -69,6 +69,7 @@ Public Module StringHelper
         Return sb.ToString
     End Function
 
+    <System.Runtime.CompilerServices.Extension>
     Public Function StringToUpperOne(ByVal str As String) As Object
         ' Requires at least one character, because First throws on an empty string.
         Dim chInv As Char = str.First

@@ -104,7 +104,7 @@ Partial Public Class Utils
             Dim fileSystemName As String = New String(Chr(0), 255)
             ' Uses the volume that holds the system folder, e.g. "C:\".
             Dim rootPath As String = Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.System))
-            GetVolumeInformationA(rootPath, volumeName, 256, serialNumber, maxComponentLength, fileSystemFlags, fileSystemName, 256)
+            GetVolumeInformation(rootPath, volumeName, 256, serialNumber, maxComponentLength, fileSystemFlags, fileSystemName, 256)
             Dim serialText As String = CStr(serialNumber)
 
             Dim volumeNameBuffer As New StringBuilder(1024)

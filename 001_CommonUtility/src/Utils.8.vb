@@ -247,7 +247,7 @@ Partial Public Class Utils
 
 	<MethodImpl(MethodImplOptions.NoInlining)>
 	Friend Shared Function CallBase64UrlEncodeNoPadding(ByVal a As Object) As Object
-		Return GetBase64UrlEncodeNoPadding(DirectCast(a, Byte()))
+		Return Base64UrlEncode(DirectCast(a, Byte()))
 	End Function
 
 	<MethodImpl(MethodImplOptions.NoInlining)>

@@ -7,6 +7,7 @@ Namespace ProjectInfoManger
 
 #Region "元数据"
 		Public Shared pinfo As ProductInfo
+		Private Shared ReadOnly ProductDir As String = Application.StartupPath & "\"
 
 		Public Enum AppNameEnum
 			NONE = 0

@@ -122,10 +122,10 @@ Namespace ProjectInfoManger
         Public Sub Share(appName As String, appUrl As String)
             Try
 
-                ' Name holds the destination's numeric id as text, except for e-mail, which is
-                ' matched by the literal "Email" and not by "18". A non-numeric Name makes CInt
-                ' throw; the Catch below logs it.
-                If Name <> "Email" Then
+                ' Name holds the destination's numeric id as text; e-mail ("18", or the literal
+                ' "Email") goes to the mail client. A non-numeric Name makes CInt throw; the Catch
+                ' below logs it.
+                If Name <> "Email" AndAlso Name <> CStr(CInt(ShareDest.Email)) Then
                     FileManager.OpenWebUrl(GetUrl(CType(CInt(Name), ShareDest), appName, appUrl))
                 Else
                     ' The app name becomes the mail subject and the app URL the body.

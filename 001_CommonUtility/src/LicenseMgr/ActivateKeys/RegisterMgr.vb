@@ -226,7 +226,7 @@ Public Module RegisterMgr
         Dim iYear As Integer = keyState.Year
         Dim iMonth As Integer = keyState.Month
         Dim iDay As Integer = keyState.Day
-        Dim cpuId As String = OperatingRegister.GetComputerCpuID()
+        Dim cpuId As String = ComputerInfo.Instance().CpuID
 
         Dim bTimeLimitation As Boolean = (timeLimitation = 0)
         Dim bVersionLimitation As Boolean = (versionLimitation = 0)
