@@ -1,0 +1,34 @@
+Public Class RulesTests
+
+    <Fact>
+    Public Sub RemoveWhitetextCutsFromTheLastMatch()
+        Assert.Equal("a.b", StringHelper.RemoveWhitetext("a.b.c", "."))
+    End Sub
+
+    <Fact>
+    Public Sub RemoveErrorCharsDropsCharactersAFileNameCannotHold()
+        Assert.Equal("ab.mp4", FileNameHelper.RemoveErrorChars("a/b" & ChrW(0) & ".mp4"))
+    End Sub
+
+    <Fact>
+    Public Sub SecondToFormattedTimeShowsHoursMinutesSeconds()
+        Assert.Equal("01:02:05", TimeHelper.SecondToFormattedTime(3725))
+    End Sub
+
+    <Fact>
+    Public Sub IniFileReadsBackWhatItWrote()
+        Dim file As String = Path.GetTempFileName()
+        Try
+            IniFile.IniFilePath = file
+            IniFile.Write("PAAS", "languageCurrent", "de")
+            Assert.Equal("de", IniFile.Get("PAAS", "languageCurrent", "en"))
+        Finally
+            System.IO.File.Delete(file)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CheckRegKeyRefusesAKey()
+        Assert.False(LicenseMgr.ActivateKeys.RegisterMgr.CheckRegKey("UC3K7-Q2M8H-B5T1X-W4N6P9").Valid)
+    End Sub
+End Class
