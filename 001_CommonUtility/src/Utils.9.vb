@@ -85,13 +85,7 @@ Partial Public Class Utils
 
     Public Class INI
 #Region "API Declare"
-        ''' <summary>
-        ''' The "A" entry points marshal strings as ANSI, so characters outside the system code page
-        ''' are not kept.
-        ''' </summary>
-        Private Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As StringBuilder, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
-        Private Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
-
+        ' GetPrivateProfileString and WritePrivateProfileString: ProfileApi (stubs/Windows).
 #End Region
 
 #Region "INI Function"

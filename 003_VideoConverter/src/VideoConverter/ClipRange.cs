@@ -1,7 +1,7 @@
 using System;
 using System.Drawing;
 using System.Runtime.CompilerServices;
-using Framework.Mvvm.Observable;
+using Framework.Helper;
 using Framework.Extension;
 
 namespace VideoConverter

@@ -16,16 +16,16 @@ public partial class ConvertItem : UserControl {
     /// </summary>
     internal virtual CustTableLayoutPanel pnlcmbs {
         get {
-            return GtFajV8Vpm;
+            return _pnlcmbs;
         }
         [MethodImpl(MethodImplOptions.Synchronized)]
         set {
-            if (GtFajV8Vpm != null) {
-                GtFajV8Vpm.MouseEnter -= pnlcmbs_MouseEnter;
+            if (_pnlcmbs != null) {
+                _pnlcmbs.MouseEnter -= pnlcmbs_MouseEnter;
             }
-            GtFajV8Vpm = value;
-            if (GtFajV8Vpm != null) {
-                GtFajV8Vpm.MouseEnter += pnlcmbs_MouseEnter;
+            _pnlcmbs = value;
+            if (_pnlcmbs != null) {
+                _pnlcmbs.MouseEnter += pnlcmbs_MouseEnter;
             }
         }
     }
@@ -36,80 +36,80 @@ public partial class ConvertItem : UserControl {
     /// </summary>
     internal virtual VideoConverter.Controls.ImageButton btnSize {
         get {
-            return NxYa9sXGGr;
+            return _btnSize;
         }
         [MethodImpl(MethodImplOptions.Synchronized)]
         set {
-            if (NxYa9sXGGr != null) {
-                NxYa9sXGGr.Click -= btnSize_Click;
-                NxYa9sXGGr.MouseEnter -= pnlcmbs_MouseEnter;
+            if (_btnSize != null) {
+                _btnSize.Click -= btnSize_Click;
+                _btnSize.MouseEnter -= pnlcmbs_MouseEnter;
             }
-            NxYa9sXGGr = value;
-            if (NxYa9sXGGr != null) {
-                NxYa9sXGGr.Click += btnSize_Click;
-                NxYa9sXGGr.MouseEnter += pnlcmbs_MouseEnter;
+            _btnSize = value;
+            if (_btnSize != null) {
+                _btnSize.Click += btnSize_Click;
+                _btnSize.MouseEnter += pnlcmbs_MouseEnter;
             }
         }
     }
 
     internal virtual ImageComboBox cmbSubtitle {
         get {
-            return SOTa65KuCy;
+            return _cmbSubtitle;
         }
         [MethodImpl(MethodImplOptions.Synchronized)]
         set {
-            if (SOTa65KuCy != null) {
-                SOTa65KuCy.MouseEnter -= pnlcmbs_MouseEnter;
-                SOTa65KuCy.SelectedItemChanged -= cmbSubtitle_SelectedItemChanged;
+            if (_cmbSubtitle != null) {
+                _cmbSubtitle.MouseEnter -= pnlcmbs_MouseEnter;
+                _cmbSubtitle.SelectedItemChanged -= cmbSubtitle_SelectedItemChanged;
             }
-            SOTa65KuCy = value;
-            if (SOTa65KuCy != null) {
-                SOTa65KuCy.MouseEnter += pnlcmbs_MouseEnter;
-                SOTa65KuCy.SelectedItemChanged += cmbSubtitle_SelectedItemChanged;
+            _cmbSubtitle = value;
+            if (_cmbSubtitle != null) {
+                _cmbSubtitle.MouseEnter += pnlcmbs_MouseEnter;
+                _cmbSubtitle.SelectedItemChanged += cmbSubtitle_SelectedItemChanged;
             }
         }
     }
 
     internal virtual ImageComboBox cmbAudio {
         get {
-            return llraMt2pUt;
+            return _cmbAudio;
         }
         [MethodImpl(MethodImplOptions.Synchronized)]
         set {
-            if (llraMt2pUt != null) {
-                llraMt2pUt.MouseEnter -= pnlcmbs_MouseEnter;
-                llraMt2pUt.SelectedItemChanged -= cmbAudio_SelectedItemChanged;
+            if (_cmbAudio != null) {
+                _cmbAudio.MouseEnter -= pnlcmbs_MouseEnter;
+                _cmbAudio.SelectedItemChanged -= cmbAudio_SelectedItemChanged;
             }
-            llraMt2pUt = value;
-            if (llraMt2pUt != null) {
-                llraMt2pUt.MouseEnter += pnlcmbs_MouseEnter;
-                llraMt2pUt.SelectedItemChanged += cmbAudio_SelectedItemChanged;
+            _cmbAudio = value;
+            if (_cmbAudio != null) {
+                _cmbAudio.MouseEnter += pnlcmbs_MouseEnter;
+                _cmbAudio.SelectedItemChanged += cmbAudio_SelectedItemChanged;
             }
         }
     }
 
     internal virtual System.Windows.Forms.Label lbremainingTime {
         get {
-            return iCtaODc9ff;
+            return _lbremainingTime;
         }
         [MethodImpl(MethodImplOptions.Synchronized)]
         set {
-            iCtaODc9ff = value;
+            _lbremainingTime = value;
         }
     }
 
     internal virtual System.Windows.Forms.Label lbFileName {
         get {
-            return dCra7Mnjor;
+            return _lbFileName;
         }
         [MethodImpl(MethodImplOptions.Synchronized)]
         set {
-            if (dCra7Mnjor != null) {
-                dCra7Mnjor.MouseEnter -= lbFileName_MouseEnter;
+            if (_lbFileName != null) {
+                _lbFileName.MouseEnter -= lbFileName_MouseEnter;
             }
-            dCra7Mnjor = value;
-            if (dCra7Mnjor != null) {
-                dCra7Mnjor.MouseEnter += lbFileName_MouseEnter;
+            _lbFileName = value;
+            if (_lbFileName != null) {
+                _lbFileName.MouseEnter += lbFileName_MouseEnter;
             }
         }
     }
@@ -120,63 +120,63 @@ public partial class ConvertItem : UserControl {
     /// </summary>
     internal virtual ImageButtonEx btnRemove {
         get {
-            return YfIaYeOCOc;
+            return _btnRemove;
         }
         [MethodImpl(MethodImplOptions.Synchronized)]
         set {
-            if (YfIaYeOCOc != null) {
-                YfIaYeOCOc.MouseEnter -= lbFileName_MouseEnter;
-                YfIaYeOCOc.Click -= btnRemove_Click;
+            if (_btnRemove != null) {
+                _btnRemove.MouseEnter -= lbFileName_MouseEnter;
+                _btnRemove.Click -= btnRemove_Click;
             }
-            YfIaYeOCOc = value;
-            if (YfIaYeOCOc != null) {
-                YfIaYeOCOc.MouseEnter += lbFileName_MouseEnter;
-                YfIaYeOCOc.Click += btnRemove_Click;
+            _btnRemove = value;
+            if (_btnRemove != null) {
+                _btnRemove.MouseEnter += lbFileName_MouseEnter;
+                _btnRemove.Click += btnRemove_Click;
             }
         }
     }
 
     internal virtual System.Windows.Forms.Panel PnlRemove {
         get {
-            return tVOawhi8Hy;
+            return _PnlRemove;
         }
         [MethodImpl(MethodImplOptions.Synchronized)]
         set {
-            if (tVOawhi8Hy != null) {
-                tVOawhi8Hy.MouseEnter -= lbFileName_MouseEnter;
+            if (_PnlRemove != null) {
+                _PnlRemove.MouseEnter -= lbFileName_MouseEnter;
             }
-            tVOawhi8Hy = value;
-            if (tVOawhi8Hy != null) {
-                tVOawhi8Hy.MouseEnter += lbFileName_MouseEnter;
+            _PnlRemove = value;
+            if (_PnlRemove != null) {
+                _PnlRemove.MouseEnter += lbFileName_MouseEnter;
             }
         }
     }
 
     internal virtual System.Windows.Forms.ToolTip ToolTip1 {
         get {
-            return U39acMMNNo;
+            return _ToolTip1;
         }
         [MethodImpl(MethodImplOptions.Synchronized)]
         set {
-            U39acMMNNo = value;
+            _ToolTip1 = value;
         }
     }
 
     public event EventHandler DeleteItem {
         add {
-            VqOa1pf1q9 += value;
+            _eventHandler += value;
         }
         remove {
-            VqOa1pf1q9 -= value;
+            _eventHandler -= value;
         }
     }
 
     public TaskItem TaskItem_ {
         get {
-            return WhUaz45DV8;
+            return _task;
         }
         set {
-            WhUaz45DV8 = value;
+            _task = value;
         }
     }
 
@@ -188,10 +188,10 @@ public partial class ConvertItem : UserControl {
     public static ConvertItem Instance {
         [MethodImpl(MethodImplOptions.Synchronized)]
         get {
-            if (G1o4ZcQqk3 == null) {
-                G1o4ZcQqk3 = new ConvertItem();
+            if (_current == null) {
+                _current = new ConvertItem();
             }
-            return G1o4ZcQqk3;
+            return _current;
         }
     }
 

@@ -156,15 +156,15 @@ namespace VideoConverter
         public bool Selected
 		{
 			[MethodImpl(MethodImplOptions.NoInlining)]
-			get => bpd42mNQ5l;
+			get => _selected;
 			[MethodImpl(MethodImplOptions.NoInlining)]
 			set
 			{
 				// Repaint only on a real change, so setting the same value does not redraw the
 				// row.
-				if (bpd42mNQ5l != value)
+				if (_selected != value)
 				{
-					bpd42mNQ5l = value;
+					_selected = value;
 					Invalidate();
 				}
 			}
@@ -175,14 +175,14 @@ namespace VideoConverter
             [MethodImpl(MethodImplOptions.NoInlining)]
             get
             {
-                return JFV4IvLZ03;
+                return _state;
             }
             [MethodImpl(MethodImplOptions.NoInlining)]
             private set
             {
-                if (JFV4IvLZ03 != value)
+                if (_state != value)
                 {
-                    JFV4IvLZ03 = value;
+                    _state = value;
                     Invalidate();
                 }
             }

@@ -4,7 +4,7 @@ namespace VideoConverter
     using AppCore.Profile;
     using AssemConverter.Media.FFMpeg;
     using CommonUtility;
-    using Controls.GControl;
+    using global::Controls.GControl;
     using Framework;
     using Framework.Extension;
     using Controls;
@@ -275,7 +275,7 @@ namespace VideoConverter
             }
             // The handler is copied to a local first so a subscriber removed between the null
             // check and the call cannot cause a null invocation.
-            EventHandler handler = this.VqOa1pf1q9;
+            EventHandler handler = this._eventHandler;
             if (handler != null)
             {
                 handler(this, new EventArgs());

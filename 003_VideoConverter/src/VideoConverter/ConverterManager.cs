@@ -12,7 +12,7 @@ using System.Xml;
 using Microsoft.VisualBasic.CompilerServices;
 using CommonUtility;
 using Framework.Extension;
-using Framework.Mvvm.Observable;
+using Framework.Helper;
 using VideoConverter.ProfileManager;
 using AssemConverter.Media.FFMpeg;
 
@@ -395,7 +395,7 @@ namespace VideoConverter
 
             // Merging happens only for a registered app, and only when the run was not stopped.
             // Otherwise the separate outputs stay as they are.
-            if (isMerge && !stopped && ProjectInfoManger.AppInfo.IsRegister)
+            if (isMerge && !stopped && CommonUtility.ProjectInfoManger.AppInfo.IsRegister)
             {
                 // The merged file is named after the first queued file and takes the first item's
                 // out_fname, lowercased, as its extension.

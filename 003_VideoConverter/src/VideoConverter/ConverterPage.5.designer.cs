@@ -153,7 +153,7 @@ namespace VideoConverter
                 return;
             }
 
-            if (ProjectInfoManger.AppInfo.IsRegister == false)
+            if (CommonUtility.ProjectInfoManger.AppInfo.IsRegister == false)
             {
                 // 这里打开一个模态对话框
                 FormRegister form = new FormRegister();
@@ -168,7 +168,7 @@ namespace VideoConverter
 
             Thread thr = new Thread(new ThreadStart((() =>
                                                       {
-                                                          converter.DoConvert(bMerge);
+                                                          converter.StartConvert(bMerge);
                                                       })));
             thr.Start();
             btn.Tag = 1;

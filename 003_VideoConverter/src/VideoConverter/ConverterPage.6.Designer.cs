@@ -5,7 +5,6 @@ namespace VideoConverter
     using AppCore;
     using AssemConverter;
     using Controls;
-    using Controls.Select;
     using CommonUtility;
     using System.Windows.Forms;
     using System.Drawing;

@@ -7,7 +7,6 @@ using System.Runtime.CompilerServices;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
 using CommonUtility;
-using CommonUtility.ControlUtils;
 using CommonUtility.LangUtils;
 using Microsoft.VisualBasic.CompilerServices;
 
@@ -19,6 +18,13 @@ namespace VideoConverter
 		private IContainer components;
 
 		private List<LangItem> lstLang;
+
+		public FormLanguage()
+		{
+			InitializeComponent();
+			lstLang = new List<LangItem>();
+			LoadLang();
+		}
 
 		[DllImport("Gdi32.dll", EntryPoint = "CreateRoundRectRgn")]
 		private static extern IntPtr CreateRoundRectRgn(int nLeftRect, int nTopRect, int nRightRect, int nBottomRect, int nWidthEllipse, int nHeightEllipse);

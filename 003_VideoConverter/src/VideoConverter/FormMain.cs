@@ -16,8 +16,7 @@ using CommonUtility;
 using CommonUtility.ProjectInfoManger;
 
 using Controls;
-using Controls.TileButton;
-using Controls.PanelEx;
+using VideoConverter.Controls;
 using Utils.WinAPI.AltTab;
 
 using VideoConverter.Properties;

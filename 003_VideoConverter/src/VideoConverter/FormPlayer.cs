@@ -12,6 +12,22 @@ namespace VideoConverter
 {
     public partial class FormPlayer
     {
+        public FormPlayer()
+        {
+            InitializeComponent();
+            SetSkin();
+            SetLang();
+        }
+
+        /// <summary>
+        /// Called by the view model once its renderer has closed: the task is handed to the player
+        /// again, so the play button can start it anew.
+        /// </summary>
+        public void PlayMedia()
+        {
+            picPlayer.PlayTask = PlayTask;
+        }
+
         #region Form Overrides
 
         protected override void OnLoad(EventArgs e)

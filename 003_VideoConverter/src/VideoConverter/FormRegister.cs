@@ -34,6 +34,12 @@ namespace VideoConverter
         [AccessedThroughProperty("txtCode")]
         RoundTextBox _txtCode;
 
+        public FormRegister()
+        {
+            InitializeComponent();
+            InitializeSkin();
+        }
+
         [DebuggerNonUserCode]
         protected override void Dispose(bool disposing)
         {

@@ -4,7 +4,6 @@ using System.Collections.Generic;
 using System.Diagnostics;
 using System.Drawing;
 using System.Windows.Forms;
-using VideoConverter.Converter;
 
 namespace VideoConverter
 {
@@ -64,6 +63,14 @@ namespace VideoConverter
 		private Label _lbGeneral;
 
 		private Dictionary<PageIndex, PageInfo> configPages = new Dictionary<PageIndex, PageInfo>();
+
+		public FormSetting()
+		{
+			InitializeComponent();
+			InitFormSetting();
+			InitPages();
+			UpdateLanguage();
+		}
 
 		[System.Diagnostics.DebuggerNonUserCode()]
 		protected override void Dispose(bool disposing)

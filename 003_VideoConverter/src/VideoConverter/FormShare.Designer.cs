@@ -18,6 +18,11 @@ namespace VideoConverter
     {
         private IContainer components;
 
+        public FormShare()
+        {
+            InitializeComponent();
+        }
+
         // Form overrides dispose to clean up the component list.
         [MethodImpl(MethodImplOptions.NoInlining)]
         [DebuggerNonUserCode()]

@@ -526,6 +526,13 @@ namespace VideoConverter
         private System.Windows.Forms.Label lbLimit2;
 
         private System.ComponentModel.IContainer components;
+
+        public FormTrialReminder()
+        {
+            InitializeComponent();
+            ApplySkin();
+            FormTrialReminder_ReloadLanguage();
+        }
 #endregion
 
 

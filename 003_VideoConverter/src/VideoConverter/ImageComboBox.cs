@@ -2,7 +2,7 @@ namespace VideoConverter
 {
 	using System.Windows.Forms;
 
-	using Controls.GControl;
+	using global::Controls.GControl;
 
 	/// <summary>
 	/// Closes the generic GComboBox over object, so any item type can be added.

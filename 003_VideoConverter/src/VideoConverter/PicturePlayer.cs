@@ -1,7 +1,7 @@
 using System.Windows.Forms;
  
  namespace VideoConverter{ 
-public class PicturePlayer : PictureBox
+public partial class PicturePlayer : PictureBox
 { 
  
 public PicturePlayer()

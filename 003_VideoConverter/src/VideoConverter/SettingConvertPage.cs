@@ -12,6 +12,12 @@ namespace VideoConverter
     [DesignerGenerated]
     public class SettingConvertPage : SettingsTabPage
     {
+        public SettingConvertPage()
+        {
+            InitializeComponent();
+            SetButtonImage();
+        }
+
         /// <summary>
         /// This is the gap in pixels between the multi-processor checkbox and the number box to its
         /// right.

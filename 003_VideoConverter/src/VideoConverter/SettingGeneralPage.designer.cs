@@ -2,7 +2,6 @@ using System.CodeDom.Compiler;
 using System.Diagnostics.CodeAnalysis;
 using System.Diagnostics;
 using System.Runtime.CompilerServices;
-using ucControls;
 using System.Drawing;
 using System.Resources;
 using Microsoft.Win32;

@@ -2,16 +2,19 @@ using System.CodeDom.Compiler;
 using System.Runtime.CompilerServices;
 using Microsoft.VisualBasic.CompilerServices;
 using CommonUtility;
-using AudioVideoConverter;
 using Microsoft.VisualBasic;
 using System.Linq;
 using System.Windows.Forms;
-using VideoConverterPro.My.Resources;
 
 namespace VideoConverter
 {
     partial class SettingGeneralPage
     {
+        public SettingGeneralPage()
+        {
+            InitializeComponent();
+        }
+
         [MethodImpl(MethodImplOptions.NoInlining)]
         public override void UpdateLanguage()
         {
@@ -48,6 +51,7 @@ namespace VideoConverter
         {
             AppSettings.ConfirmOnClose = this.chkConfirmClose.Checked;
             AppSettings.RunStartup = this.chkRunStartup.Checked;
+            CommonUtility.AutoRunProcessor.SetAutoRun(AppSettings.RunStartup, CommonUtility.ProjectInfoManger.AppInfo.ProductName);
             // Always true; the page has no input that can be rejected.
             return true;
         }

@@ -27,7 +27,7 @@ namespace VideoConverter
             // Reads the field once into a local, because StartConvert sets it to null when the
             // conversion ends on another thread; checking and calling the same local avoids racing
             // that reset.
-            var convert = V9sBsWri72;
+            var convert = videoConvert;
             if (convert != null)
                 convert.StopConvert();
         }
@@ -35,13 +35,13 @@ namespace VideoConverter
         [MethodImpl(MethodImplOptions.NoInlining)]
         public void DoConvert(string tempDir = null)
         {
-            StartConvert(tempDir, vG3CHkyuOJ);
+            StartConvert(tempDir, OnTaskProgress);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void RaiseChanged()
         {
-            var h = YvlC6xy1Pk;
+            var h = StateChanged;
             if (h != null)
                 h(this, EventArgs.Empty);
         }
@@ -55,11 +55,11 @@ namespace VideoConverter
             RemainingTime = TimeSpan.Zero;
             Progress = 0;
             RaiseChanged();
-            uTyCLf8EFQ(Task);
+            InternalSetTask(Task);
             // Cleared after the state reset but before the converter is created, so a stop from an
             // earlier run does not cancel this one.
             Stopped = false;
-            V9sBsWri72 = new VideoConvert();
+            videoConvert = new VideoConvert();
 
             string dir = ConverterConfig.OutputDir;
             string tmpDir = tempDir;
@@ -78,21 +78,21 @@ namespace VideoConverter
                 if (Task.external_audioinfo == null)
                 {
                     if (handler != null)
-                        V9sBsWri72.VideoConvertProgressEvent += handler;
+                        videoConvert.VideoConvertProgressEvent += handler;
 
                     if (!Task.out_fname.EndsWith(".gif", StringComparison.OrdinalIgnoreCase))
                     {
-                        V9sBsWri72.ResourceCleanupRegister(Task);
-                        convertResult = V9sBsWri72.VideoConvertInit(Task);
+                        videoConvert.ResourceCleanupRegister(Task);
+                        convertResult = videoConvert.VideoConvertInit(Task);
                     }
                     else
                     {
-                        convertResult = CommonClass.VideoToGIF(new InfoVideoToGIF(Task.in_file, Task.out_file, Task.video_stream, Task.duration, Task.out_reso_w, Task.out_reso_h, Task.out_framerate, Task.clip_time_list), V9sBsWri72);
+                        convertResult = CommonClass.VideoToGIF(new InfoVideoToGIF(Task.in_file, Task.out_file, Task.video_stream, Task.duration, Task.out_reso_w, Task.out_reso_h, Task.out_framerate, Task.clip_time_list), videoConvert);
                     }
                 }
                 else
                 {
-                    convertResult = CommonClass.ContactVideoAndAudio(Task, handler, ref V9sBsWri72, true);
+                    convertResult = CommonClass.ContactVideoAndAudio(Task, handler, ref videoConvert, true);
                 }
             }
             catch (ThreadAbortException)
@@ -107,12 +107,12 @@ namespace VideoConverter
             }
             catch (Exception ex)
             {
-                xd5CwinrQl.Error("Start Convert: ", ex);
+                log.Error("Start Convert: ", ex);
             }
             // Unhooking the handler before dropping the converter keeps the caller's progress
             // handler from being held by, or called through, a finished converter.
-            V9sBsWri72.VideoConvertProgressEvent -= handler;
-            V9sBsWri72 = null;
+            videoConvert.VideoConvertProgressEvent -= handler;
+            videoConvert = null;
 
             // The converter writes to a GUID-prefixed temp name so concurrent jobs and an existing
             // output never collide; only this final move gives the file its real name in the
@@ -167,6 +167,60 @@ namespace VideoConverter
             return res;
         }
 
+
+        /// <summary>Set by StopConvert, cleared when a conversion starts.</summary>
+        public bool Stopped { get; private set; }
+
+        bool modified;
+
+        public TaskState ConvertState
+        {
+            get { return state; }
+            set
+            {
+                if (state == value)
+                    return;
+                state = value;
+                ConvertStateChanged?.Invoke(this, EventArgs.Empty);
+            }
+        }
+
+        private void SetModified(bool value) => modified = value;
+
+        private void SetCropEnabled(bool enabled) => IsCrop = enabled;
+
+        private bool kd(CodecInfo x) => string.Equals(x.Value, Task.in_vcname, StringComparison.OrdinalIgnoreCase);
+
+        private bool ke(CodecInfo x) => string.Equals(x.Value, Task.in_acname, StringComparison.OrdinalIgnoreCase);
+
+        private bool kf(ChannelInfo x) => string.Equals(x.Value, Task.in_channel_layout, StringComparison.OrdinalIgnoreCase);
+
+        private void kg(object task) => CreateThumbnail(true);
+
+        /// <summary>Fills the In*/Out* display values from the probed task.</summary>
+        private void ReadMediaInfo(bool withStreams)
+        {
+            SetInputMediaInfo(!withStreams);
+            SetOutputMediaInfo();
+        }
+
+        /// <summary>Grabs the thumbnail frame; with ifMissing, an item that already has one is left as it is.</summary>
+        private void CreateThumbnail(bool ifMissing)
+        {
+            thumbnailSemaphore.Wait();
+            try
+            {
+                if (ifMissing && thumbnailLoaded)
+                    return;
+                Thumb = CapturePicture(Task, "png", -1, true, true);
+                thumbnailLoaded = true;
+            }
+            finally
+            {
+                thumbnailSemaphore.Release();
+            }
+            ThumbChanged?.Invoke(this, EventArgs.Empty);
+        }
 
         #region CheckMedia
         /// <summary>
@@ -263,7 +317,7 @@ namespace VideoConverter
                 : new ProfileSubtitle[0]);
             InProfile = inProfile;
 
-            OutProfile = Singleton<ConverterManager>.Instance.CurProfile;
+            OutProfile = ConverterManager.Instance.CurProfile;
             Quality = ConverterManager.Quality;
             if (NeedThumbnail)
             {

@@ -28,7 +28,7 @@ namespace VideoConverter
 
                 // With this flag off, every output setting is reset to defaults (full quality,
                 // qscale 1), and the estimate below is skipped.
-                if (!NutC1wEbay)
+                if (!initialized)
                 {
                     Task.out_vcname = null;
                     Task.out_vbitrate = 0;
@@ -187,7 +187,7 @@ namespace VideoConverter
 
             // Audio-only, bitrate, codec and quality settings above are applied even in fake mode.
             // The estimate below needs the flag on.
-            if (!NutC1wEbay)
+            if (!initialized)
             {
                 return;
             }

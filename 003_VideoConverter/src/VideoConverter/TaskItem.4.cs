@@ -6,8 +6,6 @@ using System.Drawing.Imaging;
 using System.Drawing.Text;
 using System.Globalization;
 using AssemConverter.Media.FFMpeg;
-using AssemConverter.Media.FFMpeg.Templatecode;
-using VideoConverter.Codes;
 using Framework.Extension;
 using Framework.Helper;
 using Utils.WinAPI;
@@ -28,7 +26,7 @@ namespace VideoConverter
     {
         private void InternalSetTask(ConvertTask task)
         {
-            if (!NutC1wEbay || task == null)
+            if (!initialized || task == null)
             {
                 Task = task;
                 return;
@@ -74,7 +72,7 @@ namespace VideoConverter
                     var watermarks = WatermarksSource.OfType<Watermark>().ToArray();
                     // An overlay is built when the copy is unregistered, even if no watermark is
                     // visible, so that the trial logo can be drawn.
-                    if (!ProjectInfoManger.AppInfo.IsRegister || watermarks.Any(w => w.Visible))
+                    if (!CommonUtility.ProjectInfoManger.AppInfo.IsRegister || watermarks.Any(w => w.Visible))
                     {
                         try
                         {
@@ -96,9 +94,9 @@ namespace VideoConverter
                                     {
                                         w.DrawWatermark(graphics, rect);
                                     });
-                                    if (!ProjectInfoManger.AppInfo.IsRegister)
+                                    if (!CommonUtility.ProjectInfoManger.AppInfo.IsRegister)
                                     {
-                                        var logoText = string.Format(Res.AppLogo_Text, ProjectInfoManger.AppInfo.ProductName, ProjectInfoManger.AppInfo.Tips);
+                                        var logoText = string.Format(Res.AppLogo_Text, CommonUtility.ProjectInfoManger.AppInfo.ProductName, CommonUtility.ProjectInfoManger.AppInfo.Tips);
                                         var fontFamily = Control.DefaultFont.FontFamily;
                                         // The font size is searched between 1 and 1000 so the logo
                                         // text fits in half the output width.
@@ -147,7 +145,7 @@ namespace VideoConverter
             // Unregistered output is limited. With no clips set, one clip covering the first 10%
             // of the duration is added, and Task is then assigned by the caller's later SetTask,
             // not here.
-            if (!ProjectInfoManger.AppInfo.IsRegister)
+            if (!CommonUtility.ProjectInfoManger.AppInfo.IsRegister)
             {
                 var clipTimes = task.clip_time_list;
                 if (clipTimes == null || clipTimes.Count <= 0)
@@ -268,12 +266,12 @@ namespace VideoConverter
             [MethodImpl(MethodImplOptions.NoInlining)]
             get
             {
-                return kduBBGswpT;
+                return thumbnail;
             }
             [MethodImpl(MethodImplOptions.NoInlining)]
             private set
             {
-                this.SetProperty(ref kduBBGswpT, value, () => Thumb);
+                this.SetProperty(ref thumbnail, value, () => Thumb);
             }
         }
         
@@ -282,12 +280,12 @@ namespace VideoConverter
             [MethodImpl(MethodImplOptions.NoInlining)]
             get
             {
-                return hbnB43MuxF;
+                return remaining;
             }
             [MethodImpl(MethodImplOptions.NoInlining)]
             private set
             {
-                this.SetProperty(ref hbnB43MuxF, value, () => RemainingTime);
+                this.SetProperty(ref remaining, value, () => RemainingTime);
             }
         }
         public TimeSpan ElapsedTime
@@ -295,12 +293,12 @@ namespace VideoConverter
             [MethodImpl(MethodImplOptions.NoInlining)]
             get
             {
-                return twAB82LYP2;
+                return elapsed;
             }
             [MethodImpl(MethodImplOptions.NoInlining)]
             private set
             {
-                this.SetProperty(ref twAB82LYP2, value, () => ElapsedTime);
+                this.SetProperty(ref elapsed, value, () => ElapsedTime);
             }
         }
 
@@ -314,7 +312,7 @@ namespace VideoConverter
             ElapsedTime = TimeSpan.FromMilliseconds(MathExt.IsClamp(data.elapsed_time, 0L, 359999000L) ? data.elapsed_time : 0L);
             // A remaining value out of range is clamped to the 99:59:59 maximum, not to zero.
             RemainingTime = TimeSpan.FromMilliseconds(MathExt.IsClamp(data.remaining_time, 0L, 359999000L) ? data.remaining_time : 359999000L);
-            XUQCQ8FRuj();
+            ProgressChanged?.Invoke(this, EventArgs.Empty);
             switch (data.taskstate)
             {
                 case Taskstate.TASK_PREPARE:
@@ -327,9 +325,9 @@ namespace VideoConverter
                     ConvertState = TaskState.ConvertSuspend;
                     break;
                 case Taskstate.TASK_FINISH:
-                    // A finish after Stopped was set puts the item back to Pending instead of
-                    // Success.
-                    ConvertState = (Stopped ? TaskState.Pending : TaskState.Success);
+                    // A finish after Stopped was set puts the item back to Valid instead of
+                    // ConvertSuccessful.
+                    ConvertState = (Stopped ? TaskState.Valid : TaskState.ConvertSuccessful);
                     break;
                 case Taskstate.TASK_ERROR:
                     ConvertState = TaskState.ConvertFailed;
@@ -350,17 +348,17 @@ namespace VideoConverter
             [MethodImpl(MethodImplOptions.NoInlining)]
             get
             {
-                return r3UBCpJK9h;
+                return convertTask;
             }
             [MethodImpl(MethodImplOptions.NoInlining)]
             set
             {
                 // A reference-equal assignment does nothing, so no change notification fires.
-                if (r3UBCpJK9h == value)
+                if (convertTask == value)
                     return;
-                r3UBCpJK9h = value;
+                convertTask = value;
                 OnPropertyChanged(() => Task);
-                kYfCnN6pu1();
+                ConvertTaskChanged?.Invoke(this, EventArgs.Empty);
             }
         }
     }

@@ -10,6 +10,12 @@ namespace VideoConverter
 {
     public partial class TaskItem : BindableBase
     {
+        TimeSpan AjsCzMNwGm, ojEBTxYJUv;
+        long Pb4BZ1c1uf, NRMB0pBwvP, w8pBLdNbrA;
+        string PcCB2rgHBS, QUuBgQ5d8W, TQBBumM7Ti, HMXBNFuT1F;
+        bool DMhBqOeelJ, tPGBmEscWk;
+        ProfileManager.Profile X7ZBIgg99C, YxDBhhpkQq;
+
         public TimeSpan InDuration
         {
             get { return AjsCzMNwGm; }
@@ -72,8 +78,8 @@ namespace VideoConverter
 
         public double Progress
         {
-            get { return GIABabwTZF; }
-            private set { SetProperty(ref GIABabwTZF, value, () => Progress, null); }
+            get { return progress; }
+            private set { SetProperty(ref progress, value, () => Progress, null); }
         }
 
         public ProfileManager.Profile InProfile
@@ -97,9 +103,9 @@ namespace VideoConverter
             {
                 YxDBhhpkQq = value;
                 // Output settings are filled only when a profile is set and the job has reached
-                // Ready. In every case the profile is still stored, the job is marked unmodified
+                // Valid. In every case the profile is still stored, the job is marked unmodified
                 // and the display is refreshed.
-                if (OutProfile != null && ConvertState >= TaskState.Ready)
+                if (OutProfile != null && ConvertState >= TaskState.Valid)
                 {
                     Task.out_fname = string.IsNullOrWhiteSpace(OutProfile.Extension) ? OutProfile.Name : OutProfile.Extension;
                     if (OutProfile.Presets != null && OutProfile.Presets.Length > 0)
@@ -203,7 +209,7 @@ namespace VideoConverter
                             Task.out_acname = acs != null ? acs.Value : null;
                             int ab;
                             Task.out_abitrate = CustomAudioBitRate != null ? CustomAudioBitRate.Value : (int.TryParse(audio.BitRate, NumberStyles.Any, CultureInfo.InvariantCulture, out ab) ? (ab < 0 ? -1 : checked(ab * 1000)) : Task.in_abitrate);
-                            var channels = ChannelInfo.Channels.FirstOrDefault(x => x.Name == audio.Channel);
+                            var channels = ChannelInfo.Channels.FirstOrDefault(x => x.Name == audio.Channels);
                             Task.out_channel_layout = channels != null ? channels.Value : null;
                             int r2;
                             // Unlike the other fields, an unparsable sample rate gives 0 rather
@@ -228,7 +234,7 @@ namespace VideoConverter
                 }
                 SetModified(false);
                 OnPropertyChanged(() => OutProfile);
-                RefreshOutputInfo();
+                SetOutputMediaInfo();
             }
         }
     }

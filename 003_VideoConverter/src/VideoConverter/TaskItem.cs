@@ -11,7 +11,6 @@ namespace VideoConverter
     using System.IO;
     using System.Drawing.Imaging;
     using System.Runtime.CompilerServices;
-    using VideoConverter.Interface;
     using VideoConverter.ProfileManager;
     using System.Windows.Forms;
     using System.Threading;
@@ -191,9 +190,9 @@ namespace VideoConverter
             };
 
             // Setting DataSource to a type gives an empty list that already knows the
-            // ProfileWatermark columns, so bound controls can show them before any watermark is
+            // Watermark columns, so bound controls can show them before any watermark is
             // added.
-            WatermarksSource = new SyncBindingSource { DataSource = typeof(ProfileWatermark) };
+            WatermarksSource = new SyncBindingSource { DataSource = typeof(Watermark) };
 
             // Takes the profile that is current when the item is created.
             currentProfile = ConverterManager.Instance.CurProfile;

@@ -13,6 +13,12 @@ namespace VideoConverter
     [DesignerGenerated()]
     public class UCShareItem : UserControlEx
     {
+        public UCShareItem(ShareTo info)
+        {
+            InitializeComponent();
+            ShareInfo = info;
+        }
+
 
         // UserControl 重写释放以清理组件列表。
         [DebuggerNonUserCode()]

@@ -108,6 +108,11 @@ namespace VideoPlayback
             return ResourceProvider.StringDecoder.Decode(id);
         }
 
+        internal static string DecodeString(int id)
+        {
+            return (string)GetResourceText(id);
+        }
+
         internal static void AddDisposedHandler(object component, object handler)
         {
             ((Component)component).Disposed += (EventHandler)handler;
@@ -251,6 +256,9 @@ namespace VideoPlayback
         public class PictureKey : IEquatable<PictureKey>
         {
             public readonly object Picture;
+            // The controls BindPreview wires to the view model (next, previous, stop, loop, play,
+            // volume, time label, seek bar); they take no part in equality.
+            public object Reserved1, Reserved2, Reserved3, Reserved4, Reserved5, Reserved6, Reserved7, Reserved8;
 
             public PictureKey(PictureBox pictureBox)
             {

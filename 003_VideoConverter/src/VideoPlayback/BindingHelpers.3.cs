@@ -12,7 +12,7 @@ namespace VideoPlayback
     using System.Windows.Forms;
     using VideoConverter;
 
-    internal sealed partial class BindingHelpers
+    internal static partial class BindingHelpers
     {
         public partial class MediaPlayerViewModel : BindableBase, IDisposable
         {

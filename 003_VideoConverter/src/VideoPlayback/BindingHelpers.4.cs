@@ -9,7 +9,7 @@ using VideoConverter;
 
 namespace VideoPlayback
 {
-    sealed partial class BindingHelpers
+    static partial class BindingHelpers
     {
         public partial class MediaPlayerViewModel : Framework.Helper.BindableBase, System.IDisposable
         {
@@ -149,11 +149,11 @@ namespace VideoPlayback
                 return result;
             }
             [System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining | System.Runtime.CompilerServices.MethodImplOptions.Synchronized)]
-            void LoadTask(TaskItem item, bool paused)
+            void LoadTask(TaskItem item, bool play)
             {
                 ConversionJob job = new ConversionJob();
 
-                job.IsPaused = paused;
+                job.IsPaused = !play;
                 job.Owner = this;
                 // The job is built before the null check, but nothing starts for a null item.
                 if (item == null)

@@ -10,7 +10,7 @@ using Framework.Helper;
 
 namespace VideoPlayback
 {
-    internal sealed partial class BindingHelpers
+    internal static partial class BindingHelpers
     {
         public partial class MediaPlayerViewModel : BindableBase, IDisposable
         {

@@ -14,7 +14,7 @@ using Microsoft.VisualBasic.CompilerServices;
 
 namespace VideoPlayback
 {
-    internal partial class BindingHelpers
+    internal static partial class BindingHelpers
     {
 
         public partial class MediaPlayerViewModel : Framework.Helper.BindableBase, IDisposable
@@ -165,7 +165,7 @@ namespace VideoPlayback
                     {
                         // Calls SyncGate.WaitOne() before building the player, so playback waits
                         // until the gate is signalled. Nothing here releases it.
-                        SyncGate.WaitOne();
+                        ((EventWaitHandle)SyncGate).WaitOne();
                         VideoPlayClass class2 = new VideoPlayClass();
                         class2.PlayerCloseEvent += new EventHandler(this.Owner.OnPlayerClosed);
                         class2.VideoPlayProgressEvent += new VideoProgressEventHandler(this.Owner.OnProgressChanged);

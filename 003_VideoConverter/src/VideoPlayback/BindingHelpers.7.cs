@@ -12,7 +12,7 @@ using VideoConverter.Controls.Custom;
 
 namespace VideoPlayback
 {
-    internal sealed partial class BindingHelpers
+    internal static partial class BindingHelpers
     {
         internal sealed partial class FilterSet
         {
@@ -31,9 +31,9 @@ namespace VideoPlayback
                 Func<KeyValuePair<PictureKey, MediaPlayerViewModel>, bool> targetFilter = FirstMatchFilter ?? (FirstMatchFilter = FirstMatchFilterCache ?? (FirstMatchFilterCache = IsTargetKey));
                 KeyValuePair<PictureKey, MediaPlayerViewModel> entry = StateByPictureBox.FirstOrDefault(targetFilter);
                 // A selection is refused and marked handled when the clicked key has no view
-                // model, or the view model has neither a current task nor a value from Bqk9J2CCHI,
+                // model, or the view model has neither a current task nor a task item,
                 // so there is nothing to play.
-                if ((object)entry.Value == null || (entry.Value.GetCurrentTask() == null && entry.Value.Bqk9J2CCHI() == null))
+                if ((object)entry.Value == null || (entry.Value.GetCurrentTask() == null && entry.Value.GetTaskItem() == null))
                 {
                     args.Handled = true;
                     return;
@@ -42,7 +42,7 @@ namespace VideoPlayback
                 // Only reached once the selected entry can play; every other entry is then reset,
                 // leaving the selected player the only one running.
                 Func<KeyValuePair<PictureKey, MediaPlayerViewModel>, bool> otherFilter = MatchByPlayer ?? (MatchByPlayer = MatchNone ?? (MatchNone = IsOtherKey));
-                Action<KeyValuePair<PictureKey, MediaPlayerViewModel>> stopAction = ActionCache.CachedAction ?? (ActionCache.CachedAction = BindingHub.DisposePlayerAction ?? (BindingHub.DisposePlayerAction = BindingHub.Instance.StopPlayback));
+                Action<KeyValuePair<PictureKey, MediaPlayerViewModel>> stopAction = BindingHub.DisposePlayerAction ?? (BindingHub.DisposePlayerAction = BindingHub.Instance.StopPlayback);
                 IEnumerableExt.ForEach(StateByPictureBox.Where(otherFilter), stopAction);
             }
 

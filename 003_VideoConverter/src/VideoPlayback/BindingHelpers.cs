@@ -211,7 +211,7 @@ namespace VideoPlayback
             if (ppb == null)
                 return;
 
-            AssignPage(ppb, page);
+            SetTaskItem(ppb, page);
 
             // The page is assigned even when it is null; only the playback restart is skipped in
             // that case.

@@ -1,7 +1,7 @@
 using System;
 using System.ComponentModel;
 using System.Xml.Serialization;
-using VideoConverter.Camouflage;
+using Framework.Extension;
 
 namespace VideoConverter.ProfileManager
 {

@@ -1,7 +1,7 @@
 using System;
 using System.Xml.Serialization;
 using CommonUtility;
-using VideoConverter.Camouflage;
+using Framework.Extension;
 
 namespace VideoConverter.ProfileManager
 {

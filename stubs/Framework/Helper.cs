@@ -1,0 +1,153 @@
+// Stand-in for the missing UI helper library "Framework" (Framework.Helper, .SystemEx, .Component,
+// .NativeMethod, .FastReflection). Written from the callers in VideoConverter; only the members they use.
+using System;
+using System.Collections.Generic;
+using System.Collections.Specialized;
+using System.ComponentModel;
+using System.Drawing;
+using System.Linq.Expressions;
+using System.Reactive.Concurrency;
+using System.Reflection;
+using System.Runtime.InteropServices;
+using System.Threading;
+using System.Windows.Forms;
+using Framework.Extension;
+
+namespace Framework.Helper
+{
+	/// <summary>Base of observable models: raises PropertyChanged when a property really changes.</summary>
+	public abstract class BindableBase : INotifyPropertyChanged, IDisposable
+	{
+		public event PropertyChangedEventHandler PropertyChanged;
+
+		protected virtual void OnPropertyChanged(string propertyName)
+			=> PropertyChanged?.Invoke(this, new PropertyChangedEventArgs(propertyName));
+
+		protected void OnPropertyChanged<T>(Expression<Func<T>> property) => OnPropertyChanged(property.ExtractPropertyName());
+
+		/// <summary>Assigns and notifies; false (nothing done) when the value is unchanged.</summary>
+		protected bool SetProperty<T>(ref T field, T value, Expression<Func<T>> property, Action onChanged = null)
+		{
+			if (EqualityComparer<T>.Default.Equals(field, value)) return false;
+			field = value;
+			onChanged?.Invoke();
+			OnPropertyChanged(property);
+			return true;
+		}
+
+		public virtual void Dispose()
+		{
+			PropertyChanged = null;
+		}
+	}
+
+	public static class CollectionExt
+	{
+		public static bool IsCollectionNullOrEmpty<T>(this ICollection<T> collection) => collection == null || collection.Count == 0;
+	}
+}
+
+namespace Framework.SystemEx
+{
+	public class DataEventArgs<T> : EventArgs
+	{
+		public DataEventArgs(T data) { Data = data; }
+
+		public T Data { get; set; }
+	}
+
+	public class TargetRectangleChangedEventArgs : EventArgs
+	{
+		public TargetRectangleChangedEventArgs(RectangleF oldValue, RectangleF newValue) { OldValue = oldValue; NewValue = newValue; }
+
+		public RectangleF OldValue { get; }
+		public RectangleF NewValue { get; }
+	}
+
+	public class OneTargetRectangleChangedEventArgs : TargetRectangleChangedEventArgs
+	{
+		public OneTargetRectangleChangedEventArgs(int index, RectangleF oldValue, RectangleF newValue) : base(oldValue, newValue) { Index = index; }
+
+		public int Index { get; }
+	}
+
+	/// <summary>Rx scheduler that runs work on the control's UI thread (Rx's own ControlScheduler).</summary>
+	public class ControlSchedulerEx : ControlScheduler
+	{
+		public ControlSchedulerEx(Control control) : base(control) { }
+	}
+}
+
+namespace Framework.Component
+{
+	/// <summary>BindingSource whose change notifications are delivered on the thread that created it (the UI thread).</summary>
+	public class SyncBindingSource : BindingSource
+	{
+		private readonly SynchronizationContext context = SynchronizationContext.Current;
+
+		public SyncBindingSource() { }
+
+		public SyncBindingSource(IContainer container) : base(container) { }
+
+		public event NotifyCollectionChangedEventHandler CollectionChanged;
+
+		protected override void OnListChanged(ListChangedEventArgs e)
+		{
+			if (context != null && context != SynchronizationContext.Current)
+			{
+				context.Send(_ => OnListChanged(e), null);
+				return;
+			}
+			base.OnListChanged(e);
+			if (e.ListChangedType == ListChangedType.ItemAdded || e.ListChangedType == ListChangedType.ItemDeleted || e.ListChangedType == ListChangedType.Reset)
+				CollectionChanged?.Invoke(this, new NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Reset));
+		}
+	}
+}
+
+namespace Framework.NativeMethod
+{
+	public static class NativeMethods
+	{
+		public enum HitTests
+		{
+			HTERROR = -2, HTTRANSPARENT = -1, HTNOWHERE = 0, HTCLIENT = 1, HTCAPTION = 2,
+			HTLEFT = 10, HTRIGHT = 11, HTTOP = 12, HTTOPLEFT = 13, HTTOPRIGHT = 14, HTBOTTOM = 15, HTBOTTOMLEFT = 16, HTBOTTOMRIGHT = 17
+		}
+
+		[Flags]
+		public enum SetWindowPosFlags : uint
+		{
+			SWP_NOSIZE = 0x1, SWP_NOMOVE = 0x2, SWP_NOZORDER = 0x4, SWP_NOACTIVATE = 0x10, SWP_SHOWWINDOW = 0x40
+		}
+
+		[StructLayout(LayoutKind.Sequential)]
+		public struct RECT
+		{
+			public int Left, Top, Right, Bottom;
+
+			public int Width => Right - Left;
+			public int Height => Bottom - Top;
+
+			public static explicit operator Rectangle(RECT r) => Rectangle.FromLTRB(r.Left, r.Top, r.Right, r.Bottom);
+		}
+
+		public static readonly HandleRef NullHandleRef = new HandleRef(null, IntPtr.Zero);
+
+		[DllImport("user32.dll")] public static extern bool GetWindowRect(IntPtr hWnd, ref RECT rect);
+		[DllImport("user32.dll")] public static extern bool GetClientRect(IntPtr hWnd, ref RECT rect);
+		[DllImport("user32.dll")] public static extern bool SetWindowPos(HandleRef hWnd, HandleRef hWndInsertAfter, int x, int y, int cx, int cy, SetWindowPosFlags flags);
+		[DllImport("user32.dll")] public static extern bool HideCaret(HandleRef hWnd);
+		[DllImport("user32.dll")] public static extern IntPtr GetWindowDC(IntPtr hWnd);
+	}
+}
+
+namespace Framework.FastReflection
+{
+	public static class FastReflectionExt
+	{
+		public static object FastGetValue(this PropertyInfo property, object obj) => property.GetValue(obj, null);
+
+		public static void FastSetValue(this PropertyInfo property, object obj, object value) => property.SetValue(obj, value, null);
+	}
+}
