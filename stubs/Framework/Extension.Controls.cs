@@ -41,8 +41,21 @@ namespace Framework.Extension
 		[DllImport("gdi32.dll")] private static extern IntPtr SelectObject(IntPtr hdc, IntPtr obj);
 		[DllImport("gdi32.dll")] private static extern bool DeleteObject(IntPtr obj);
 
-		/// <summary>Shows a 32-bit ARGB bitmap as the content of a layered window (per-pixel alpha).</summary>
+		/// <summary>Shows a 32-bit ARGB bitmap as the content of a layered window (per-pixel alpha).
+		/// Where there are no layered windows (no user32, e.g. Mono), the bitmap becomes the window's background image.</summary>
 		public static void DrawImageLayered(IntPtr hwnd, Bitmap bitmap)
+		{
+			try
+			{
+				DrawImageLayeredNative(hwnd, bitmap);
+			}
+			catch (Exception e) when (e is DllNotFoundException || e is EntryPointNotFoundException)
+			{
+				if (Control.FromHandle(hwnd) is Control c) c.BackgroundImage = (Bitmap)bitmap.Clone();
+			}
+		}
+
+		private static void DrawImageLayeredNative(IntPtr hwnd, Bitmap bitmap)
 		{
 			IntPtr screenDc = GetDC(IntPtr.Zero), memDc = CreateCompatibleDC(screenDc), hBitmap = IntPtr.Zero, old = IntPtr.Zero;
 			try

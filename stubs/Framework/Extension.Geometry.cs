@@ -96,14 +96,14 @@ namespace Framework.Extension
 			}
 		}
 
-		/// <summary>Largest font size (between min and max, in steps) whose text still fits the width.</summary>
+		/// <summary>Largest font size in points (between min and max, to within step) whose text still fits the width.</summary>
 		public static float GetNearestFontSize(Graphics g, FontFamily family, float width, string text, float step, float min, float max)
 		{
 			float lo = min, hi = max;
 			while (hi - lo > step)
 			{
 				float mid = (lo + hi) / 2f;
-				using (var font = new Font(family, mid, GraphicsUnit.Pixel))
+				using (var font = new Font(family, mid))
 				{
 					if (g.MeasureString(text, font).Width <= width) lo = mid; else hi = mid;
 				}

@@ -132,8 +132,8 @@ namespace Framework.Extension
 
 		public static Color IfDefaultThen(this Color color, Color defaultValue, Color otherwise) => color.IsEmpty || color == default(Color) ? defaultValue : otherwise;
 
-		/// <summary>Packs the colour as 0xAABBGGRR (blue in the high bytes, as GDI/subtitle styles expect).</summary>
-		public static int ARGBToBGR(this Color color) => (color.A << 24) | (color.B << 16) | (color.G << 8) | color.R;
+		/// <summary>The colour as a subtitle-style colour "&amp;HAABBGGRR" (alpha inverted: 00 is opaque).</summary>
+		public static string ARGBToBGR(this Color color) => string.Format(CultureInfo.InvariantCulture, "&H{0:X2}{1:X2}{2:X2}{3:X2}", 255 - color.A, color.B, color.G, color.R);
 	}
 
 	public static class StringExt
@@ -193,6 +193,13 @@ namespace Framework.Extension
 				path = Path.Combine(dir, name + (suffix ?? "") + "(" + i + ")" + ext);
 			return path;
 		}
+	}
+
+	public static class RuntimeExt
+	{
+		/// <summary>Value of the public static property of that name on the type, or null when there is none.</summary>
+		public static object InvokeStaticGetProperty(string name, Type type, object[] index)
+			=> type.GetProperty(name, System.Reflection.BindingFlags.Public | System.Reflection.BindingFlags.Static)?.GetValue(null, index == null || index.Length == 0 ? null : index);
 	}
 
 	public static class CultureInfoEx

@@ -134,11 +134,53 @@ namespace Framework.NativeMethod
 
 		public static readonly HandleRef NullHandleRef = new HandleRef(null, IntPtr.Zero);
 
-		[DllImport("user32.dll")] public static extern bool GetWindowRect(IntPtr hWnd, ref RECT rect);
-		[DllImport("user32.dll")] public static extern bool GetClientRect(IntPtr hWnd, ref RECT rect);
-		[DllImport("user32.dll")] public static extern bool SetWindowPos(HandleRef hWnd, HandleRef hWndInsertAfter, int x, int y, int cx, int cy, SetWindowPosFlags flags);
-		[DllImport("user32.dll")] public static extern bool HideCaret(HandleRef hWnd);
-		[DllImport("user32.dll")] public static extern IntPtr GetWindowDC(IntPtr hWnd);
+		// The window-rectangle calls work on the WinForms controls behind the handles, so they
+		// behave the same on Windows and under Mono (which has no user32).
+		private static RECT ToRECT(Rectangle r) => new RECT { Left = r.Left, Top = r.Top, Right = r.Right, Bottom = r.Bottom };
+
+		/// <summary>Screen rectangle of the window (outer bounds).</summary>
+		public static bool GetWindowRect(IntPtr hWnd, ref RECT rect)
+		{
+			var c = Control.FromHandle(hWnd);
+			if (c == null) return false;
+			rect = ToRECT(c.Parent == null ? c.Bounds : c.Parent.RectangleToScreen(c.Bounds));
+			return true;
+		}
+
+		public static bool GetClientRect(IntPtr hWnd, ref RECT rect)
+		{
+			var c = Control.FromHandle(hWnd);
+			if (c == null) return false;
+			rect = ToRECT(c.ClientRectangle);
+			return true;
+		}
+
+		/// <summary>Moves and/or sizes the window as the flags say; z-order and activation are left alone.</summary>
+		public static bool SetWindowPos(HandleRef hWnd, HandleRef hWndInsertAfter, int x, int y, int cx, int cy, SetWindowPosFlags flags)
+		{
+			var c = Control.FromHandle(hWnd.Handle);
+			if (c == null) return false;
+			if ((flags & SetWindowPosFlags.SWP_NOMOVE) == 0) c.Location = new Point(x, y);
+			if ((flags & SetWindowPosFlags.SWP_NOSIZE) == 0) c.Size = new Size(cx, cy);
+			if ((flags & SetWindowPosFlags.SWP_SHOWWINDOW) != 0) c.Visible = true;
+			return true;
+		}
+
+		[DllImport("user32.dll", EntryPoint = "HideCaret")] private static extern bool HideCaretNative(HandleRef hWnd);
+		[DllImport("user32.dll", EntryPoint = "GetWindowDC")] private static extern IntPtr GetWindowDCNative(IntPtr hWnd);
+
+		public static bool HideCaret(HandleRef hWnd)
+		{
+			try { return HideCaretNative(hWnd); }
+			catch (Exception e) when (e is DllNotFoundException || e is EntryPointNotFoundException) { return false; }
+		}
+
+		/// <summary>The window's device context, or IntPtr.Zero where there is none (no user32).</summary>
+		public static IntPtr GetWindowDC(IntPtr hWnd)
+		{
+			try { return GetWindowDCNative(hWnd); }
+			catch (Exception e) when (e is DllNotFoundException || e is EntryPointNotFoundException) { return IntPtr.Zero; }
+		}
 	}
 }
 

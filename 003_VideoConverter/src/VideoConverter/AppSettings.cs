@@ -19,6 +19,8 @@ namespace VideoConverter
     {
         public static string UserAppDataPath;
         public static string ProgramDataDir;
+        /// <summary>File name of ConverterConfig's settings, beside user.config.</summary>
+        public const string AppConfigFilename = "converter.config";
         static readonly string appSettingsFilePath;
 
 

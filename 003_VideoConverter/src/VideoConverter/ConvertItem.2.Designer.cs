@@ -152,17 +152,17 @@ namespace VideoConverter
 			}
 			else
 			{
-				Task.Factory.StartNew(new Action(gw));
+				Task.Factory.StartNew(new Action(StartConvertThis));
 				button.Tag = 1;
 			}
 		}
 
 		private void btnConvert_Click(object a, EventArgs e)
 		{
-			Hw7aaC3Mmm(TaskItem_);
+			btnStop_Click(a, e);
 		}
 
-		private void pnlDestinfo_Paint(object a, PaintEventArgs e)
+		private void pnlDestInfo_Paint(object a, PaintEventArgs e)
 		{
 			if (a is Control)
 			{

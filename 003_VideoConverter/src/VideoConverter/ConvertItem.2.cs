@@ -12,12 +12,12 @@ namespace VideoConverter
         {
             this.components = new System.ComponentModel.Container();
             this.PnlRemove = new System.Windows.Forms.Panel();
-            this.btnRemove = new Framework.Controls.ImageButtonEx();
+            this.btnRemove = new ImageButtonEx();
             this.lbremainingTime = new System.Windows.Forms.Label();
             this.pnlcmbs = new CustTableLayoutPanel();
             this.btnSize = new VideoConverter.Controls.ImageButton();
-            this.cmbSubtitle = new Framework.Controls.ImageComboBox();
-            this.cmbAudio = new Framework.Controls.ImageComboBox();
+            this.cmbSubtitle = new ImageComboBox();
+            this.cmbAudio = new ImageComboBox();
             this.progressbar = new ucProgressBar();
             this.lbpercent = new System.Windows.Forms.Label();
             this.imgGo = new System.Windows.Forms.PictureBox();
@@ -28,12 +28,12 @@ namespace VideoConverter
             this.pnlDestInfo = new SubConvertItem();
             this.pnlSrcInfo = new SubConvertItem();
             this.pnlThumb = new System.Windows.Forms.Panel();
-            this.btnPlay = new Framework.Controls.ImageButtonEx();
+            this.btnPlay = new ImageButtonEx();
             this.imgThumb = new System.Windows.Forms.PictureBox();
             this.pnlEdit = new System.Windows.Forms.Panel();
-            this.btnTrim = new Framework.Controls.ImageButtonEx();
-            this.btnEffect = new Framework.Controls.ImageButtonEx();
-            this.btnCrop = new Framework.Controls.ImageButtonEx();
+            this.btnTrim = new ImageButtonEx();
+            this.btnEffect = new ImageButtonEx();
+            this.btnCrop = new ImageButtonEx();
             this.ToolTip1 = new System.Windows.Forms.ToolTip(this.components);
             this.PnlRemove.SuspendLayout();
             this.pnlcmbs.SuspendLayout();

@@ -4,7 +4,6 @@ using System.Runtime.CompilerServices;
 using System.Threading;
 using System.Windows.Forms;
 using CommonUtility;
-using Converter;
 using VideoConverter.Controls;
 
 namespace VideoConverter {
@@ -21,11 +20,11 @@ public partial class ConvertItem : UserControl {
         [MethodImpl(MethodImplOptions.Synchronized)]
         set {
             if (_pnlcmbs != null) {
-                _pnlcmbs.MouseEnter -= pnlcmbs_MouseEnter;
+                _pnlcmbs.MouseEnter -= pnlTask_MouseEnter;
             }
             _pnlcmbs = value;
             if (_pnlcmbs != null) {
-                _pnlcmbs.MouseEnter += pnlcmbs_MouseEnter;
+                _pnlcmbs.MouseEnter += pnlTask_MouseEnter;
             }
         }
     }
@@ -42,12 +41,12 @@ public partial class ConvertItem : UserControl {
         set {
             if (_btnSize != null) {
                 _btnSize.Click -= btnSize_Click;
-                _btnSize.MouseEnter -= pnlcmbs_MouseEnter;
+                _btnSize.MouseEnter -= pnlTask_MouseEnter;
             }
             _btnSize = value;
             if (_btnSize != null) {
                 _btnSize.Click += btnSize_Click;
-                _btnSize.MouseEnter += pnlcmbs_MouseEnter;
+                _btnSize.MouseEnter += pnlTask_MouseEnter;
             }
         }
     }
@@ -59,12 +58,12 @@ public partial class ConvertItem : UserControl {
         [MethodImpl(MethodImplOptions.Synchronized)]
         set {
             if (_cmbSubtitle != null) {
-                _cmbSubtitle.MouseEnter -= pnlcmbs_MouseEnter;
+                _cmbSubtitle.MouseEnter -= pnlTask_MouseEnter;
                 _cmbSubtitle.SelectedItemChanged -= cmbSubtitle_SelectedItemChanged;
             }
             _cmbSubtitle = value;
             if (_cmbSubtitle != null) {
-                _cmbSubtitle.MouseEnter += pnlcmbs_MouseEnter;
+                _cmbSubtitle.MouseEnter += pnlTask_MouseEnter;
                 _cmbSubtitle.SelectedItemChanged += cmbSubtitle_SelectedItemChanged;
             }
         }
@@ -77,12 +76,12 @@ public partial class ConvertItem : UserControl {
         [MethodImpl(MethodImplOptions.Synchronized)]
         set {
             if (_cmbAudio != null) {
-                _cmbAudio.MouseEnter -= pnlcmbs_MouseEnter;
+                _cmbAudio.MouseEnter -= pnlTask_MouseEnter;
                 _cmbAudio.SelectedItemChanged -= cmbAudio_SelectedItemChanged;
             }
             _cmbAudio = value;
             if (_cmbAudio != null) {
-                _cmbAudio.MouseEnter += pnlcmbs_MouseEnter;
+                _cmbAudio.MouseEnter += pnlTask_MouseEnter;
                 _cmbAudio.SelectedItemChanged += cmbAudio_SelectedItemChanged;
             }
         }
@@ -105,11 +104,11 @@ public partial class ConvertItem : UserControl {
         [MethodImpl(MethodImplOptions.Synchronized)]
         set {
             if (_lbFileName != null) {
-                _lbFileName.MouseEnter -= lbFileName_MouseEnter;
+                _lbFileName.MouseEnter -= pnlTask_MouseEnter;
             }
             _lbFileName = value;
             if (_lbFileName != null) {
-                _lbFileName.MouseEnter += lbFileName_MouseEnter;
+                _lbFileName.MouseEnter += pnlTask_MouseEnter;
             }
         }
     }
@@ -125,13 +124,13 @@ public partial class ConvertItem : UserControl {
         [MethodImpl(MethodImplOptions.Synchronized)]
         set {
             if (_btnRemove != null) {
-                _btnRemove.MouseEnter -= lbFileName_MouseEnter;
-                _btnRemove.Click -= btnRemove_Click;
+                _btnRemove.MouseEnter -= pnlTask_MouseEnter;
+                _btnRemove.Click -= OnDeleteClick;
             }
             _btnRemove = value;
             if (_btnRemove != null) {
-                _btnRemove.MouseEnter += lbFileName_MouseEnter;
-                _btnRemove.Click += btnRemove_Click;
+                _btnRemove.MouseEnter += pnlTask_MouseEnter;
+                _btnRemove.Click += OnDeleteClick;
             }
         }
     }
@@ -143,11 +142,11 @@ public partial class ConvertItem : UserControl {
         [MethodImpl(MethodImplOptions.Synchronized)]
         set {
             if (_PnlRemove != null) {
-                _PnlRemove.MouseEnter -= lbFileName_MouseEnter;
+                _PnlRemove.MouseEnter -= pnlTask_MouseEnter;
             }
             _PnlRemove = value;
             if (_PnlRemove != null) {
-                _PnlRemove.MouseEnter += lbFileName_MouseEnter;
+                _PnlRemove.MouseEnter += pnlTask_MouseEnter;
             }
         }
     }
@@ -214,13 +213,13 @@ public partial class ConvertItem : UserControl {
         this.TaskItem_.ProgressChanged += (sender, e) => {
             var t = (TaskItem)sender;
             InvokeIfRequired(() => {
-                // LastTime is formatted as a TimeSpan, so 1h 5m 9s shows as "01:05:09"; the hours
-                // field wraps past a day.
-                lbremainingTime.Text = t.LastTime.ToString(@"hh\:mm\:ss");
-                // Percent is truncated to an int for the bar, so 42.7 shows as 42 while the label
-                // shows the full value.
-                pg.Value = (int)t.Percent;
-                lbPercent.Text = t.Percent.ToString() + "%";
+                // RemainingTime is formatted as a TimeSpan, so 1h 5m 9s shows as "01:05:09"; the
+                // hours field wraps past a day.
+                lbremainingTime.Text = t.RemainingTime.ToString(@"hh\:mm\:ss");
+                // Progress runs to 10000 (hundredths of a percent), as the bar's MaxValue does;
+                // the label shows it as a percentage.
+                progressbar.Value = (int)t.Progress;
+                lbpercent.Text = Math.Round(t.Progress / 100d, 1).ToString() + "%";
             });
         };
 
@@ -228,17 +227,17 @@ public partial class ConvertItem : UserControl {
         // it is stopped or converted. Stopping also resets the bar to zero.
         this.TaskItem_.ConvertStateChanged += (sender, e) => {
             switch (TaskItem_.ConvertState) {
-            case ConvertStates.Stoped:
-                pg.Value = 0;
+            case TaskItem.TaskState.Valid:
+                progressbar.Value = 0;
                 btnRemove.Enabled = true;
                 break;
-            case ConvertStates.Running:
+            case TaskItem.TaskState.Converting:
                 btnRemove.Enabled = false;
                 break;
-            case ConvertStates.Converted:
+            case TaskItem.TaskState.ConvertSuccessful:
                 btnRemove.Enabled = true;
                 break;
-            case ConvertStates.Pause:
+            case TaskItem.TaskState.ConvertSuspend:
                 btnRemove.Enabled = false;
                 break;
             default:
@@ -264,16 +263,16 @@ public partial class ConvertItem : UserControl {
 
         // Body images and text are set before the background thread starts, so the entry is
         // complete when first shown.
-        InitBodyImages();
+        InitializeAppearance();
 
-        SetLang();
+        ApplyLanguage();
 
         // Slower setup runs on a separate thread so that building the entry does not block the UI.
-        new Thread(new ThreadStart(BackgroundInit)).Start();
+        new Thread(new ThreadStart(gu)).Start();
 
         // Subscribing to a static event keeps this entry reachable until it unsubscribes, and
         // SetLang runs again on each language change.
-        LangHelper.LangChanged += SetLang;
+        LangHelper.LangChanged += ApplyLanguage;
     }
 
 }

@@ -19,7 +19,7 @@ namespace VideoConverter
             // ToArray snapshots the keys first, because removing from the dictionary while
             // enumerating its keys would throw. History entries whose AudioInfo is null are
             // dropped before they can be listed.
-            item.AudiosHistory.Keys.Where(x => x.AudioInfo == null).ToArray().ForEach(x => item.AudiosHistory.Remove(x));
+            item.AudiosHistory.Keys.Where(x => x.AudioInfo == null).ToArray().ForEach(x => item.AudiosHistory.TryRemove(x, out _));
             // The list stays empty while a task audio setting is in progress or there is no task.
             if (item.Task == null || item.SettingTaskAudio)
             {
@@ -40,7 +40,7 @@ namespace VideoConverter
             }
             if (item.InProfile != null && !(item.InProfile.Audios == null || item.InProfile.Audios.Length == 0))
             {
-                cmbAudio.Items.AddRange(item.InProfile.Audios.SelectMany(x => x.AudioInfos).OfType<object>().ToArray());
+                cmbAudio.Items.AddRange(item.InProfile.Audios.SelectMany(x => x.StreamInfos).OfType<object>().ToArray());
             }
             if (!item.IsToAudio)
             {
@@ -61,7 +61,7 @@ namespace VideoConverter
             }
             // This index counts only StreamInfo entries, not the whole list. Line 62 shifts it
             // past the ProfileAudio entries, which the list-building order places first.
-            var selected = cmbAudio.Items.OfType<StreamInfo>().Select((audioInfo, index) => new { audioInfo, index }).FirstOrDefault(x => x.audioInfo.Stream == task.audio_stream);
+            var selected = cmbAudio.Items.OfType<StreamInfo>().Select((audioInfo, index) => new { audioInfo, index }).FirstOrDefault(x => x.audioInfo.Index == task.audio_stream);
             // If no stream matches, nothing is selected.
             if (selected == null)
             {
@@ -81,7 +81,7 @@ namespace VideoConverter
                 return;
             }
             // The same snapshot-then-remove as for audio applies here.
-            item.SubtitlesHistory.Keys.Where(x => x.SubInfo == null).ToArray().ForEach(x => item.SubtitlesHistory.Remove(x));
+            item.SubtitlesHistory.Keys.Where(x => x.SubInfo == null).ToArray().ForEach(x => item.SubtitlesHistory.TryRemove(x, out _));
             if (item.Task == null || item.SettingTaskSubtitle)
             {
                 return;
@@ -99,7 +99,7 @@ namespace VideoConverter
             }
             if (item.InProfile != null && !(item.InProfile.Subtitles == null || item.InProfile.Subtitles.Length == 0))
             {
-                cmbSubtitle.Items.AddRange(item.InProfile.Subtitles.SelectMany(x => x.SubInfos).OfType<object>().ToArray());
+                cmbSubtitle.Items.AddRange(item.InProfile.Subtitles.SelectMany(x => x.StreamInfos).OfType<object>().ToArray());
             }
             // Empty is always present, but New only outside audio-only mode. So Count - 2 below is
             // Empty only when New was added.
@@ -118,7 +118,7 @@ namespace VideoConverter
                 cmbSubtitle.SelectedIndex = (cmbSubtitle.Items.Count - 2).Clamp(0, cmbSubtitle.Items.Count - 1);
                 return;
             }
-            var selected = cmbSubtitle.Items.OfType<StreamInfo>().Select((subInfo, index) => new { subInfo, index }).FirstOrDefault(x => x.subInfo.Stream == task.subtitle_stream);
+            var selected = cmbSubtitle.Items.OfType<StreamInfo>().Select((subInfo, index) => new { subInfo, index }).FirstOrDefault(x => x.subInfo.Index == task.subtitle_stream);
             if (selected == null)
             {
                 return;

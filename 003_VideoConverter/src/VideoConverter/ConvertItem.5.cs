@@ -4,7 +4,6 @@ using System.Windows.Forms;
 using System.Linq;
 using System.Reactive.Linq;
 using Utils;
-using AppUtils;
 using AppCore;
 using AssemConverter;
 using System.Runtime.CompilerServices;

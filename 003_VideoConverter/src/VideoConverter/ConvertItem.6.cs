@@ -1,7 +1,6 @@
 namespace VideoConverter
 {
     using AppCore;
-    using AppCore.Profile;
     using AssemConverter.Media.FFMpeg;
     using CommonUtility;
     using global::Controls.GControl;
@@ -263,7 +262,7 @@ namespace VideoConverter
         private void OnDeleteClick(object sender, EventArgs e)
         {
             // The delete is abandoned when this check fails, before any prompt is shown.
-            if (!VC8TuNYlppQ8Llmr6W6(this))
+            if (!IsEnabled(this))
             {
                 return;
             }
@@ -379,39 +378,39 @@ namespace VideoConverter
         {
             // Invoke runs the call on the UI thread and blocks until it finishes, so this handler
             // may be raised from a worker thread.
-            base.Invoke(new Action(this.fdQaXT4sAu), new object[0]);
+            base.Invoke(new Action(this.OnConvertStateChanged), new object[0]);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void RunSecondHandler(object sender, EventArgs args)
         {
-            this.G7bamxxCg7();
+            this.UpdateProgressDisplay();
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void InvokeThirdHandler(object sender, EventArgs args)
         {
-            base.Invoke(new Action(this.dWEaTpuRel), new object[0]);
+            base.Invoke(new Action(this.RefreshTaskItem), new object[0]);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void RefreshTaskItem()
         {
             // Both refreshes use TaskItem_; the second is the one RefreshTaskDisplay calls alone.
-            this.AAnaN8vjng(this.TaskItem_);
-            this.DaZa89bwHU(this.TaskItem_);
+            this.SetAudio(this.TaskItem_);
+            this.SetSubtitle(this.TaskItem_);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void RefreshTaskDisplay()
         {
-            this.DaZa89bwHU(this.TaskItem_);
+            this.SetSubtitle(this.TaskItem_);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void HandleEventFinished(object sender, EventArgs args)
         {
-            this.Ik4ahmwfNk();
+            this.RefreshTaskDisplay();
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -441,7 +440,7 @@ namespace VideoConverter
         [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void DisposeContainer(object target, bool disposing)
         {
-            ((ContainerControl)target).Dispose(disposing);
+            ((ConvertItem)target).Dispose(disposing);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -493,15 +492,135 @@ namespace VideoConverter
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static object GetControls(object target)
-        {
-            return ((Control)target).Controls;
-        }
-
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void AddControl(object collection, object control)
         {
             ((Control.ControlCollection)collection).Add((Control)control);
+        }
+    
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void btnCrop_Click(object sender, EventArgs e)
+        {
+            this.ShowEditForm(this.TaskItem_, "tabPageCrop");
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void btnEffect_Click(object sender, EventArgs e)
+        {
+            this.ShowEditForm(this.TaskItem_, "tabPageEffect");
+        }
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        private void btnSize_Click(object sender, EventArgs e)
+        {
+            this.ShowOutputSizeDialog(this.TaskItem_);
+        }
+
+        private void ConvertItem_MouseLeave(object sender, EventArgs e)
+        {
+            // Leaving a child control raises this too; the row stays hovered while the pointer is inside it.
+            if (ClientRectangle.Contains(PointToClient(MousePosition)))
+                return;
+            this.ControlState = VideoConverter.ControlState.Normal;
+            btnPlay.Visible = false;
+            btnRemove.Visible = false;
+        }
+
+        /// <summary>True while the row's source is usable media that is still on disk.</summary>
+        internal bool VerifyTaskSource()
+        {
+            return TaskItem_.ConvertState != TaskItem.TaskState.Invalid && System.IO.File.Exists(TaskItem_.FileInfo.FullName);
+        }
+
+        private void InvokeIfRequired(Action action)
+        {
+            if (InvokeRequired)
+                Invoke(action);
+            else
+                action();
+        }
+
+        /// <summary>Hooks the row to its task once the control is loaded, and shows the task's current state.</summary>
+        private void Setup()
+        {
+            TaskItem_.ConvertStateChanged += InvokeFirstHandler;
+            TaskItem_.ConvertTaskChanged += InvokeThirdHandler;
+            TaskItem_.StateChanged += HandleEventFinished;
+            // The thumbnail was taken while the task was built, before ThumbChanged had a listener.
+            imgThumb.Image = TaskItem_.Thumb;
+            OnConvertStateChanged();
+            RefreshTaskItem();
+        }
+
+        /// <summary>Refreshes the track lists and the output panel on the UI thread; before the row has a window there is nothing to refresh.</summary>
+        private void gu()
+        {
+            if (IsHandleCreated)
+                Invoke(new Action(() =>
+                {
+                    RefreshTaskItem();
+                    pnlDestInfo.Invalidate();
+                }));
+        }
+
+        /// <summary>The lambdas of the track choosers (the decompiler's closure classes).</summary>
+        private sealed class ac
+        {
+            internal static readonly ac hf = new ac();
+            internal static Func<string, string, string> hp, hs, ht;
+            internal static Func<string, bool> hq;
+            internal static Func<string, string> hr;
+
+            internal string id(string list, string ext) => list + ";" + ext;
+
+            internal bool ie(string ext) => !string.IsNullOrWhiteSpace(ext);
+
+            internal string ig(string ext) => ext;
+
+            internal string ih(string list, string ext) => list + ";*." + ext;
+
+            // The translated filter wins; the built-in pattern is used when there is no translation.
+            internal string ii(string filter, string fallback) => string.IsNullOrEmpty(filter) ? fallback : filter;
+        }
+
+        private sealed class ah
+        {
+            internal global::VideoConverter.ProfileManager.ExternalAudioInfo it;
+
+            internal bool iu(global::VideoConverter.ProfileManager.ProfileAudio x) => x.AudioInfo == it;
+        }
+
+        private sealed class ai
+        {
+            internal global::VideoConverter.ProfileManager.SubtitleInfo iv;
+
+            internal bool iw(global::VideoConverter.ProfileManager.ProfileSubtitle x) => x.SubInfo == iv;
+        }
+
+        private sealed class aj
+        {
+            internal ConvertItem iy;
+            internal Form ix;
+
+            internal void iz(object sender, FormClosedEventArgs e)
+            {
+                XConsole.SuspendKeyEvent(ix, true);
+                iy.Updates();
+            }
+        }
+
+        private sealed class ak
+        {
+            internal Form ja;
+
+            internal void jb(object sender, FormClosedEventArgs e) => XConsole.SuspendKeyEvent(ja, true);
+        }
+
+        private sealed class al
+        {
+            internal Form jc;
+
+            internal void jd(object sender, FormClosedEventArgs e) => XConsole.SuspendKeyEvent(jc, true);
         }
     }
 }

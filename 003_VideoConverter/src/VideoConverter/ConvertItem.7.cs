@@ -41,27 +41,9 @@ namespace VideoConverter
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static void SetMargin(object control, Padding value)
-        {
-            ((Control)control).Margin = value;
-        }
-
-        [MethodImpl(MethodImplOptions.NoInlining)]
         internal static void SetPadding(object control, Padding value)
         {
             ((Control)control).Padding = value;
-        }
-
-        [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static void SetBackColor(object control, Color value)
-        {
-            ((Control)control).BackColor = value;
-        }
-
-        [MethodImpl(MethodImplOptions.NoInlining)]
-        internal static void SetForeColor(object control, Color value)
-        {
-            ((Control)control).ForeColor = value;
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]

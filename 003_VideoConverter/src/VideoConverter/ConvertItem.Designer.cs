@@ -9,7 +9,7 @@ namespace VideoConverter
             get { return _pnlThumb; }
             set
             {
-                System.EventHandler enterHandler = EditArea_MouseEnter;
+                System.EventHandler enterHandler = pnlpreview_MouseEnter;
                 if (_pnlThumb != null)
                 {
                     _pnlThumb.MouseEnter -= enterHandler;
@@ -27,7 +27,7 @@ namespace VideoConverter
             get { return _imgThumb; }
             set
             {
-                System.EventHandler enterHandler = EditArea_MouseEnter;
+                System.EventHandler enterHandler = pnlpreview_MouseEnter;
                 if (_imgThumb != null)
                 {
                     _imgThumb.MouseEnter -= enterHandler;
@@ -45,8 +45,8 @@ namespace VideoConverter
             get { return _btnTrim; }
             set
             {
-                System.EventHandler enterHandler = EditArea_MouseEnter;
-                System.EventHandler clickHandler = btnTrim_Click;
+                System.EventHandler enterHandler = pnlpreview_MouseEnter;
+                System.EventHandler clickHandler = OnTrimClick;
                 if (_btnTrim != null)
                 {
                     _btnTrim.MouseEnter -= enterHandler;
@@ -66,7 +66,7 @@ namespace VideoConverter
             get { return _btnCrop; }
             set
             {
-                System.EventHandler enterHandler = EditArea_MouseEnter;
+                System.EventHandler enterHandler = pnlpreview_MouseEnter;
                 System.EventHandler clickHandler = btnCrop_Click;
                 if (_btnCrop != null)
                 {
@@ -87,7 +87,7 @@ namespace VideoConverter
             get { return _btnEffect; }
             set
             {
-                System.EventHandler enterHandler = EditArea_MouseEnter;
+                System.EventHandler enterHandler = pnlpreview_MouseEnter;
                 System.EventHandler clickHandler = btnEffect_Click;
                 if (_btnEffect != null)
                 {
@@ -108,7 +108,7 @@ namespace VideoConverter
             get { return _pnlEdit; }
             set
             {
-                System.EventHandler enterHandler = EditArea_MouseEnter;
+                System.EventHandler enterHandler = pnlpreview_MouseEnter;
                 if (_pnlEdit != null)
                 {
                     _pnlEdit.MouseEnter -= enterHandler;
@@ -126,8 +126,8 @@ namespace VideoConverter
             get { return _btnPlay; }
             set
             {
-                System.EventHandler enterHandler = EditArea_MouseEnter;
-                System.EventHandler clickHandler = btnPlay_Click;
+                System.EventHandler enterHandler = pnlpreview_MouseEnter;
+                System.EventHandler clickHandler = OnPlayClick;
                 if (_btnPlay != null)
                 {
                     _btnPlay.MouseEnter -= enterHandler;
@@ -147,7 +147,7 @@ namespace VideoConverter
             get { return _pnlSrcInfo; }
             set
             {
-                System.EventHandler enterHandler = EditArea_MouseEnter;
+                System.EventHandler enterHandler = pnlpreview_MouseEnter;
                 if (_pnlSrcInfo != null)
                 {
                     _pnlSrcInfo.MouseEnter -= enterHandler;
@@ -166,7 +166,7 @@ namespace VideoConverter
             set
             {
                 System.Windows.Forms.PaintEventHandler paintHandler = pnlDestInfo_Paint;
-                System.EventHandler enterHandler = DestArea_MouseEnter;
+                System.EventHandler enterHandler = pnlTask_MouseEnter;
                 if (_pnlDestInfo != null)
                 {
                     _pnlDestInfo.Paint -= paintHandler;
@@ -192,7 +192,7 @@ namespace VideoConverter
             get { return _imgSuccess; }
             set
             {
-                System.EventHandler enterHandler = DestArea_MouseEnter;
+                System.EventHandler enterHandler = pnlTask_MouseEnter;
                 if (_imgSuccess != null)
                 {
                     _imgSuccess.MouseEnter -= enterHandler;
@@ -211,7 +211,7 @@ namespace VideoConverter
             set
             {
                 System.EventHandler clickHandler = btnConvert_Click;
-                System.EventHandler enterHandler = DestArea_MouseEnter;
+                System.EventHandler enterHandler = pnlTask_MouseEnter;
                 if (_btnConvert != null)
                 {
                     _btnConvert.Click -= clickHandler;
@@ -231,7 +231,7 @@ namespace VideoConverter
             get { return _imgGo; }
             set
             {
-                System.EventHandler enterHandler = EditArea_MouseEnter;
+                System.EventHandler enterHandler = pnlpreview_MouseEnter;
                 if (_imgGo != null)
                 {
                     _imgGo.MouseEnter -= enterHandler;

@@ -17,7 +17,7 @@ namespace VideoConverter
 			int value;
 			if (taskItem != null)
 			{
-				value = checked((int)bkkpssoKkmwwuEm517y(taskItem.Progress));
+				value = checked((int)RoundValue(taskItem.Progress));
 			}
 			else
 			{
@@ -38,8 +38,8 @@ namespace VideoConverter
 			{
 				return;
 			}
-			object stateText = (this.TaskItem_.ConvertState == TaskItem.TaskState.Waiting) ? IyElQ2AItMrDhHkOrbO(3740) : IyElQ2AItMrDhHkOrbO(3716);
-			PyCFq3o3lsAYD3dNbSq(stateText, "");
+			object stateText = (this.TaskItem_.ConvertState == TaskItem.TaskState.Waiting) ? GetString(3740) : GetString(3716);
+			GetLocalizedText(stateText, "");
 			// The percentage is recomputed from the bar rather than from taskItem.Progress, so it
 			// reflects whatever value the bar holds after the assignment above.
 			int progressbarValue = checked((int)this.progressbar.Value);
@@ -49,109 +49,109 @@ namespace VideoConverter
 			int maxValue = checked((int)this.progressbar.MaxValue);
 			// Percentage is the bar's position within its range, e.g. value 30 with min 0 and max
 			// 120 gives 30 / 120 * 100 = 25.
-			CCj5tYAlTgmM7b5miOd(this.lbpercent, CRFK0xoWEyyZ7niquKg(IyElQ2AItMrDhHkOrbO(3758), HVpgMnovM4LiwvOMclm(checked((double)(progressbarValue - minValue) / (double)(maxValue - minValue)) * 100.0)));
+			SetLabelText(this.lbpercent, ConcatStrings(GetString(3758), ConvertDoubleToString(checked((double)(progressbarValue - minValue) / (double)(maxValue - minValue)) * 100.0)));
 			// Hours come from TotalHours rather than Hours, so a span over a day still shows its
 			// full hour count, e.g. 26 hours 5 minutes shows 26 hours rather than 2.
-			string text = (string)utVcyIo6NErk8FsuQEo(IyElQ2AItMrDhHkOrbO(3764), checked(new object[]
+			string text = (string)FormatString(GetString(3764), checked(new object[]
 			{
-				PyCFq3o3lsAYD3dNbSq(IyElQ2AItMrDhHkOrbO(3874), IyElQ2AItMrDhHkOrbO(3900)),
-				(int)bkkpssoKkmwwuEm517y(elapsedTime.TotalHours),
+				GetLocalizedText(GetString(3874), GetString(3900)),
+				(int)RoundValue(elapsedTime.TotalHours),
 				elapsedTime.Minutes,
 				elapsedTime.Seconds,
-				PyCFq3o3lsAYD3dNbSq(IyElQ2AItMrDhHkOrbO(3154), IyElQ2AItMrDhHkOrbO(3928)),
-				(int)bkkpssoKkmwwuEm517y(remainingTime.TotalHours),
+				GetLocalizedText(GetString(3154), GetString(3928)),
+				(int)RoundValue(remainingTime.TotalHours),
 				remainingTime.Minutes,
 				remainingTime.Seconds
 			}));
-			CCj5tYAlTgmM7b5miOd(this.lbremainingTime, text);
+			SetLabelText(this.lbremainingTime, text);
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void InitializeAppearance()
 		{
-			RNk5uyo5AVWWvquW6dQ(this, JVYTrIotFGC5ZWUFvxP());
-			IdXmamk5K8dt5CMgBlU(this, qj7cS7ozDoYrlolnTrI(IyElQ2AItMrDhHkOrbO(3960)));
-			IdXmamk5K8dt5CMgBlU(this.pnlEdit, qj7cS7ozDoYrlolnTrI(IyElQ2AItMrDhHkOrbO(3978)));
-			HYHfLEA9v1V0gVUxUhJ(this.btnPlay, new Size(49, 50));
+			SetControlFont(this, GetFont8());
+			SetBackColor(this, ParseHtmlColor(GetString(3960)));
+			SetBackColor(this.pnlEdit, ParseHtmlColor(GetString(3978)));
+			SetSize(this.btnPlay, new Size(49, 50));
 			// Centres the play button horizontally in the thumbnail panel, and vertically in the
 			// part of it left above the edit panel's height.
-			Tqs3B2A2ow8OQrHAkZD(this.btnPlay, checked(new Point((int)bkkpssoKkmwwuEm517y((OkiCv5mZGRtsrtiOvQW(this.pnlThumb) - OkiCv5mZGRtsrtiOvQW(this.btnPlay)) / 2.0), (int)bkkpssoKkmwwuEm517y((ItpwBWm24yZMfe4tWKY(this.pnlThumb) - ItpwBWm24yZMfe4tWKY(this.pnlEdit) - ItpwBWm24yZMfe4tWKY(this.btnPlay)) / 2.0))));
+			SetLocation(this.btnPlay, checked(new Point((int)RoundValue((GetWidth(this.pnlThumb) - GetWidth(this.btnPlay)) / 2.0), (int)RoundValue((GetHeight(this.pnlThumb) - GetHeight(this.pnlEdit) - GetHeight(this.btnPlay)) / 2.0))));
 
-			btnPlay.ImageNormal = (Image)H1oNZkmII0NEWWceRAA();
-			btnPlay.ImageHover = (Image)rW95CQmg17WDDt9aDp2();
-			btnPlay.ImageDown = (Image)QNlU5Rm9PyXEsyyXqa9();
-			vM0AA7mndKwOYVLdfuo(btnPlay, imgThumb);
+			btnPlay.ImageNormal = (Image)GetSharedState();
+			btnPlay.ImageHover = (Image)GetSharedConfig();
+			btnPlay.ImageDown = (Image)GetSharedCache();
+			SetParentControl(btnPlay, imgThumb);
 
-			btnTrim.ImageNormal = (Image)i5fD1lmG1kKF5xXbFpk();
-			btnTrim.ImageHover = (Image)GVLqlnm0eZnbITOHLt9();
-			btnTrim.ImageDown = (Image)vDSCNwmC1iMTrlHQYM8();
+			btnTrim.ImageNormal = (Image)GetSharedOptions();
+			btnTrim.ImageHover = (Image)GetSharedSession();
+			btnTrim.ImageDown = (Image)GetSharedContext();
 
-			btnCrop.ImageNormal = (Image)RPhZMrmF53eNFAJWYP1();
-			btnCrop.ImageHover = (Image)Rnkg4ZmBH6bHfaiwhnD();
-			btnCrop.ImageDown = (Image)vKp1GxmbFFKB7nnLk9E();
+			btnCrop.ImageNormal = (Image)GetSharedRegistry();
+			btnCrop.ImageHover = (Image)GetSharedCatalog();
+			btnCrop.ImageDown = (Image)GetSharedResources();
 
-			btnEffect.ImageNormal = (Image)VBcRarmlQXp8ZXc8iwn();
-			btnEffect.ImageHover = (Image)wHkt2im1lZ6qdh4fL0R();
-			btnEffect.ImageDown = (Image)SBP2mKmpgbl29c9OrK1();
+			btnEffect.ImageNormal = (Image)GetSharedLocale();
+			btnEffect.ImageHover = (Image)GetSharedFormats();
+			btnEffect.ImageDown = (Image)GetSharedPresets();
 
-			qRhK2So8pevG5k7xWr3(pnlSrcInfo, BorderStyle.None);
-			qRhK2So8pevG5k7xWr3(pnlDestInfo, BorderStyle.None);
+			SetBorderStyle(pnlSrcInfo, BorderStyle.None);
+			SetBorderStyle(pnlDestInfo, BorderStyle.None);
 
-			btnRemove.ImageNormal = (Image)JkU8G6mSX9rSwk4lRZg();
-			btnRemove.ImageHover = (Image)hWAxthmcs2T9NZhZsto();
-			btnRemove.ImageDown = (Image)MMf3DqmNp99FEWAqMLD();
+			btnRemove.ImageNormal = (Image)GetSharedProfiles();
+			btnRemove.ImageHover = (Image)GetSharedDevices();
+			btnRemove.ImageDown = (Image)GetSharedPaths();
 
-			z2T4ZroX6auHfeKtnMY(imgSuccess, drdDgumdWME39JDJAf9());
-			z2T4ZroX6auHfeKtnMY(imgGo, BMYjsnm8V7cHmpgkYvq());
+			SetPictureImage(imgSuccess, GetAppState());
+			SetPictureImage(imgGo, GetAppInfo());
 
-			progressbar.ProgressBackImage = (Bitmap)INaRcrmMT3Yxd0WxXoB();
-			progressbar.ForeImage = (Bitmap)Hn1VtImqRVoRmoIfTA9();
+			progressbar.ProgressBackImage = (Bitmap)GetAppSetting();
+			progressbar.ForeImage = (Bitmap)GetAppOption();
 
 			// The audio and subtitle pickers are given the same colour settings so the two look
 			// alike; the remaining calls differ only in the last few members each sets.
-			zO8tTeoGM72xOmFiAoC(cmbAudio, JWvFQPAs9BPewjW3SqK(55, 51, 52));
-			IdXmamk5K8dt5CMgBlU(cmbAudio, JWvFQPAs9BPewjW3SqK(63, 58, 59));
-			fImKuHo9Qh9RJc0TaoM(cmbAudio, JWvFQPAs9BPewjW3SqK(63, 58, 59));
-			tR3LTyoCbsN1R9JRlfT(cmbAudio, YGJm27ABskRidmuLNUk());
-			eju54KAvoJ8dtghDrRH(cmbAudio, JWvFQPAs9BPewjW3SqK(47, 43, 44));
-			Clg4fco0G6ojMf2c9UH(cmbAudio, JWvFQPAs9BPewjW3SqK(55, 51, 52));
-			nL8wbronhw9oGFA6Enm(cmbAudio, JWvFQPAs9BPewjW3SqK(70, 66, 67));
-			U6UPGDAWcIobIhOtUK7(cmbAudio, JWvFQPAs9BPewjW3SqK(53, 51, 51));
-			dBc4qfAHLyRFhpOySLk(cmbAudio, JWvFQPAs9BPewjW3SqK(53, 51, 51));
-			d5Udo9oF0gPUBaCCwqa(cmbAudio, YGJm27ABskRidmuLNUk());
-			QPYiRZAzw4RG92KADvN(cmbAudio, YGJm27ABskRidmuLNUk());
-			PrElQuAX334O3HQj6gH(cmbAudio, JWvFQPAs9BPewjW3SqK(219, 106, 74));
-			gcXWnIoBe8VABHI4XrP(cmbAudio, LZEHFqmQ7qHr5vLndr4());
-			RjOWIIARKEwwlUrCA71(cmbAudio, bDwdadmOWSGyrkucbtj());
-			jLfCZtAY2Lg1FZpdyog(cmbAudio, CcQbQ7msQhH5jexAlMd());
+			SetComboNormalBorderColor(cmbAudio, ColorFromRgb(55, 51, 52));
+			SetBackColor(cmbAudio, ColorFromRgb(63, 58, 59));
+			SetComboNormalBackColor(cmbAudio, ColorFromRgb(63, 58, 59));
+			SetComboNormalForeColor(cmbAudio, GetWhite());
+			SetComboNormalBackColorDropDown(cmbAudio, ColorFromRgb(47, 43, 44));
+			SetComboNormalBorderColorDropDown(cmbAudio, ColorFromRgb(55, 51, 52));
+			SetComboHoverBackColor(cmbAudio, ColorFromRgb(70, 66, 67));
+			SetComboHoverBackColorDropDown(cmbAudio, ColorFromRgb(53, 51, 51));
+			SetComboDownBackColorDropDown(cmbAudio, ColorFromRgb(53, 51, 51));
+			SetComboNormalForeColorDropDown(cmbAudio, GetWhite());
+			SetComboHoverForeColor(cmbAudio, GetWhite());
+			SetComboHoverForeColorDropDown(cmbAudio, ColorFromRgb(219, 106, 74));
+			SetComboNormalImage(cmbAudio, GetAppValue());
+			SetComboHoverImage(cmbAudio, GetSharedEnvironment());
+			SetComboArrowImage(cmbAudio, GetSharedTemplates());
 
 			// Only the subtitle picker gets this horizontal padding of 2 on each side.
-			BmfQWeAAQrFOnrZmfGh(cmbSubtitle, new Padding(2, 0, 2, 0));
-			zO8tTeoGM72xOmFiAoC(cmbSubtitle, JWvFQPAs9BPewjW3SqK(55, 51, 52));
-			IdXmamk5K8dt5CMgBlU(cmbSubtitle, JWvFQPAs9BPewjW3SqK(63, 58, 59));
-			fImKuHo9Qh9RJc0TaoM(cmbSubtitle, JWvFQPAs9BPewjW3SqK(63, 58, 59));
-			tR3LTyoCbsN1R9JRlfT(cmbSubtitle, YGJm27ABskRidmuLNUk());
-			eju54KAvoJ8dtghDrRH(cmbSubtitle, JWvFQPAs9BPewjW3SqK(47, 43, 44));
-			Clg4fco0G6ojMf2c9UH(cmbSubtitle, JWvFQPAs9BPewjW3SqK(55, 51, 52));
-			nL8wbronhw9oGFA6Enm(cmbSubtitle, JWvFQPAs9BPewjW3SqK(70, 66, 67));
-			U6UPGDAWcIobIhOtUK7(cmbSubtitle, JWvFQPAs9BPewjW3SqK(53, 51, 51));
-			dBc4qfAHLyRFhpOySLk(cmbSubtitle, JWvFQPAs9BPewjW3SqK(53, 51, 51));
-			d5Udo9oF0gPUBaCCwqa(cmbSubtitle, YGJm27ABskRidmuLNUk());
-			QPYiRZAzw4RG92KADvN(cmbSubtitle, YGJm27ABskRidmuLNUk());
-			PrElQuAX334O3HQj6gH(cmbSubtitle, JWvFQPAs9BPewjW3SqK(219, 106, 74));
-			gcXWnIoBe8VABHI4XrP(cmbSubtitle, R8oGQtmfj6ZcYPlLjQP());
-			jLfCZtAY2Lg1FZpdyog(cmbSubtitle, CcQbQ7msQhH5jexAlMd());
+			SetPadding(cmbSubtitle, new Padding(2, 0, 2, 0));
+			SetComboNormalBorderColor(cmbSubtitle, ColorFromRgb(55, 51, 52));
+			SetBackColor(cmbSubtitle, ColorFromRgb(63, 58, 59));
+			SetComboNormalBackColor(cmbSubtitle, ColorFromRgb(63, 58, 59));
+			SetComboNormalForeColor(cmbSubtitle, GetWhite());
+			SetComboNormalBackColorDropDown(cmbSubtitle, ColorFromRgb(47, 43, 44));
+			SetComboNormalBorderColorDropDown(cmbSubtitle, ColorFromRgb(55, 51, 52));
+			SetComboHoverBackColor(cmbSubtitle, ColorFromRgb(70, 66, 67));
+			SetComboHoverBackColorDropDown(cmbSubtitle, ColorFromRgb(53, 51, 51));
+			SetComboDownBackColorDropDown(cmbSubtitle, ColorFromRgb(53, 51, 51));
+			SetComboNormalForeColorDropDown(cmbSubtitle, GetWhite());
+			SetComboHoverForeColor(cmbSubtitle, GetWhite());
+			SetComboHoverForeColorDropDown(cmbSubtitle, ColorFromRgb(219, 106, 74));
+			SetComboNormalImage(cmbSubtitle, GetAppDefault());
+			SetComboArrowImage(cmbSubtitle, GetSharedTemplates());
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void ApplyLanguage()
 		{
-			CCj5tYAlTgmM7b5miOd(lbFileName, GfkBOome7lIJBuNXuqk(HN47qTmJRuwD4m1bR2s(TaskItem_.FileInfo)));
-			drH1YxAobPgCygaY1QL(btnSize, PyCFq3o3lsAYD3dNbSq(IyElQ2AItMrDhHkOrbO(3996), IyElQ2AItMrDhHkOrbO(3240)));
-			drH1YxAobPgCygaY1QL(btnConvert, PyCFq3o3lsAYD3dNbSq(IyElQ2AItMrDhHkOrbO(4008), IyElQ2AItMrDhHkOrbO(2178)));
-			VOpn61mjqF9GPtNQxRG(ToolTip1, btnTrim, PyCFq3o3lsAYD3dNbSq(IyElQ2AItMrDhHkOrbO(4026), IyElQ2AItMrDhHkOrbO(4038)));
-			VOpn61mjqF9GPtNQxRG(ToolTip1, btnCrop, PyCFq3o3lsAYD3dNbSq(IyElQ2AItMrDhHkOrbO(4050), IyElQ2AItMrDhHkOrbO(4062)));
-			VOpn61mjqF9GPtNQxRG(ToolTip1, btnEffect, PyCFq3o3lsAYD3dNbSq(IyElQ2AItMrDhHkOrbO(4074), IyElQ2AItMrDhHkOrbO(4090)));
+			SetLabelText(lbFileName, GetFileNameOnly(GetFullName(TaskItem_.FileInfo)));
+			SetButtonText(btnSize, GetLocalizedText(GetString(3996), GetString(3240)));
+			SetButtonText(btnConvert, GetLocalizedText(GetString(4008), GetString(2178)));
+			SetToolTipText(ToolTip1, btnTrim, GetLocalizedText(GetString(4026), GetString(4038)));
+			SetToolTipText(ToolTip1, btnCrop, GetLocalizedText(GetString(4050), GetString(4062)));
+			SetToolTipText(ToolTip1, btnEffect, GetLocalizedText(GetString(4074), GetString(4090)));
 			// Layout runs after the captions are set, since the new text can change control widths
 			// that the positions below depend on.
 			ArrangeLayout();
@@ -162,29 +162,29 @@ namespace VideoConverter
 		{
 			// The layout pass is wrapped in this call and the matching one at the end, so every
 			// move is made between them.
-			tZR1GykWXwWEvlMIhB7(this);
+			SuspendControlLayout(this);
 			int spacing = 15;
-			Size size = ghU6Zwm4FGYhdJi8nKp(this);
+			Size size = GetClientSize(this);
 			int width = size.Width;
-			GehrYSmaAE1xYdFafTl(pnlThumb, 10);
+			SetLeft(pnlThumb, 10);
 			// Each panel is placed relative to the one before it, so this order matters: moving a
 			// line above the one it reads from uses a stale position.
-			GehrYSmaAE1xYdFafTl(pnlSrcInfo, checked(qQaTLQm79131AjEEgTE(pnlThumb) + spacing));
-			GehrYSmaAE1xYdFafTl(lbFileName, xN3VpYmrS43bBJRpUq1(pnlSrcInfo));
+			SetLeft(pnlSrcInfo, checked(GetRight(pnlThumb) + spacing));
+			SetLeft(lbFileName, GetLeft(pnlSrcInfo));
 			// The arrow sits midway between the end of the source panel and the start of the
 			// destination panel, e.g. ends at 300 and starts at 400 give 350.
-			GehrYSmaAE1xYdFafTl(imgGo, checked((int)bkkpssoKkmwwuEm517y((qQaTLQm79131AjEEgTE(pnlSrcInfo) + xN3VpYmrS43bBJRpUq1(pnlDestInfo)) / 2.0)));
-			GehrYSmaAE1xYdFafTl(progressbar, checked(xN3VpYmrS43bBJRpUq1(pnlSrcInfo) - 5));
-			GehrYSmaAE1xYdFafTl(lbpercent, checked(qQaTLQm79131AjEEgTE(progressbar) + 2));
-			nE7HVumAsyGwodiWwXV(lbpercent, dV6lYFmkRVA8M0rOEBd(progressbar));
-			GehrYSmaAE1xYdFafTl(lbremainingTime, xN3VpYmrS43bBJRpUq1(pnlDestInfo));
+			SetLeft(imgGo, checked((int)RoundValue((GetRight(pnlSrcInfo) + GetLeft(pnlDestInfo)) / 2.0)));
+			SetLeft(progressbar, checked(GetLeft(pnlSrcInfo) - 5));
+			SetLeft(lbpercent, checked(GetRight(progressbar) + 2));
+			SetTop(lbpercent, GetTop(progressbar));
+			SetLeft(lbremainingTime, GetLeft(pnlDestInfo));
 			// Keeps the convert button 5 pixels from the control's right edge for the current
 			// width.
-			GehrYSmaAE1xYdFafTl(btnConvert, checked(width - 5 - OkiCv5mZGRtsrtiOvQW(btnConvert)));
+			SetLeft(btnConvert, checked(width - 5 - GetWidth(btnConvert)));
 			// The state label starts one third of the way across the convert button.
-			GehrYSmaAE1xYdFafTl(lbstate, checked((int)bkkpssoKkmwwuEm517y(xN3VpYmrS43bBJRpUq1(btnConvert) + OkiCv5mZGRtsrtiOvQW(btnConvert) / 3.0)));
-			GehrYSmaAE1xYdFafTl(imgSuccess, checked(xN3VpYmrS43bBJRpUq1(lbstate) + 5));
-			JWorL8moJa8eo1Upccw(this);
+			SetLeft(lbstate, checked((int)RoundValue(GetLeft(btnConvert) + GetWidth(btnConvert) / 3.0)));
+			SetLeft(imgSuccess, checked(GetLeft(lbstate) + 5));
+			ResumeLayoutPass(this);
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
@@ -192,7 +192,7 @@ namespace VideoConverter
 		{
 			// The refresh runs on a new thread, so gu must marshal any control access back to the
 			// UI thread.
-			pKFXiroP9jr8tkAl91n(new Thread(new ThreadStart(gu)));
+			StartThread(new Thread(new ThreadStart(gu)));
 		}
 	}
 }

@@ -165,7 +165,9 @@ namespace VideoConverter
             Resize += new EventHandler(ListPage_Resize);
             InitializeComponent();
             BackgroundImageLayout = ImageLayout.Tile;
-            itemsList = null;
+            // The list exists from the start: rows are added while the page is still hidden (it
+            // shows once it has rows), before its Load has run.
+            itemsList = new List<ConvertItem>();
             // Every selection change scrolls the new row into view, including the selection made
             // in AddItem.
             this.SelectedItemChanged += new EventHandler(ListPage_SelectedItemChanged);
@@ -366,8 +368,6 @@ namespace VideoConverter
 
         private void ListPage_Load(object sender, EventArgs e)
         {
-            // The list only exists once Load has run, so AddItem, DeleteItem, SortItems and
-            // painting all need Load to have happened first.
             if (itemsList == null)
                 itemsList = new List<ConvertItem>();
         }

@@ -7,8 +7,6 @@ using CommonUtility;
 
 using Microsoft.VisualBasic.CompilerServices;
 
-using AppSettings = VideoConverterLib.AppSettings;
-
 
 #endregion
 

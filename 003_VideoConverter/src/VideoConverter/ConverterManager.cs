@@ -181,10 +181,10 @@ namespace VideoConverter
         public static void StartConvertOne(ConvertItem item)
         {
             // The folder name holds the current time, so separate runs get separate temp folders.
-            // DateTimeOffset.ToString follows the current culture, and the result may contain
-            // characters that are not valid in a path. If creation fails, the error is swallowed
-            // and conversion still goes ahead with this path.
-            string dir = Path.Combine(ConverterConfig.OutputDir, "tmpfile_@" + DateTimeOffset.Now.ToString());
+            // The time is written with digits only, so the name is one valid folder name in any
+            // culture. If creation fails, the error is swallowed and conversion still goes ahead
+            // with this path.
+            string dir = Path.Combine(ConverterConfig.OutputDir, "tmpfile_@" + DateTimeOffset.Now.ToString("yyyyMMddHHmmssfff", CultureInfo.InvariantCulture));
             IsConvertingOn = true;
             try
             {
@@ -235,7 +235,7 @@ namespace VideoConverter
 
 	    public void StartConvert(bool MergeFiles = false)
 		{
-	        string dir = Path.Combine(ConverterConfig.OutputDir, "tmpfile_@" + DateTimeOffset.Now.ToString());
+	        string dir = Path.Combine(ConverterConfig.OutputDir, "tmpfile_@" + DateTimeOffset.Now.ToString("yyyyMMddHHmmssfff", CultureInfo.InvariantCulture));
             isMerge = MergeFiles;
             outfiles.Clear();
             IsConverting = true;

@@ -2,8 +2,8 @@ using System.Collections.Generic;
 using System.Drawing;
 using System.Reactive.Linq;
 using System.Reactive.Subjects;
-using System.Reactive.Windows.Forms;
 using System.Windows.Forms;
+using VideoConverter.Controls;
 using Microsoft.VisualBasic.CompilerServices;
 namespace VideoConverter
 {
@@ -805,7 +805,7 @@ namespace VideoConverter
         private TextBoxEx txtSaveto;
         private Panel pnlTop;
         private Panel pnlContent;
-        private ConvertPage ConvertPage;
+        internal ConvertPage ConvertPage;
         private PanelEx pnlBottom;
         private Label lbProfile;
         private Label lbSaveto;

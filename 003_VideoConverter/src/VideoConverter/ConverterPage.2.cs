@@ -20,8 +20,14 @@ namespace VideoConverter
 		{
 			BtnAddFile.Clicked();
 		}
-		private void BtnConvert_Click(object sender, EventArgs e)
+		private void ConvertState_Changed(object sender, EventArgs e)
 		{
+			// The manager raises this on the converting thread; the page is updated on its own thread.
+			if(InvokeRequired)
+			{
+				Invoke(new EventHandler(ConvertState_Changed), sender, e);
+				return;
+			}
 			// Set only when an item ends as ConvertSuccessful or ConvertFailed; only then does
 			// FormMain.ConvertFinishTask run.
 			bool haveValidItem = false;
@@ -62,6 +68,8 @@ namespace VideoConverter
 				txtSaveto.Enabled = true;
 
 				btnConvert.Image = AConvert.Image_Convert;
+				// The button starts the next batch again (BtnConvert_Click reads the Tag).
+				btnConvert.Tag = 0;
 
 				// Passing a null EventArgs re-runs the selection handler so the per-item buttons
 				// match the current selection again.
@@ -109,7 +117,7 @@ namespace VideoConverter
 			}
 			if(ConverterManager.IsSuccess && ConverterConfig.OpenOnComplete)
 			{
-				Process.Start(ConverterConfig.OutputDir);
+				Process.Start("explorer.exe", ConverterConfig.OutputDir);
 			}
 		}
 		private void BtnSettings_Click(object sender, EventArgs e)
@@ -156,7 +164,7 @@ namespace VideoConverter
 		}
 		private void ConvertPage_DragDrop(object sender, DragEventArgs e)
 		{
-			if(sJLCgCZeQ8)
+			if(isConverting)
 				return;
 
 			// The drop list is read before the enabled check, but it is not used unless adding is
@@ -187,12 +195,12 @@ namespace VideoConverter
 			// Files are added only when at least one matches the dialog filter; unsupported files
 			// in the same drop are ignored.
 			e.Effect = DragDropEffects.All;
-			addFiles(filelist.ToArray(), true);
+			OpenFilesProc(filelist.ToArray(), true);
 		}
 
 		private void ListItems_DragEnter(object sender, DragEventArgs e)
 		{
-			if(sJLCgCZeQ8)
+			if(isConverting)
 				return;
 
 			string[] sfiles = ((string[])e.Data.GetData(DataFormats.FileDrop));
@@ -222,24 +230,24 @@ namespace VideoConverter
 			// are matched by substring against the lowercase filter text, so the filter must list
 			// extensions in lowercase.
 			if(ext.Length > 2)
-				return GetFileDialog().Filter.Contains(ext.ToLower());
+				return dlgOpenFile.Filter.Contains(ext.ToLower());
 			return false;
 		}
 
 		private void BtnOpenFiles_Click(object sender, EventArgs e)
 		{
-			GetFileDialog().FileName = "";
-			if(sJLCgCZeQ8)
+			dlgOpenFile.FileName = "";
+			if(isConverting)
 				return;
 
 			// Opens with the third filter entry preselected each time.
-			GetFileDialog().FilterIndex = 3;
-			DialogResult result = GetFileDialog().ShowDialog();
+			dlgOpenFile.FilterIndex = 3;
+			DialogResult result = dlgOpenFile.ShowDialog();
 			this.Refresh();
 			if(result != DialogResult.OK)
 				return;
 
-			addFiles(GetFileDialog().FileNames, true);
+			OpenFilesProc(dlgOpenFile.FileNames, true);
 		}
 
 		private void BtnClear_Click(object sender, EventArgs e)

@@ -12,7 +12,6 @@ namespace VideoConverter
     using System.Windows.Forms;
     using CommonUtility;
     using VideoConverter.Controls;
-    using VideoConverter.Utils;
 
     public partial class ConverterPage : MainPage
     {
@@ -22,7 +21,7 @@ namespace VideoConverter
         {
             try
             {
-                while (NdKCZfXQeG == null)
+                while (formProgress == null)
                 {
                     Thread.Sleep(100);
                     Application.DoEvents();
@@ -33,9 +32,9 @@ namespace VideoConverter
 
                 foreach (string fileName in fileNames)
                 {
-                    if (NdKCZfXQeG != null)
+                    if (formProgress != null)
                     {
-                        NdKCZfXQeG.fileName = System.IO.Path.GetFileName(System.IO.Path.GetFileName(fileName));
+                        formProgress.fileName = System.IO.Path.GetFileName(System.IO.Path.GetFileName(fileName));
                         Application.DoEvents();
                     }
 
@@ -55,17 +54,17 @@ namespace VideoConverter
             }
             finally
             {
-                if (sIjCqPAM2F.Contains(Thread.CurrentThread))
-                    sIjCqPAM2F.Remove(Thread.CurrentThread);
+                if (workerThreads.Contains(Thread.CurrentThread))
+                    workerThreads.Remove(Thread.CurrentThread);
 
                 try
                 {
-                    if (NdKCZfXQeG != null)
+                    if (formProgress != null)
                     {
-                        if (NdKCZfXQeG.Visible == true && sIjCqPAM2F.Count <= 0)
+                        if (formProgress.Visible == true && workerThreads.Count <= 0)
                         {
-                            NdKCZfXQeG.Close();
-                            NdKCZfXQeG = null;
+                            formProgress.Close();
+                            formProgress = null;
                         }
                     }
                 }
@@ -80,14 +79,14 @@ namespace VideoConverter
             try
             {
                 Thread thread = new Thread(new ThreadStart(() => OpenFilesThread(fileNames)));
-                sIjCqPAM2F.Add(thread);
+                workerThreads.Add(thread);
                 thread.Start();
 
                 if (writeThread)
                 {
-                    if (NdKCZfXQeG == null)
-                        NdKCZfXQeG = new FormProgress();
-                    NdKCZfXQeG.ShowDialog();
+                    if (formProgress == null)
+                        formProgress = new FormProgress();
+                    formProgress.ShowDialog();
                 }
 
                 // 文件添加完之后的显示
@@ -103,25 +102,6 @@ namespace VideoConverter
             if (fileNames != null && fileNames.Length > 0)
             {
                 OpenFilesProc(fileNames, true);
-            }
-        }
-
-        #endregion
-
-        #region 编码设置
-
-        private void BtnEdit_Click(object sender, EventArgs e)
-        {
-            ConvertItem item = this.ConvertPage.SelectedItem;
-            if (item != null)
-            {
-                var formEdit = new FormEdit(item.TaskItem_);
-                formEdit.TabPageSelected = "TabPage_EditAudio";
-                formEdit.ShowDialog();
-
-                item.Updates();
-                this.ConvertPage.ShowSelectedItem(this.ConvertPage.SelectedItem);
-                this.Refresh();
             }
         }
 
@@ -143,7 +123,7 @@ namespace VideoConverter
                 // 确认提示
                 if (ConverterConfig.ConfirmOnStop)
                 {
-                    if (Utils.FormMsgBox.Show(this.FindForm(), LanguageManager.SelectStringByIndex(364), LanguageManager.SelectStringByIndex(947), MessageBoxButtons.YesNo,
+                    if (FormMsgBox.Show(this.FindForm(), lluGSQ4VVZC4MXxa9gT.TPsMX64abA0ZD432xn4.a9jSINMp8p(364), lluGSQ4VVZC4MXxa9gT.TPsMX64abA0ZD432xn4.a9jSINMp8p(947), MessageBoxButtons.YesNo,
                             MessageBoxIcon.Question) != DialogResult.Yes)
                         return;
                 }
@@ -227,12 +207,12 @@ namespace VideoConverter
 
             try
             {
-                CalcDirSizeAsyncV2(dir, new string[0]);
+                OpenFolderAndSelectFiles(dir, new string[0]);
             }
             catch (Exception)
             {
                 if (!Directory.Exists(dir))
-                    MsgBox(LanguageManager.SelectStringByIndex(793), dir);
+                    Interaction.MsgBox(lluGSQ4VVZC4MXxa9gT.TPsMX64abA0ZD432xn4.a9jSINMp8p(793), MsgBoxStyle.OkOnly, dir);
             }
         }
 
@@ -307,13 +287,13 @@ namespace VideoConverter
             ConverterManager.ConvertStateChanged += ConvertState_Changed;
 
             // 添加支持的格式到文件打开对话框
-            ofdFile.FileName = "";
-            ofdFile.Filter = FileTypes.GetMediasFilter(true);
+            dlgOpenFile.FileName = "";
+            dlgOpenFile.Filter = FileTypes.GetMediasFilter(true);
 
             // 初始化保存路径
             txtSaveto.Text = ConverterConfig.OutputDir;
 
-            UcSwitchMerge.SetState(false);
+            UcSwitchMerge.Enabled = false;
         }
 
         #region 事件处理
@@ -347,16 +327,16 @@ namespace VideoConverter
                 btnConvert.Enabled = false;
                 this.BtnEdit.Enabled = false;
 
-                UcSwitchMerge.SetState(false);
+                UcSwitchMerge.Enabled = false;
             }
 
             if (ConvertPage.ItemsList.Count() >= 2)
             {
-                UcSwitchMerge.SetState(true);
+                UcSwitchMerge.Enabled = true;
             }
             else
             {
-                UcSwitchMerge.SetState(false);
+                UcSwitchMerge.Enabled = false;
                 UcSwitchMerge.IsOn = false;
             }
         }

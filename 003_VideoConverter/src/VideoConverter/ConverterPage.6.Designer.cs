@@ -34,7 +34,7 @@ namespace VideoConverter
             {
                 return;
             }
-            if (!FileExists(GetFullPath(item.TaskItem_.FileInfo)))
+            if (!System.IO.File.Exists((string)GetFullPath(item.TaskItem_.FileInfo)))
             {
                 return;
             }
@@ -44,18 +44,13 @@ namespace VideoConverter
         [MethodImpl(MethodImplOptions.NoInlining)]
         private void HandleRegistrationState(object sender, EventArgs e)
         {
-            if (CommonUtility.ProjectInfoManger.AppInfo.IsRegister)
+            // Only switching merge on is checked; the switch turned back off below raises this again.
+            if (CommonUtility.ProjectInfoManger.AppInfo.IsRegister || !UcSwitchMerge.IsOn)
             {
                 return;
             }
-            ShowFormDialogOwned(GetFormTrialReminder(GetTrialSettingsValue()), FindParentForm(this));
+            ShowFormDialogOwned(new FormTrialReminder(), FindParentForm(this));
             UcSwitchMerge.IsOn = false;
-        }
-
-        [MethodImpl(MethodImplOptions.NoInlining)]
-        private void HandleDelegatedEvent(object sender, EventArgs e)
-        {
-            RunDelegatedAction();
         }
 
         internal static Type ResolveType(RuntimeTypeHandle handle)

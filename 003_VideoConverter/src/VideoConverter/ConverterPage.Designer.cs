@@ -1,10 +1,8 @@
+using VideoConverter.Controls;
 namespace VideoConverter
 {
-	[Microsoft.VisualBasic.CompilerServices.DesignerGenerated()]
 	public partial class ConverterPage : MainPage
 	{
-		private System.ComponentModel.IContainer components;
-
 		[System.Runtime.CompilerServices.AccessedThroughProperty("BtnAddFile")]
 		private VideoConverter.Controls.ImageButton _BtnAddFile;
 		[System.Runtime.CompilerServices.AccessedThroughProperty("BtnEdit")]
@@ -102,6 +100,8 @@ namespace VideoConverter
 		protected override void Dispose(bool disposing)
 		{
 			if (disposing) {
+				// The manager's event is static: a page that is gone must no longer handle it.
+				ConverterManager.ConvertStateChanged -= ConvertState_Changed;
 				if (components != null) {
 					components.Dispose();
 				}

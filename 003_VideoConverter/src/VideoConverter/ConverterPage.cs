@@ -2,8 +2,8 @@ using System;
 using System.ComponentModel;
 using System.Drawing;
 using System.Runtime.CompilerServices;
+using System.Linq;
 using System.Windows.Forms;
-using AbstractConverter;
 using AppCore;
 using CommonUtility;
 using Framework;
@@ -17,32 +17,42 @@ namespace VideoConverter
 {
 	public partial class ConverterPage : MainPage
 	{
-		internal virtual ToolStripMenuItemEx miAddFolder
+		public ConverterPage()
 		{
-			[MethodImpl(MethodImplOptions.NoInlining)]
-			get
-			{
-				return i9slzS8Rb1;
-			}
-			[MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.Synchronized)]
-			set
-			{
-				// Click is detached from the old item before the field changes and attached to the
-				// new one afterwards, so a replaced menu item never keeps firing miAddFolder_Click
-				// and the handler is never added twice.
-				EventHandler handler = new EventHandler(miAddFolder_Click);
-				ToolStripMenuItemEx toolStripMenuItemEx = i9slzS8Rb1;
-				if (toolStripMenuItemEx != null)
-				{
-					toolStripMenuItemEx.Click -= handler;
-				}
-				i9slzS8Rb1 = value;
-				toolStripMenuItemEx = i9slzS8Rb1;
-				if (toolStripMenuItemEx != null)
-				{
-					toolStripMenuItemEx.Click += handler;
-				}
-			}
+			workerThreads = new System.Collections.Generic.List<System.Threading.Thread>();
+			InitializeComponent();
+			// The designer that wired these handlers is lost; the handlers are the bodies in the
+			// other parts of this class.
+			BtnAddFile.Click += BtnAddFile_Click;
+			btnAddFileMiddle.Click += BtnOpenFiles_Click;
+			miAddVideo.Click += BtnOpenFiles_Click;
+			miAddAudio.Click += BtnOpenFiles_Click;
+			miAddImages.Click += BtnOpenFiles_Click;
+			miOpenDVD.Click += BtnOpenFiles_Click;
+			miAddFolder.Click += AddFolder_Click;
+			BtnEdit.Click += BtnEdit_Click;
+			btnConvert.Click += BtnConvert_Click;
+			btnSettings.Click += BtnSettings_Click;
+			btnBrowse.Click += BtnBrowse_Click;
+			btnOpenOutPath.Click += BtnSaveto_Click;
+			txtSaveto.TextChanged += TxtSaveto_TextChanged;
+			txtSaveto.KeyPress += TxtSaveto_KeyPress;
+			UcSwitchMerge.IsOnChanged += HandleRegistrationState;
+			miPlay.Click += BtnPlay_Click;
+			miEdit.Click += BtnEdit_Click;
+			miTrim.Click += BtnTrim_Click;
+			miRemove.Click += BtnDelete_Click;
+			miClear.Click += BtnClear_Click;
+			miMediaInformation.Click += HandleInfoButtonClick;
+			miOpenFileLocation.Click += HandleOpenFileClick;
+			ConvertPage.AllowDrop = true;
+			ConvertPage.DragEnter += ListItems_DragEnter;
+			ConvertPage.DragOver += ConvertPage_DragOver;
+			ConvertPage.DragDrop += ConvertPage_DragDrop;
+			Load += ConverterPage_Load;
+			InitializeProfilePopup();
+			ApplySkin();
+			UpdateLanguage();
 		}
 
 		public ConvertStatusBar Statusbar
@@ -50,12 +60,12 @@ namespace VideoConverter
 			[MethodImpl(MethodImplOptions.NoInlining)]
 			get
 			{
-				return A50CI0Jy9g;
+				return statusBar;
 			}
 			[MethodImpl(MethodImplOptions.NoInlining)]
 			set
 			{
-				A50CI0Jy9g = value;
+				statusBar = value;
 			}
 		}
 
@@ -123,12 +133,10 @@ namespace VideoConverter
 			{
 				foreach (ConvertItem current in this.ConvertPage.ItemsList)
 				{
-					// The profile is assigned first, so the refresh, profile-changed and
-					// aspect-ratio calls that follow see the new output profile.
+					// The profile is assigned first, so the refresh that follows sees the new
+					// output profile.
 					current.TaskItem_.OutProfile = ConverterManager.Instance.CurProfile;
 					current.Updates();
-					current.OnProfileChanged();
-					current.ShowAspectRatioChanged();
 				}
 			}
 		}
@@ -179,25 +187,25 @@ namespace VideoConverter
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void UpdateLanguage()
 		{
-			BtnAddFile.Text = LanguageManager.GetText("string_7380", "string_7402");
+			BtnAddFile.Text = LangHelper.GetLang("string_7380", "string_7402");
 			BtnAddFile.Refresh();
-			BtnEdit.Text = LanguageManager.GetText("string_7424", "string_6276");
-			lbAddFileMiddle.Text = LanguageManager.GetText("string_7436", "string_7460");
-			btnAddFileMiddle.Text = LanguageManager.GetText("string_7380", "string_7402");
-			lbMerge.Text = LanguageManager.GetText("string_7502", "string_6358");
-			lbProfile.Text = string.Concat(LanguageManager.GetText("string_7530", "string_7564"), "string_7582");
-			lbSaveto.Text = string.Concat(LanguageManager.GetText("string_7590", "string_7620"), "string_7636");
-			btnBrowse.ToolTip1.Text = LanguageManager.GetText("string_7642", "string_7686");
-			btnSettings.Text = LanguageManager.GetText("string_7750", "string_6676");
-			btnOpenOutPath.Text = LanguageManager.GetText("string_7770", "string_6598");
-			btnConvert.Text = LanguageManager.GetText("string_7782", "string_6776");
-			miPlay.Text = LanguageManager.GetText("string_7808", "string_6848");
-			miEdit.Text = LanguageManager.GetText("string_7424", "string_6276");
-			miTrim.Text = LanguageManager.GetText("string_4026", "string_7820");
-			miRemove.Text = LanguageManager.GetText("string_7832", "string_6944");
-			miClear.Text = LanguageManager.GetText("string_7848", "string_6978");
-			miMediaInformation.Text = LanguageManager.GetText("string_7862", "string_7048");
-			miOpenFileLocation.Text = LanguageManager.GetText("string_7900", "string_7126");
+			BtnEdit.Text = LangHelper.GetLang("string_7424", "string_6276");
+			lbAddFileMiddle.Text = LangHelper.GetLang("string_7436", "string_7460");
+			btnAddFileMiddle.Text = LangHelper.GetLang("string_7380", "string_7402");
+			lbMerge.Text = LangHelper.GetLang("string_7502", "string_6358");
+			lbProfile.Text = string.Concat(LangHelper.GetLang("string_7530", "string_7564"), "string_7582");
+			lbSaveto.Text = string.Concat(LangHelper.GetLang("string_7590", "string_7620"), "string_7636");
+			btnBrowse.ToolTip1.Text = LangHelper.GetLang("string_7642", "string_7686");
+			btnSettings.Text = LangHelper.GetLang("string_7750", "string_6676");
+			btnOpenOutPath.Text = LangHelper.GetLang("string_7770", "string_6598");
+			btnConvert.Text = LangHelper.GetLang("string_7782", "string_6776");
+			miPlay.Text = LangHelper.GetLang("string_7808", "string_6848");
+			miEdit.Text = LangHelper.GetLang("string_7424", "string_6276");
+			miTrim.Text = LangHelper.GetLang("string_4026", "string_7820");
+			miRemove.Text = LangHelper.GetLang("string_7832", "string_6944");
+			miClear.Text = LangHelper.GetLang("string_7848", "string_6978");
+			miMediaInformation.Text = LangHelper.GetLang("string_7862", "string_7048");
+			miOpenFileLocation.Text = LangHelper.GetLang("string_7900", "string_7126");
 			// The layout is recomputed after the captions change, because the label widths used
 			// for positioning depend on the translated text.
 			UpdateLayout();
@@ -246,18 +254,52 @@ namespace VideoConverter
 		{
 			// The path is cleared before the early return, so a stale folder is never reused.
 			NativeFolderBrowserDialog.SelectedPath = "";
-			if (sJLCgCZeQ8)
+			if (isConverting)
 			{
 				return;
 			}
 			DialogResult dialogResult = NativeFolderBrowserDialog.ShowDialog();
-			// OnBrowse runs whether or not the dialog was confirmed. Folders are added only on OK.
-			OnBrowse();
+			// The page is repainted whether or not the dialog was confirmed. Folders are added only on OK.
+			Refresh();
 			if (dialogResult != DialogResult.OK)
 			{
 				return;
 			}
 			AddFolders(NativeFolderBrowserDialog.SelectedPaths, true);
+		}
+
+		private void ConverterPage_SizeChanged(object sender, EventArgs e)
+		{
+			UpdateLayout();
+		}
+
+		/// <summary>Adds the media files found in the folders and their subfolders, as a drop of those files would.</summary>
+		private void AddFolders(string[] folders, bool writeThread)
+		{
+			var files = new System.Collections.Generic.List<string>();
+			foreach (string folder in folders)
+			{
+				if (System.IO.Directory.Exists(folder))
+					files.AddRange(System.IO.Directory.GetFiles(folder, "*", System.IO.SearchOption.AllDirectories).Where(IsSupportedFile));
+			}
+			if (files.Count > 0)
+				OpenFilesProc(files.ToArray(), writeThread);
+		}
+
+		/// <summary>The profile popup's state: picking a profile makes it current and hands it to every row.</summary>
+		private sealed class am
+		{
+			internal PopupEx jf;
+			internal ConverterPage jg;
+
+			internal void jh(object sender, EventArgs e)
+			{
+				var profileBox = sender as ProfileBox;
+				if (profileBox != null)
+					ConverterManager.Instance.CurProfile = profileBox.CurProfile;
+				jf.Close();
+				jg.LastConvertOptionChanged();
+			}
 		}
 	}
 }

@@ -88,12 +88,6 @@ namespace VideoConverter {
         internal static System.Drawing.Color ParseHtmlColor(object html) {
             return System.Drawing.ColorTranslator.FromHtml(((string)(html)));
         }
-        internal static object GetSharedObjectOne() {
-            return SharedServices.ServiceLocator.j3bGrWAr7R();
-        }
-        internal static object GetSharedObjectTwo() {
-            return SharedServices.ServiceLocator.Jv1GyU1WkZ();
-        }
         internal static object GetProviderValueOne() {
             return DataProviders.ProviderFacade.V9iKlO3Gdg();
         }
@@ -209,9 +203,6 @@ namespace VideoConverter {
             // re-entrantly before this returns.
             System.Windows.Forms.Application.DoEvents();
         }
-        internal static void ForwardDoubleValue(double value) {
-            ForwardingServices.ForwardingHelper.MHRbuftBmO(value);
-        }
         /// <summary>
         /// This returns the part after the last separator, so "C:\out\a.mp4" gives "a.mp4". A path
         /// ending in a separator gives "", and null gives null.
@@ -282,12 +273,6 @@ namespace VideoConverter {
         /// </summary>
         internal static double ParseNumericValue(object value) {
             return Microsoft.VisualBasic.Conversion.Val(value);
-        }
-        internal static object GetTrialSettingsValue() {
-            return TrialServices.TrialState.u6Ix6Er3Jj;
-        }
-        internal static object GetFormTrialReminder(object forms) {
-            return ((TrialServices.TrialState.TrialForm)(forms)).FormTrialReminder;
         }
         internal static object FindParentForm(object control) {
             return ((System.Windows.Forms.Control)(control)).FindForm();

@@ -3,7 +3,6 @@ using System.Diagnostics;
 using System.Drawing;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
-using LVAutoImage;
 using Microsoft.VisualBasic.CompilerServices;
 namespace VideoConverter
 {

@@ -25,17 +25,34 @@ namespace VideoConverter {
             get {
                 return new string[] {
                     "AC3",
+                    "*.ac3",
                     "AIFF / AIFC",
+                    "*.aif",
+                    "*.aiff",
+                    "*.aifc",
                     "AMR",
+                    "*.amr",
                     "AU",
+                    "*.au",
                     "FLAC",
+                    "*.flac",
                     "MP2",
+                    "*.mp2",
                     "MP3",
+                    "*.mp3",
                     "MPEG-4 audio / AAC",
+                    "*.mp4",
+                    "*.m4a",
+                    "*.aac",
                     "OGG audio",
+                    "*.ogg",
+                    "*.oga",
                     "Sony Wave64",
+                    "*.w64",
                     NComm.LangHelper.GetLang("VideoFileTypes", "MPEG-4DTS"),
-                    "WAV / BWF"
+                    "*.dts",
+                    "WAV / BWF",
+                    "*.wav"
                 };
             }
         }
@@ -52,7 +69,9 @@ namespace VideoConverter {
             get {
                 return new string[] {
                     NComm.LangHelper.GetLang("VideoFileTypes", "Bitmap"),
-                    "Portable Network Graphics (PNG)"
+                    "*.bmp",
+                    "Portable Network Graphics (PNG)",
+                    "*.png"
                 };
             }
         }
@@ -69,31 +88,63 @@ namespace VideoConverter {
             get {
                 return new string[] {
                     "Audio Video Interleaved (AVI)",
+                    "*.avi",
                     "Audio Video Interleaved 3.0 (AVI)",
+                    "*.divx",
                     "AC3",
+                    "*.ac3",
                     "AIFF / AIFC",
+                    "*.aif",
+                    "*.aiff",
+                    "*.aifc",
                     "Blu-ray disc (BDMV/M2TS)",
+                    "*.m2ts",
+                    "*.mts",
                     "Bonk audio (BNK)",
+                    "*.bnk",
                     "Cinepak",
+                    "*.cpk",
                     "Digital Video UHD/HD/SD ( DV )",
+                    "*.dv",
                     "AMR",
+                    "*.amr",
                     "AU",
+                    "*.au",
                     "DV ( Iomega Buz Format )",
+                    "*.dif",
                     "DV ( Avid DV Format )",
+                    "*.avd",
                     "FLAC",
+                    "*.flac",
                     "MP2",
+                    "*.mp2",
                     "MP3",
+                    "*.mp3",
                     "MPEG-4 audio / AAC",
+                    "*.mp4",
+                    "*.m4a",
+                    "*.aac",
                     "Extended 3D ( E3D )",
+                    "*.e3d",
                     "FFCap (FPS)",
+                    "*.fps",
                     "Flash Video (FLV)",
+                    "*.flv",
                     "H261 (H261)",
+                    "*.h261",
                     "H263 (H263)",
+                    "*.h263",
                     "H264 (H264)",
+                    "*.h264",
                     "OGG audio",
+                    "*.ogg",
+                    "*.oga",
                     "Hochspezialisiertes-Videoformat (HVID)",
+                    "*.hvid",
                     NComm.LangHelper.GetLang("VideoFileTypes", "MPEG-4DTS"),
-                    "WAV / BWF"
+                    "*.dts",
+                    "WAV / BWF",
+                    "*.wav"
                 };
             }
         }
@@ -110,7 +161,10 @@ namespace VideoConverter {
             get {
                 return new string[] {
                     NComm.LangHelper.GetLang("VideoFileTypes", "SubRipSubtitle"),
-                    "SubStation Alpha (SSA/ASS)"
+                    "*.srt",
+                    "SubStation Alpha (SSA/ASS)",
+                    "*.ssa",
+                    "*.ass"
                 };
             }
         }
@@ -190,22 +244,22 @@ namespace VideoConverter {
             string result = string.Empty;
             string item = string.Empty;
 
-            // An entry that is empty or does not start with "*." is appended after "|", and a "*."
-            // entry after ";". For example, {"A", "*.b"} gives "|A;*.b". Trim removes only ';', so
-            // a leading "|" stays.
+            // An entry that is empty or does not start with "*." is a label and is appended after "|".
+            // A label's first "*." entry follows it after "|", further ones after ";". For example,
+            // {"A", "*.b", "*.c"} gives "|A|*.b;*.c". Trim removes only ';', so a leading "|" stays.
             item = kind.Aggregate(string.Empty, (r, line) => {
                 // A null entry also takes the "|" branch, so no StartsWith call is made on null.
                 if (string.IsNullOrEmpty(line) || !line.StartsWith("*.")) {
                     return r = string.Format("{0}|{1}", r, line);
                 }
 
-                return r = string.Format("{0};{1}", r, line);
+                return r = string.Format(r.Substring(r.LastIndexOf('|') + 1).StartsWith("*.") ? "{0};{1}" : "{0}|{1}", r, line);
             }).Trim(";".ToCharArray());
 
             if (summary) {
                 // The title text is looked up with the key "False" in the given section. The
-                // summary reads as "title|patterns|item".
-                result = string.Format("{0}|{1}|{2}", NComm.LangHelper.GetLang(title, false.ToString()), string.Join(",", kind.Aggregate(string.Empty, (r, line) => {
+                // summary reads as "title|patterns" followed by item, which starts with "|".
+                result = string.Format("{0}|{1}{2}", NComm.LangHelper.GetLang(title, false.ToString()), string.Join(";", kind.Aggregate(string.Empty, (r, line) => {
                     // Only "*." entries feed the summary. Labels and empty entries are skipped.
                     if (string.IsNullOrEmpty(line)) {
                         return r;
@@ -216,8 +270,8 @@ namespace VideoConverter {
                     }
 
                     // Patterns are joined with ",", split again, deduplicated, filtered to drop
-                    // "WAV / BWF", and ordered ignoring case. For example, {"*.b", "*.A", "*.b"}
-                    // gives "*.A,*.b".
+                    // "WAV / BWF", ordered ignoring case and joined with ";". For example,
+                    // {"*.b", "*.A", "*.b"} gives "*.A;*.b".
                     return r;
                 }).Trim(",".ToCharArray()).Split(",".ToCharArray(), StringSplitOptions.RemoveEmptyEntries).Distinct().Where(s => !"WAV / BWF".Equals(s)).OrderBy(s => s, StringComparer.OrdinalIgnoreCase)), item);
 

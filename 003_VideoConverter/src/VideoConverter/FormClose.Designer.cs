@@ -20,6 +20,14 @@ namespace VideoConverter
         private ucRadioButton _radCloseToTray;
         private ucRadioButton _radExitApp;
 
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public FormClose()
+        {
+            InitializeComponent();
+            ApplySkin();
+            ApplyLanguage();
+        }
+
         // Form 重写释放以清理组件列表。
         [DebuggerNonUserCode()]
         [MethodImpl(MethodImplOptions.NoInlining)]

@@ -23,6 +23,13 @@ namespace VideoConverter
 		[AccessedThroughProperty("TxtSize")]
 		private RoundTextBox _TxtSize;
 
+		public FormConvertSizeLimit()
+		{
+			InitializeComponent();
+			SetFormCustomFont();
+			SetFormCustomLang();
+		}
+
 		[System.Diagnostics.DebuggerNonUserCode]
 		protected override void Dispose(bool disposing)
 		{
@@ -42,7 +49,6 @@ namespace VideoConverter
 		[System.Diagnostics.DebuggerStepThrough]
 		private void InitializeComponent()
 		{
-			System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(FormConvertSizeLimit));
 			radAuto = new ucRadioButton();
 			radCustom = new ucRadioButton();
 			pnlBottom = new System.Windows.Forms.Panel();
@@ -57,9 +63,9 @@ namespace VideoConverter
 			//
 			radAuto.Cursor = System.Windows.Forms.Cursors.Hand;
 			radAuto.Font = new System.Drawing.Font("", 9f);
-			radAuto.ImageDown = (System.Drawing.Image) resources.GetObject("radAuto.ImageDown");
-			radAuto.ImageHover = (System.Drawing.Image) resources.GetObject("radAuto.ImageHover");
-			radAuto.ImageNormal = (System.Drawing.Image) resources.GetObject("radAuto.ImageNormal");
+			radAuto.ImageDown = new System.Drawing.Bitmap(16, 16);
+			radAuto.ImageHover = new System.Drawing.Bitmap(16, 16);
+			radAuto.ImageNormal = new System.Drawing.Bitmap(16, 16);
 			radAuto.Location = new System.Drawing.Point(23, 53);
 			radAuto.Name = "radAuto";
 			radAuto.Size = new System.Drawing.Size(92, 21);
@@ -72,9 +78,9 @@ namespace VideoConverter
 			//
 			radCustom.Cursor = System.Windows.Forms.Cursors.Hand;
 			radCustom.Font = new System.Drawing.Font("", 9f);
-			radCustom.ImageDown = (System.Drawing.Image) resources.GetObject("radCustom.ImageDown");
-			radCustom.ImageHover = (System.Drawing.Image) resources.GetObject("radCustom.ImageHover");
-			radCustom.ImageNormal = (System.Drawing.Image) resources.GetObject("radCustom.ImageNormal");
+			radCustom.ImageDown = new System.Drawing.Bitmap(16, 16);
+			radCustom.ImageHover = new System.Drawing.Bitmap(16, 16);
+			radCustom.ImageNormal = new System.Drawing.Bitmap(16, 16);
 			radCustom.Location = new System.Drawing.Point(23, 91);
 			radCustom.Name = "radCustom";
 			radCustom.Size = new System.Drawing.Size(84, 25);
@@ -455,7 +461,8 @@ namespace VideoConverter
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void TxtSize_Validated(object sender, System.EventArgs e)
 		{
-			System.Windows.Forms.TextBox textBox = sender as System.Windows.Forms.TextBox;
+			// TxtSize is a RoundTextBox: the check works on the text box inside it.
+			System.Windows.Forms.TextBox textBox = (sender as RoundTextBox)?.TextBox;
 			if (textBox == null || textBox.ReadOnly)
 			{
 				return;

@@ -3,11 +3,10 @@ using CommonUtility;
 using Microsoft.VisualBasic.CompilerServices;
 using System.Drawing;
 using System.Windows.Forms;
-using VideoConvert.Utility;
+using VideoConverter.Properties;
 
 namespace VideoConverter
 {
-    [DesignerGenerated]
     public partial class FormEdit : FormSkinFramePop
     {
         public TaskItem ConvertTask { get; set; }
@@ -83,9 +82,9 @@ namespace VideoConverter
             btnPlayerVolume.DownImage = Resources.BtnSpeakerDown;
             btnPlayerVolume.HoverImageMuted = Resources.BtnSpeakerMutedHover;
             btnPlayerVolume.DownImageMuted = Resources.BtnSpeakerMutedDown;
-            // The progress bar takes its thumb from Settings, while the other sliders share
+            // The progress bar and the other sliders share
             // GetSliderThumbImage.
-            tbProgressBar.ThumbImage = Settings.GetParamSliderThumbnailImage();
+            tbProgressBar.ThumbImage = GetSliderThumbImage();
             tbBrightness.ThumbImage = GetSliderThumbImage();
             tbContrast.ThumbImage = GetSliderThumbImage();
             tbSaturation.ThumbImage = GetSliderThumbImage();

@@ -7,10 +7,8 @@ using AppCore;
 using Framework;
 using AssemConverter.Media.FFMpeg;
 using Framework.Extension;
-using Framework.WinAPI.Windows;
 using VideoConverter.Controls.Custom;
 using System.Reactive.Linq;
-using System.Reactive.Windows.Forms;
 
 namespace VideoConverter
 {
@@ -116,11 +114,11 @@ namespace VideoConverter
 
             // Detaches from the shared watermark collection so it does not keep this closed form
             // alive.
-            ConvertTask.WatermarksSource.CollectionChanged -= WatermarksSource_Changed;
+            ConvertTask.WatermarksSource.CurrentChanged -= OnWatermarkPositionChanged;
 
             if (this.DialogResult == System.Windows.Forms.DialogResult.OK)
             {
-                ApplyChanges();
+                SaveToTask();
             }
             else if (btnWaterMark.IsSelected)
             {
@@ -144,44 +142,41 @@ namespace VideoConverter
 
             if (tt != null)
             {
-                ConfigCrop(tt.crop_rect, new Size(tt.in_reso_w, tt.in_reso_h));
+                SetCropSize(tt.crop_rect, new Size(tt.in_reso_w, tt.in_reso_h));
             }
 
-            // Crop states take precedence over the task's stored aspect ratio.
+            // Crop states take precedence over the task's stored aspect ratio. The indexes follow
+            // the items above: 0 4:3, 1 16:9, 2 custom, 3 crop, 4 source.
             if (ConvertTask != null && ConvertTask.IsCropOriginal)
             {
-                this.cmbAspectRatio.ComboBox.SelectedIndex = 0;
+                this.cmbAspectRatio.ComboBox.SelectedIndex = 4;
             }
             else if (ConvertTask != null && ConvertTask.IsCrop)
             {
-                this.cmbAspectRatio.ComboBox.SelectedIndex = 1;
+                this.cmbAspectRatio.ComboBox.SelectedIndex = 3;
             }
             else if (tt != null)
             {
-                // Both sides are rounded to six decimals so a ratio parsed from text, such as
-                // "1.777778", still equals 16/9.
-                var aspectRatio = Math.Round(Convert.ToDouble(tt.aspect_ratio, CultureInfo.InvariantCulture), 6);
+                // Both sides are rounded to two decimals, the precision the ratio is stored with
+                // ("1.78").
+                var aspectRatio = Math.Round(Convert.ToDouble(tt.aspect_ratio, CultureInfo.InvariantCulture), 2);
 
-                if (Math.Round(1.7777777777777777, 6) == aspectRatio)
+                if (Math.Round(16.0 / 9.0, 2) == aspectRatio)
                 {
-                    this.cmbAspectRatio.ComboBox.SelectedIndex = 2;
+                    this.cmbAspectRatio.ComboBox.SelectedIndex = 1;
                 }
-                else if (Math.Round(1.0, 6) == aspectRatio)
+                else if (Math.Round(4.0 / 3.0, 2) == aspectRatio)
                 {
-                    this.cmbAspectRatio.ComboBox.SelectedIndex = 3;
-                }
-                else if (Math.Round(2.35, 6) == aspectRatio)
-                {
-                    this.cmbAspectRatio.ComboBox.SelectedIndex = 4;
+                    this.cmbAspectRatio.ComboBox.SelectedIndex = 0;
                 }
                 else
                 {
-                    this.cmbAspectRatio.ComboBox.SelectedIndex = 0;
+                    this.cmbAspectRatio.ComboBox.SelectedIndex = 4;
                 }
             }
             else
             {
-                this.cmbAspectRatio.ComboBox.SelectedIndex = 0;
+                this.cmbAspectRatio.ComboBox.SelectedIndex = 4;
             }
 
             // The delay range spans the source duration divided by 1000 in both directions, e.g. a

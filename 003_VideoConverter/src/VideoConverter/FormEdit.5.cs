@@ -7,7 +7,6 @@ using System.Reactive.Linq;
 using System.Windows.Forms;
 using AssemConverter.Media.FFMpeg;
 using Framework;
-using VideoConverter.FormPlayers;
 
 namespace VideoConverter
 {
@@ -83,13 +82,13 @@ namespace VideoConverter
             // size go back to the source state.
             Ho5omafW0u();
             var t = ConvertTask.OriginalConvertTask;
-            hIwoRT3vLn().crop_rect = t.crop_rect;
-            hIwoRT3vLn().transpose = t.transpose;
-            hIwoRT3vLn().hflip = t.hflip;
-            hIwoRT3vLn().vflip = t.vflip;
-            hIwoRT3vLn().aspect_ratio = t.aspect_ratio;
-            hIwoRT3vLn().out_reso_w = t.out_reso_w;
-            hIwoRT3vLn().out_reso_h = t.out_reso_h;
+            FFMpegConvertTask.crop_rect = t.crop_rect;
+            FFMpegConvertTask.transpose = t.transpose;
+            FFMpegConvertTask.hflip = t.hflip;
+            FFMpegConvertTask.vflip = t.vflip;
+            FFMpegConvertTask.aspect_ratio = t.aspect_ratio;
+            FFMpegConvertTask.out_reso_w = t.out_reso_w;
+            FFMpegConvertTask.out_reso_h = t.out_reso_h;
             // 画面リセット
             var mp = chkCrop.Tag as FormPlayerMask;
             if (mp != null)
@@ -101,7 +100,7 @@ namespace VideoConverter
             }
             chkCrop.Checked = false;
             // The preview is refreshed only after all fields and the crop state are reset.
-            UhCoICmGxu();
+            ParameterChanged();
         }
 
         /// <summary>
@@ -112,12 +111,12 @@ namespace VideoConverter
         private void BtnRotateLeft_Click(object sender, EventArgs e)
         {
             // 反転してたら少し特別
-            if (hIwoRT3vLn().hflip != hIwoRT3vLn().vflip)
-                hIwoRT3vLn().transpose = Framework.Extension.MathExt.Clamp(hIwoRT3vLn().transpose, 0, 3) == 0 ? 3 : (hIwoRT3vLn().transpose + 3) % 4;
+            if (FFMpegConvertTask.hflip != FFMpegConvertTask.vflip)
+                FFMpegConvertTask.transpose = Framework.Extension.MathExt.Clamp(FFMpegConvertTask.transpose, 0, 3) == 0 ? 3 : (FFMpegConvertTask.transpose + 3) % 4;
             else
-                hIwoRT3vLn().transpose = Framework.Extension.MathExt.Clamp(hIwoRT3vLn().transpose, 0, 3) == 0 ? 1 : (hIwoRT3vLn().transpose + 1) % 4;
+                FFMpegConvertTask.transpose = Framework.Extension.MathExt.Clamp(FFMpegConvertTask.transpose, 0, 3) == 0 ? 1 : (FFMpegConvertTask.transpose + 1) % 4;
             
-            UhCoICmGxu();
+            ParameterChanged();
         }
 
         /// <summary>
@@ -130,12 +129,12 @@ namespace VideoConverter
             // When exactly one flip is on, the picture is mirrored and the visible turn direction
             // is reversed, so the step is swapped compared with the left button. Transpose stays
             // in 0 to 3: from 0 it becomes 1 or 3, otherwise it moves by +1 or +3 modulo 4.
-            if (hIwoRT3vLn().hflip != hIwoRT3vLn().vflip)
-                hIwoRT3vLn().transpose = Framework.Extension.MathExt.Clamp(hIwoRT3vLn().transpose, 0, 3) == 0 ? 1 : (hIwoRT3vLn().transpose + 1) % 4;
+            if (FFMpegConvertTask.hflip != FFMpegConvertTask.vflip)
+                FFMpegConvertTask.transpose = Framework.Extension.MathExt.Clamp(FFMpegConvertTask.transpose, 0, 3) == 0 ? 1 : (FFMpegConvertTask.transpose + 1) % 4;
             else
-                hIwoRT3vLn().transpose = Framework.Extension.MathExt.Clamp(hIwoRT3vLn().transpose, 0, 3) == 0 ? 3 : (hIwoRT3vLn().transpose + 3) % 4;
+                FFMpegConvertTask.transpose = Framework.Extension.MathExt.Clamp(FFMpegConvertTask.transpose, 0, 3) == 0 ? 3 : (FFMpegConvertTask.transpose + 3) % 4;
 
-            UhCoICmGxu();
+            ParameterChanged();
         }
 
         /// <summary>
@@ -145,8 +144,8 @@ namespace VideoConverter
         /// <param name="e"></param>
         private void BtnHFlip_Click(object sender, EventArgs e)
         {
-            hIwoRT3vLn().hflip = !hIwoRT3vLn().hflip;
-            UhCoICmGxu();
+            FFMpegConvertTask.hflip = !FFMpegConvertTask.hflip;
+            ParameterChanged();
         }
 
         /// <summary>
@@ -156,8 +155,8 @@ namespace VideoConverter
         /// <param name="e"></param>
         private void BtnVFlip_Click(object sender, EventArgs e)
         {
-            hIwoRT3vLn().vflip = !hIwoRT3vLn().vflip;
-            UhCoICmGxu();
+            FFMpegConvertTask.vflip = !FFMpegConvertTask.vflip;
+            ParameterChanged();
         }
 
         /// <summary>
@@ -170,12 +169,12 @@ namespace VideoConverter
             // Only rotation, flips and aspect come from the project. Crop and output size are left
             // as they are.
             var t = ConvertTask.Task;
-            hIwoRT3vLn().transpose = t.transpose;
-            hIwoRT3vLn().hflip = t.hflip;
-            hIwoRT3vLn().vflip = t.vflip;
-            hIwoRT3vLn().aspect_ratio = t.aspect_ratio;
+            FFMpegConvertTask.transpose = t.transpose;
+            FFMpegConvertTask.hflip = t.hflip;
+            FFMpegConvertTask.vflip = t.vflip;
+            FFMpegConvertTask.aspect_ratio = t.aspect_ratio;
 
-            UhCoICmGxu();
+            ParameterChanged();
         }
 
         /// <summary>
@@ -188,8 +187,10 @@ namespace VideoConverter
             tbBrightness.Value = Convert.ToInt32(t?.brightness);
             tbContrast.Value = Convert.ToInt32(t?.contrast);
             tbSaturation.Value = Convert.ToInt32(t?.saturation);
-            // Speed falls back to 1.0 when there is no task.
-            tbSpeed.Value = (int)Math.Round(t?.pts_rate ?? 1.0);
+            // Speed falls back to 1.0 when there is no task. The slider holds the inverse of
+            // Speed_ValueChanged: 0.5 gives -2000, 1 gives 0 and 2 gives 2000.
+            double rate = t?.pts_rate ?? 1.0;
+            tbSpeed.Value = (int)Math.Round((rate - 1.0) * (rate < 1.0 ? 4000 : 2000));
         }
 
         /// <summary>
@@ -200,7 +201,7 @@ namespace VideoConverter
         private void TrackBar_ValueChanged(object sender, EventArgs e)
         {
             UpdateEffectValue();
-            UhCoICmGxu();
+            ParameterChanged();
         }
 
         void UpdateVolumeValue()
@@ -218,7 +219,7 @@ namespace VideoConverter
         private void TbVolume_ValueChanged(object sender, EventArgs e)
         {
             UpdateVolumeValue();
-            UhCoICmGxu();
+            ParameterChanged();
         }
 
         /// <summary>
@@ -234,7 +235,7 @@ namespace VideoConverter
                 .Select(p => p[0])
                 .Where(File.Exists)
                 .Take(1)
-                .Subscribe(mw);
+                .Subscribe(ImageView_ShowImageFile);
         }
         #endregion
 
@@ -251,8 +252,8 @@ namespace VideoConverter
             // The reference size comes from the edited settings first, then the project task, and
             // last the size reported by the player.
             Size size;
-            if (hIwoRT3vLn() != null)
-                size = new Size(hIwoRT3vLn().out_reso_w, hIwoRT3vLn().out_reso_h);
+            if (FFMpegConvertTask != null)
+                size = new Size(FFMpegConvertTask.out_reso_w, FFMpegConvertTask.out_reso_h);
             else if (ConvertTask != null && ws != null)
                 size = new Size(ws.out_reso_w, ws.out_reso_h);
             else
@@ -274,17 +275,6 @@ namespace VideoConverter
         private void BtnWaterMarkRemove_Click(object sender, EventArgs e)
         {
             H6VFngNOx8.RemoveCurrent();
-        }
-
-        /// <summary>
-        /// テンプレート画像選択変更時
-        /// </summary>
-        /// <param name="sender"></param>
-        /// <param name="e"></param>
-        private void flwTemplate_ImageSelectIndexChanged(object sender, EventArgs e)
-        {
-            VqioG17Agk();
-            UhCoICmGxu();
         }
 
         /// <summary>

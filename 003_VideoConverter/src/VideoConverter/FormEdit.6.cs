@@ -11,6 +11,7 @@ using System.Reactive.Linq;
 using System.Windows.Forms;
 using AssemConverter.Media.FFMpeg;
 using Framework.Extension;
+using Framework.Helper;
 using Framework.SystemEx;
 using VideoConverter;
 using VideoConverter.Controls.Custom;
@@ -26,8 +27,8 @@ namespace VideoConverter
       // LoadSubtitleSettings fills the box from the task's current subtitle, so it has to be
       // cleared again afterwards.
       txtSubtitle.Text = "";
-      UhCoICmGxu();
-      bZRoru71Tl(false);
+      ParameterChanged();
+      SetSuntitleV_ModeUIStatus(false);
     }
 
     private void OnTransparencyChanged(object sender, EventArgs e)
@@ -45,8 +46,8 @@ namespace VideoConverter
     {
       // Only the first picked path is used, and only if the file exists. mz runs once, on this
       // form's thread.
-      Utils.GetOpenFilePaths(FileTypes.GetSubtitlesFilter(false), false).Select(filePaths => filePaths[0]).Where(new Func<string, bool>(File.Exists)).ObserveOn(new ControlSchedulerEx((Control) this)).Take(1).Subscribe(mz);
-      bZRoru71Tl(true);
+      Utils.GetOpenFilePaths(FileTypes.GetSubtitlesFilter(false), false).Select(filePaths => filePaths[0]).Where(new Func<string, bool>(File.Exists)).ObserveOn(new ControlSchedulerEx((Control) this)).Take(1).Subscribe(SubtitlesFileEditor5MetroTextBoxSubtitle_ShowFile);
+      SetSuntitleV_ModeUIStatus(true);
     }
 
     private void OnWatermarkPositionChanged(object sender, EventArgs e)
@@ -77,8 +78,8 @@ namespace VideoConverter
 
     private void RestoreWatermarks()
     {
-        Watermark[] watermarks = C5u01GDAoMidCxZEfI.BCZyO0f7FASmPvddIT.HeydmINVcU<Watermark[]>(TVLFPky03J);
-        ((IEnumerable<Watermark>) watermarks).ForEach<Watermark>((Action<Watermark>) (i => i.useCount = i.useCount.Clamp(0, 100)));
+        Watermark[] watermarks = TVLFPky03J.DeepClone();
+        ((IEnumerable<Watermark>) watermarks).ForEach<Watermark>((Action<Watermark>) (i => i.Transparency = i.Transparency.Clamp(0, 100)));
         BindingSource source = ConvertTask.WatermarksSource;
         // Bound controls are held while the list is emptied and refilled.
         source.SuspendBinding();
@@ -115,7 +116,7 @@ namespace VideoConverter
           {
             Watermark[] remaining = source.OfType<Watermark>().ToArray();
             // A reset only removes previews whose watermark has left the list. It adds none.
-            FSUFHC1f60.Controls.OfType<HFyPuhiFwLbONGVyFt.amQVtKVE6kUIp4T4KF>().Where(c => !remaining.Contains(c.Tag as Watermark)).ToArray().ForEach(mx);
+            FSUFHC1f60.Controls.OfType<ucWatermarkItem>().Where(c => !remaining.Contains(c.Tag as Watermark)).ToArray().ForEach(FilterItemEventUC_RemoveItem);
           }
           break;
         case ListChangedType.ItemAdded:
@@ -124,21 +125,21 @@ namespace VideoConverter
             if (watermark == null)
               break;
 
-            HFyPuhiFwLbONGVyFt.amQVtKVE6kUIp4T4KF item = new HFyPuhiFwLbONGVyFt.amQVtKVE6kUIp4T4KF(watermark);
+            ucWatermarkItem item = new ucWatermarkItem(watermark);
             item.ReferenceSize = watermark.ReferenceSize;
             // Clicking a preview selects its watermark, found through the control's Tag.
             item.Click += (s, args) => source.Position = source.IndexOf(((Control) s).Tag);
-            FSUFHC1f60.AddControl(item);
+            FSUFHC1f60.Controls.Add(item);
             // Keeps the preview order the same as the list order.
             FSUFHC1f60.Controls.SetChildIndex(item, e.NewIndex);
             if (FSUFHC1f60.Tag == null)
-              item.n445XlagAd(item.Tag != null && string.IsNullOrEmpty(((Watermark) item.Tag).Text));
+              item.SetModalVisible(item.Tag != null && string.IsNullOrEmpty(((Watermark) item.Tag).Text));
           }
           break;
         case ListChangedType.ItemDeleted:
           {
             Watermark[] remaining = source.OfType<Watermark>().ToArray();
-            FSUFHC1f60.Controls.OfType<HFyPuhiFwLbONGVyFt.amQVtKVE6kUIp4T4KF>().Where(c => !remaining.Contains(c.Tag as Watermark)).ToArray().ForEach(my);
+            FSUFHC1f60.Controls.OfType<ucWatermarkItem>().Where(c => !remaining.Contains(c.Tag as Watermark)).ToArray().ForEach(FilterItemEventUC_Parameterchanged);
           }
           break;
       }
@@ -148,7 +149,7 @@ namespace VideoConverter
 
     private void LoadSubtitleSettings()
     {
-      bZRoru71Tl(false);
+      SetSuntitleV_ModeUIStatus(false);
       var task = ConvertTask.Task;
       // The margin can go up to half the input height, e.g. 1080 gives 540. With no known height
       // the limit is 100.
@@ -156,17 +157,17 @@ namespace VideoConverter
 
       float fontSize;
       using (Graphics graphics = this.CreateGraphics())
-        fontSize = Ar4J2G2CR7eZZZHAX5gI(graphics, KEZsOV2CE62tmRyR4Frx(), task.out_reso_w, aksnoU29cxKuygDFt7Aq(25600), 0.1f, 1f, 1000f);
+        fontSize = FontExtension.EstimateMaxFontSize(graphics, AppCore.PFonts.DefaultSubtitleFontFamily, task.out_reso_w, aksnoU29cxKuygDFt7Aq(25600), 0.1f, 1f, 1000f);
 
       if (task.sub_info == null)
       {
         txtSubtitle.Text = null;
-        btnSubtitleFont.Tag = Tuple.Create(new Font((FontFamily) KEZsOV2CE62tmRyR4Frx(), fontSize), ER3vh329iNSsv510Qnvh());
+        btnSubtitleFont.Tag = Tuple.Create(new Font(AppCore.PFonts.DefaultSubtitleFontFamily, fontSize), SubtitleStyleParams.DefaultSubtitleFontColor);
         btnSubtitleCharset.Tag = aksnoU29cxKuygDFt7Aq(2712);
         cmbSubtitleStyle.SelectedItem = SubtitleStyleColors.Empty;
         tbSubtitleT.Value = 0;
         tbSubtitleP.Value = 0;
-        lL1ok5OhLi(btnSubtitleBottom.Tag.ToString());
+        UpdateMarginV_ModeButtonStatus(btnSubtitleBottom.Tag.ToString());
         return;
       }
 
@@ -175,7 +176,7 @@ namespace VideoConverter
       if (!string.Equals(task.sub_info.subtitles_path, task.in_file, StringComparison.OrdinalIgnoreCase))
       {
         txtSubtitle.Text = task.sub_info.subtitles_path;
-        bZRoru71Tl(true);
+        SetSuntitleV_ModeUIStatus(true);
       }
 
       var subtitleParams = task.sub_info.subtitle_params;
@@ -184,7 +185,7 @@ namespace VideoConverter
       Font font;
       if (string.IsNullOrEmpty(subtitleParams.pFontname))
       {
-        font = new Font((FontFamily) KEZsOV2CE62tmRyR4Frx(), fontSize);
+        font = new Font(AppCore.PFonts.DefaultSubtitleFontFamily, fontSize);
       }
       else
       {
@@ -198,11 +199,11 @@ namespace VideoConverter
         font = new Font(subtitleParams.pFontname, float.Parse(subtitleParams.pFontSize, CultureInfo.InvariantCulture), style, GraphicsUnit.Pixel, UQeeQ02Cyq8A6qGURRnD(task.sub_info.codec_page));
       }
 
-      Tuple<Font, Color> fontAndColor = Tuple.Create(font, primaryColour != Color.Empty ? primaryColour : ER3vh329iNSsv510Qnvh());
+      Tuple<Font, Color> fontAndColor = Tuple.Create(font, primaryColour != Color.Empty ? primaryColour : SubtitleStyleParams.DefaultSubtitleFontColor);
       btnSubtitleFont.Tag = fontAndColor;
       btnSubtitleCharset.Tag = task.sub_info.codec_page <= 0 ? (object) aksnoU29cxKuygDFt7Aq(2712) : task.sub_info.codec_page.ToString(CultureInfo.InvariantCulture);
       cmbSubtitleStyle.SampleTextFont = fontAndColor.Item1;
-      cmbSubtitleStyle.SampleTextColor = fontAndColor.Item2 != Color.Empty ? Color.FromArgb(255, fontAndColor.Item2) : ER3vh329iNSsv510Qnvh();
+      cmbSubtitleStyle.SampleTextColor = fontAndColor.Item2 != Color.Empty ? Color.FromArgb(255, fontAndColor.Item2) : SubtitleStyleParams.DefaultSubtitleFontColor;
 
       SubtitleStyleColors styleColors = new SubtitleStyleColors();
       styleColors.TextBackColor = string.Compare(subtitleParams.pBorderStyle, aksnoU29cxKuygDFt7Aq(25678), false) == 0 ? HaPIpJ2CHXQ1lb8pAZKP(subtitleParams.pOutlineColour, aksnoU29cxKuygDFt7Aq(25670)) : Color.Empty;
@@ -227,11 +228,11 @@ namespace VideoConverter
       // Bit 8 is tested before bit 4, so a value with both bits goes to middle. A value with
       // neither bit goes to bottom.
       if ((alignment & 8) != 0)
-        lL1ok5OhLi(btnSubtitleMiddle.Tag.ToString());
+        UpdateMarginV_ModeButtonStatus(btnSubtitleMiddle.Tag.ToString());
       else if ((alignment & 4) != 0)
-        lL1ok5OhLi(btnSubtitleTop.Tag.ToString());
+        UpdateMarginV_ModeButtonStatus(btnSubtitleTop.Tag.ToString());
       else
-        lL1ok5OhLi(btnSubtitleBottom.Tag.ToString());
+        UpdateMarginV_ModeButtonStatus(btnSubtitleBottom.Tag.ToString());
     }
   }
 }

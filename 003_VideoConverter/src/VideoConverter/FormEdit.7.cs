@@ -1,6 +1,5 @@
 using Framework;
 using Framework.Extension;
-using Framework.Util;
 using System;
 using System.Diagnostics;
 using System.Drawing;
@@ -78,7 +77,7 @@ namespace VideoConverter
                                 // With no external subtitle yet, the typed path is converted
                                 // first, so the chosen style applies to it on later changes.
                                 // Stream -1 marks the subtitle as coming from the file.
-                                ConvertTask.Task.sub_info = HtmlConvertToAss(inFile.FullName);
+                                ConvertTask.Task.sub_info = GetSubtitleInfo(inFile.FullName);
                                 ConvertTask.Task.subtitle_stream = -1; //自动识别不用选择字幕流，弹出菜单所选字幕已经失效
                             }
                             else
@@ -88,7 +87,7 @@ namespace VideoConverter
 
                         }
 
-                        AssProc();
+                        ParameterChanged();
                     }
                 }
             }
@@ -99,11 +98,6 @@ namespace VideoConverter
             {
                 fd?.Dispose();
             }
-        }
-
-        private void tbSubtitleS_ValueChanged(object sender, EventArgs e)
-        {
-            UpdateSubtitleSize();
         }
 
         private void btnSearchSubtitle_Click(object sender, EventArgs e)
@@ -128,7 +122,7 @@ namespace VideoConverter
                 Tuple<Font, Color> TupleItems = btnSubtitleFont.Tag as Tuple<Font, Color>;
                 Color PrimaryColour = TupleItems == null ? SubtitleStyleParams.DefaultSubtitleFontColor : TupleItems.Item2.IfDefaultThen(SubtitleStyleParams.DefaultSubtitleFontColor); //当前的字体颜色
 
-                SubtitleStyleColors SelectedStyle = cmbSubtitleStyle.SelectedItem;
+                SubtitleStyleColors SelectedStyle = cmbSubtitleStyle.SelectedItem ?? SubtitleStyleColors.Empty;
                 Color OutlineColor;
                 string ParamsBorderStyle = SelectedStyle.ParamsBorderStyle; //所选边框类型 
                 // Border style "3" draws an opaque box, so the box uses the style's back colour as
@@ -155,7 +149,7 @@ namespace VideoConverter
             else if (!String.IsNullOrWhiteSpace(txtSubtitle.Text)) //自动识别字幕开始
             {
                 FileInfo inFile = new System.IO.FileInfo(txtSubtitle.Text); //载入字幕文件
-                ConvertTask.Task.sub_info = HtmlConvertToAss(inFile.FullName);
+                ConvertTask.Task.sub_info = GetSubtitleInfo(inFile.FullName);
                 ConvertTask.Task.subtitle_stream = -1; //自动识别不用选择字幕流
             }
             else //非附加字幕
@@ -163,7 +157,7 @@ namespace VideoConverter
                 ConvertTask.Task.subtitle_stream = ConvertTask.Task.subtitle_stream; //保证非附加字幕赋值更新预览
             }
 
-            AssProc();
+            ParameterChanged();
         }
         private void tbSubtitleP_ValueChanged(object sender, EventArgs e)
         {
@@ -178,14 +172,14 @@ namespace VideoConverter
             else if (!String.IsNullOrWhiteSpace(txtSubtitle.Text)) //自动识别字幕开始
             {
                 FileInfo inFile = new System.IO.FileInfo(txtSubtitle.Text); //载入字幕文件
-                ConvertTask.Task.sub_info = HtmlConvertToAss(inFile.FullName);
+                ConvertTask.Task.sub_info = GetSubtitleInfo(inFile.FullName);
                 ConvertTask.Task.subtitle_stream = -1; //自动识别不用选择字幕流
             }
             else //非附加字幕
             {
                 ConvertTask.Task.subtitle_stream = ConvertTask.Task.subtitle_stream; //保证非附加字幕赋值更新预览
             }
-            AssProc();
+            ParameterChanged();
         }
 
         private void cmbSubtitlePosition_ItemClick(object sender, EventArgs e)
@@ -209,7 +203,7 @@ namespace VideoConverter
                 else if (!String.IsNullOrWhiteSpace(txtSubtitle.Text)) //自动识别字幕开始
                 {
                     FileInfo inFile = new System.IO.FileInfo(txtSubtitle.Text); //载入字幕文件
-                    ConvertTask.Task.sub_info = HtmlConvertToAss(inFile.FullName);
+                    ConvertTask.Task.sub_info = GetSubtitleInfo(inFile.FullName);
                     ConvertTask.Task.subtitle_stream = -1; //自动识别不用选择字幕流，弹出菜单所选字幕已经失效
                 }
                 else //非附加字幕
@@ -220,9 +214,9 @@ namespace VideoConverter
                 }
                 // The vertical-position slider is turned off while the position tag is "Right".
                 tbSubtitleP.Enabled = PositionTag != "Right";
-                AssProc();
+                ParameterChanged();
             }
-            UpdateSubtitlePosition(PositionTag);
+            UpdateMarginV_ModeButtonStatus(PositionTag);
         }
 
         private void txtSubtitle_TextChanged(object sender, EventArgs e)
@@ -234,7 +228,7 @@ namespace VideoConverter
                 FileInfo inFile = new System.IO.FileInfo(TextBox.Text); //载入字幕文件
                 // An existing sub_info keeps the styles already set, and only its file path is
                 // replaced. A new one is built by converting the file.
-                if (ConvertTask.Task.sub_info == null) ConvertTask.Task.sub_info = HtmlConvertToAss(inFile.FullName);
+                if (ConvertTask.Task.sub_info == null) ConvertTask.Task.sub_info = GetSubtitleInfo(inFile.FullName);
                 else ConvertTask.Task.sub_info.subtitles_path = inFile.FullName;
                 //修改任务参数
                 ConvertTask.Task.subtitle_stream = -1; //自动识别不用选择字幕流
@@ -246,7 +240,7 @@ namespace VideoConverter
                 ConvertTask.Task.sub_info = null;
                 ConvertTask.Task.subtitle_stream = ConvertTask.Task.subtitle_stream; //保证非附加字幕赋值更新预览
             }
-            AssProc();
+            ParameterChanged();
         }
     }
 }

@@ -7,18 +7,12 @@ using System.Windows.Forms;
 using AssemConverter;
 using AssemConverter.Media;
 using AssemConverter.Media.FFMpeg;
-using CommonUtility.AppData;
-using CommonUtility.UI;
 using Framework;
 using Framework.Extension;
-using Framework.UI;
 using Framework.Component;
 using System.Threading.Tasks;
 using VideoConverter.Controls;
 using System.Drawing.Drawing2D;
-using Framework.Component.IO;
-using VideoConverter.Component;
-using Watermark = VideoConverter.Component.Watermark;
 
 namespace VideoConverter
 {
@@ -41,7 +35,8 @@ namespace VideoConverter
             // default value.
             Color font = si == null ? Color.Yellow : si.Item2.IfDefaultThen(Color.Yellow);
 
-            var shadow = cmbSubtitleStyle.SelectedItem;
+            // No style chosen (the list may be empty) is the empty style.
+            var shadow = cmbSubtitleStyle.SelectedItem ?? SubtitleStyleColors.Empty;
             // Border style "3" takes the back colour of the style, "1" the border colour, anything
             // else none; an empty border later falls back to black for the outline.
             Color border;
@@ -63,9 +58,9 @@ namespace VideoConverter
                 codec_page = int.TryParse(btnSubtitleCharset.GetSelectedValue() as string, NumberStyles.Any, CultureInfoEx.EnUS, out int codec) ? codec : -1,
                 subtitle_params = new FontParam
                 {
-                    pPrimaryColour = Utils.RGBA2BGR(font, subtitleATrans: subtitleATrans),
-                    pOutlineColour = shadow.IsEmpty ? null : Utils.RGBA2BGR(border == Color.Empty ? Color.Black : border, subtitleATrans: subtitleATrans),
-                    pBackColour = (!shadow.IsEmpty && shadow.TextShadowColor != Color.Empty) ? Utils.RGBA2BGR(shadow.TextShadowColor, subtitleATrans: subtitleATrans) : string.Empty,
+                    pPrimaryColour = Color.FromArgb(subtitleATrans, font).ARGBToBGR(),
+                    pOutlineColour = shadow.IsEmpty ? null : Color.FromArgb(subtitleATrans, border == Color.Empty ? Color.Black : border).ARGBToBGR(),
+                    pBackColour = (!shadow.IsEmpty && shadow.TextShadowColor != Color.Empty) ? Color.FromArgb(subtitleATrans, shadow.TextShadowColor).ARGBToBGR() : string.Empty,
 
                     pBorderStyle = shadow.ParamsBorderStyle,
                     pOutLine = shadow.ParamsOutLine,
@@ -167,12 +162,12 @@ namespace VideoConverter
         {
             // Audio delay and speed are mutually exclusive: setting a delay resets speed to 1 and
             // moves the speed slider back to 0.
-            if (GetConvertParams() != null)
+            if (FFMpegConvertTask != null)
             {
                 // The up-down value is negated and scaled by 1000, e.g. 1.5 becomes an adelay of
                 // -1500.
-                GetConvertParams().adelay = -this.udTimeDelaySynchronize.Value * 1000;
-                GetConvertParams().pts_rate = 1d;
+                FFMpegConvertTask.adelay = -this.udTimeDelaySynchronize.Value * 1000;
+                FFMpegConvertTask.pts_rate = 1d;
                 this.tbSpeed.Value = 0;
                 ParameterChanged();
             }
@@ -188,12 +183,12 @@ namespace VideoConverter
             // Negative slider values are divided by 4000 and positive by 2000, so -2000 gives 0.5
             // and 2000 gives 2.
             this.lbSpeedV.Text = (1d + (double)value / (value < 0 ? 4000 : 2000)).ToString();
-            if (GetConvertParams() != null)
+            if (FFMpegConvertTask != null)
             {
                 // The rate is parsed back from the label text, so label formatting and parsing run
                 // under the same current culture.
-                GetConvertParams().pts_rate = double.Parse(this.lbSpeedV.Text);
-                GetConvertParams().adelay = 0;
+                FFMpegConvertTask.pts_rate = double.Parse(this.lbSpeedV.Text);
+                FFMpegConvertTask.adelay = 0;
                 // The delay is cleared without raising its ValueChanged, which would otherwise
                 // reset this speed back to 1.
                 this.udTimeDelaySynchronize.SetValueNoChanged(0);
@@ -210,9 +205,9 @@ namespace VideoConverter
             int value = this.tbContrast.Value;
             this.lbContrastV.Text = value.ToString();
 
-            if (GetConvertParams() != null)
+            if (FFMpegConvertTask != null)
             {
-                GetConvertParams().contrast = value;
+                FFMpegConvertTask.contrast = value;
                 ParameterChanged();
             }
         }
@@ -225,9 +220,9 @@ namespace VideoConverter
         {
             int value = this.tbBrightness.Value;
             this.lbBrightnessV.Text = value.ToString();
-            if (GetConvertParams() != null)
+            if (FFMpegConvertTask != null)
             {
-                GetConvertParams().brightness = value;
+                FFMpegConvertTask.brightness = value;
                 ParameterChanged();
             }
         }
@@ -240,9 +235,9 @@ namespace VideoConverter
         {
             int value = this.tbSaturation.Value;
             this.lbSaturationV.Text = value.ToString();
-            if (GetConvertParams() != null)
+            if (FFMpegConvertTask != null)
             {
-                GetConvertParams().saturation = value;
+                FFMpegConvertTask.saturation = value;
                 ParameterChanged();
             }
 
@@ -256,9 +251,9 @@ namespace VideoConverter
         {
             int value = this.tbVolume.Value;
             this.lbVolumeV.Text = value.ToString();
-            if (GetConvertParams() != null)
+            if (FFMpegConvertTask != null)
             {
-                GetConvertParams().volume = value;
+                FFMpegConvertTask.volume = value;
                 ParameterChanged();
             }
         }
@@ -284,22 +279,22 @@ namespace VideoConverter
             Watermark watermark = new Watermark()
             {
                 Type = Watermark.WatermarkType.Image,
-                ReferenceSize = GetConvertParams() == null
+                ReferenceSize = FFMpegConvertTask == null
                     ? (this.ConvertTask != null && task != null ? new Size(task.out_reso_w, task.out_reso_h) : this.picPlayer.Size)
-                    : new Size(GetConvertParams().out_reso_w, GetConvertParams().out_reso_h),
+                    : new Size(FFMpegConvertTask.out_reso_w, FFMpegConvertTask.out_reso_h),
                 Text = file
             };
 
             // New watermarks go to the front of the list.
             this.H6VFngNOx8.Insert(0, watermark);
-            this.H6VFngNOx8.Refresh();
+            this.H6VFngNOx8.ResetBindings(false);
         }
-        private void FilterItemEventUC_RemoveItem(FilterItemUC uc)
+        private void FilterItemEventUC_RemoveItem(ucWatermarkItem uc)
         {
             this.FSUFHC1f60.Controls.Remove(uc);
         }
 
-        private void FilterItemEventUC_Parameterchanged(FilterItemUC uc)
+        private void FilterItemEventUC_Parameterchanged(ucWatermarkItem uc)
         {
             this.FSUFHC1f60.Controls.Remove(uc);
         }

@@ -26,11 +26,11 @@ namespace VideoConverter
 			string selectedItem = tCmb.SelectedItem.ToString();
 			chkCrop.Checked = false;
 			
-			var task = GetConvertTask();
+			var task = FFMpegConvertTask;
 			if(object.ReferenceEquals(task, null))
 				return;
 			
-			var profile = GetSelectedProfile();
+			var profile = OutProfile;
 			ProfileVideo videoProfile = profile != null ? profile.Presets[0].Video : null;
 			if(videoProfile != null) {
 				int parsed;
@@ -83,14 +83,14 @@ namespace VideoConverter
 					task.out_reso_h = outRect.Height;
 				}
 			}
-			else if(text == "16")
+			else if(text == "16:9")
 				task.aspect_ratio = (16.0 / 9.0).ToString("0.00", CultureInfo.InvariantCulture);
 			else if(text == "4:3")
 				task.aspect_ratio = (4.0 / 3.0).ToString("0.00", CultureInfo.InvariantCulture);
 			else if(text == "2.35")
 				task.aspect_ratio = (2.35).ToString("0.00", CultureInfo.InvariantCulture);
 			
-			UpdateOutputInfo();
+			ParameterChanged();
 		}
 
 		[System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)]
@@ -109,7 +109,7 @@ namespace VideoConverter
 				};
 				chk.Tag = maskPlayer;
 				
-				var task = GetConvertTask();
+				var task = FFMpegConvertTask;
 				if(!object.ReferenceEquals(task, null)) {
 					maskPlayer.SourceOriginalSize = new Size(task.in_reso_w, task.in_reso_h);
 					Rectangle cropRect = task.crop_rect;
@@ -125,7 +125,7 @@ namespace VideoConverter
 					task.transpose = 0;
 					task.hflip = false;
 					task.vflip = false;
-					UpdateOutputInfo();
+					ParameterChanged();
 				}
 				
 				maskPlayer.Show();
@@ -138,7 +138,7 @@ namespace VideoConverter
 				if(maskPlayer == null)
 					return;
 				
-				var task = GetConvertTask();
+				var task = FFMpegConvertTask;
 				if(!object.ReferenceEquals(task, null)) {
 					task.crop_rect = Rectangle.Round(maskPlayer.TargetRectangle);
 					dynamic state = maskPlayer.Tag;
@@ -148,7 +148,7 @@ namespace VideoConverter
 						task.vflip = (bool)state.vflip;
 					}
 					
-					UpdateOutputInfo();
+					ParameterChanged();
 				}
 				
 				maskPlayer.Close();

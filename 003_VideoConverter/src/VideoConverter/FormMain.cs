@@ -15,12 +15,9 @@ using AppCore;
 using CommonUtility;
 using CommonUtility.ProjectInfoManger;
 
-using Controls;
 using VideoConverter.Controls;
-using Utils.WinAPI.AltTab;
 
 using VideoConverter.Properties;
-using VideoConverter.Classes;
 
 namespace VideoConverter
 {
@@ -377,6 +374,14 @@ namespace VideoConverter
         #endregion
 
 #region Public properties
+
+        [MethodImpl(MethodImplOptions.NoInlining)]
+        public FormMain()
+        {
+            m_controlPages = new Dictionary<MainPageIndex, MainPageTabControl>();
+            InitializeComponent();
+            SetTabImages();
+        }
 
         /// <summary>
         /// Main form instance
@@ -1273,7 +1278,7 @@ namespace VideoConverter
             // Show and Hide are marshalled through SafeInvokeCallback so other threads can call
             // them. A minimized window is restored and brought forward, and its region is
             // recomputed after it is shown.
-            FormMain.Instance.SafeInvokeCallback(delegate()
+            ControlExtensions.SafeInvokeCallback(FormMain.Instance, delegate()
             {
                 FormMain.Instance.Show();
                 if (FormMain.Instance.WindowState == FormWindowState.Minimized)
@@ -1281,7 +1286,7 @@ namespace VideoConverter
                     FormMain.Instance.WindowState = FormWindowState.Normal;
                 }
                 FormMain.Instance.BringToFront();
-                ((FormSkinFrame)(FormMain.Instance)).UpdateRegion();
+                FormMain.Instance.UpdateRegion();
             });
         }
 
@@ -1291,7 +1296,7 @@ namespace VideoConverter
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static void HideForm()
         {
-            FormMain.Instance.SafeInvokeCallback(delegate()
+            ControlExtensions.SafeInvokeCallback(FormMain.Instance, delegate()
             {
                 // The mask is cleared before hiding so the form does not come back from the tray
                 // still masked.

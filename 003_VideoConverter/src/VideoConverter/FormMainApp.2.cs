@@ -14,6 +14,12 @@ namespace VideoConverter
     {
         static readonly ILog log = LogManager.GetLogger(typeof(FormMainApp));
         bool __DirectExiting;
+
+        public FormMainApp()
+        {
+            InitializeComponent();
+        }
+
         protected bool DirectExiting
         {
             get { return __DirectExiting; }

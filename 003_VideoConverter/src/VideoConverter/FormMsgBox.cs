@@ -6,6 +6,7 @@ using System.Diagnostics;
 using System.Drawing;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
+using VideoConverter.Controls;
 namespace VideoConverter
 {
 	[DesignerGenerated()]
@@ -63,6 +64,18 @@ namespace VideoConverter
 				_showCheckBox = value;
 			}
 		}
+		[MethodImpl(MethodImplOptions.NoInlining)]
+		public FormMsgBox(string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon)
+		{
+			m_StringFormat = new StringFormat();
+			InitializeComponent();
+			Text = caption;
+			MessageButtons = buttons;
+			SetMessageButtons(buttons);
+			SetMessageIcon(icon);
+			LoadLable(text);
+		}
+
 		[DebuggerNonUserCode()]
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		protected override void Dispose(bool disposing)
@@ -126,7 +139,7 @@ namespace VideoConverter
 			chkMsg.BackColor = Color.Transparent;
 			chkMsg.Checked = false;
 			chkMsg.Cursor = Cursors.Hand;
-			chkMsg.Font = new Font(LangManager.Font, 9f);
+			chkMsg.Font = new Font(Fonts.Font12.FontFamily, 9f);
 			chkMsg.ImageDown = (Image)resources.GetObject("chkMsg.ImageDown");
 			chkMsg.ImageHover = (Image)resources.GetObject("chkMsg.ImageHover");
 			chkMsg.ImageNormal = (Image)resources.GetObject("chkMsg.ImageNormal");
@@ -144,7 +157,7 @@ namespace VideoConverter
 			btnOK.BackColor = Color.Transparent;
 			btnOK.ColorStyle = RoundButton.ButtonColorStyle.SolidGreen;
 			btnOK.Cursor = Cursors.Hand;
-			btnOK.Font = new Font(LangManager.Font, 9f);
+			btnOK.Font = new Font(Fonts.Font12.FontFamily, 9f);
 			btnOK.FontCustom = false;
 			btnOK.HPadding = 30;
 			btnOK.ImageDown = null;
@@ -165,7 +178,7 @@ namespace VideoConverter
 			btnCancel.BackColor = Color.Transparent;
 			btnCancel.ColorStyle = RoundButton.ButtonColorStyle.HollowedCancel;
 			btnCancel.Cursor = Cursors.Hand;
-			btnCancel.Font = new Font(LangManager.Font, 9f);
+			btnCancel.Font = new Font(Fonts.Font12.FontFamily, 9f);
 			btnCancel.FontCustom = false;
 			btnCancel.HPadding = 30;
 			btnCancel.ImageDown = null;

@@ -1,5 +1,7 @@
 namespace VideoConverter
 {
+    using VideoConverter.Properties;
+
     [Microsoft.VisualBasic.CompilerServices.DesignerGenerated()]
     public partial class FormPlayer : FormSkinFramePop
     {
@@ -227,8 +229,8 @@ namespace VideoConverter
             // 
             tbProgressBar.BackColor = System.Drawing.Color.Transparent;
             tbProgressBar.ClipRangeHigh = 0L;
-            tbProgressBar.ClipRangeImageHigh = (System.Drawing.Image)resources.GetObject("tbProgressBar.ClipRangeImageHigh");
-            tbProgressBar.ClipRangeImageLow = (System.Drawing.Image)resources.GetObject("tbProgressBar.ClipRangeImageLow");
+            tbProgressBar.ClipRangeImageHigh = new System.Drawing.Bitmap(8, 16); // art missing: blank placeholder
+            tbProgressBar.ClipRangeImageLow = new System.Drawing.Bitmap(8, 16); // art missing: blank placeholder
             tbProgressBar.ClipRangeLow = 0L;
             tbProgressBar.EnableClipRanges = false;
             tbProgressBar.FloatValue = false;

@@ -10,6 +10,8 @@ using VideoConverter.Controls;
 
 namespace VideoConverter
 {
+    using VideoConverter.Properties;
+
     public partial class FormPlayer
     {
         public FormPlayer()

@@ -84,6 +84,16 @@ namespace VideoConverter
 
         public FormEdit FormEdit_;
 
+        public FormPlayerWatermarkMask(Control parentControl, Form owner) : base(parentControl, owner)
+        {
+            // The view model points DataSource at the item's watermark list; changes to the list
+            // or its position redraw the mask.
+            WatermarksSource = new BindingSource();
+            WatermarksSource.ListChanged += HandleDataSourceListChanged;
+            WatermarksSource.PositionChanged += HandleBindingSourceChanged;
+            SubscribeMouseEvents();
+        }
+
         bool DesignMode;
 
         private void SubscribeMouseEvents()
@@ -182,7 +192,7 @@ namespace VideoConverter
 
                 if (obj.Type == Watermark.WatermarkType.Image)
                 {
-                    g.DrawImage(obj.Image, rcDest, 0f, 0f, obj.Image.Width, obj.Image.Height, GraphicsUnit.Pixel, obj.ImageAttributes);
+                    g.DrawImage(obj.Image, Rectangle.Round(rcDest), 0f, 0f, obj.Image.Width, obj.Image.Height, GraphicsUnit.Pixel, obj.ImageAttributes);
                     continue;
                 }
 

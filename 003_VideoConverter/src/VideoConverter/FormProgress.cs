@@ -13,6 +13,12 @@ namespace VideoConverter
         private string fileNameValue;
         private int fileNumValue;
 
+        public FormProgress()
+        {
+            InitializeComponent();
+            Load += FormProgress_Load;
+        }
+
         public string _fileName
         {
             [MethodImpl(MethodImplOptions.NoInlining)]

@@ -4,6 +4,7 @@ using System.Diagnostics;
 using System.Drawing;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
+using VideoConverter.Controls;
 using CommonUtility;
 using Microsoft.VisualBasic.CompilerServices;
 

@@ -7,7 +7,6 @@ using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 using CommonUtility;
 using Microsoft.VisualBasic.CompilerServices;
-using How.VID;
 
 namespace VideoConverter
 {

@@ -32,6 +32,16 @@ namespace VideoConverter
 			}
 		}
 
+		/// <summary>Counts down MAXVALUE seconds, then runs the chosen after-conversion task.</summary>
+		public FormScheduleTaskCountDown(AppSettings.FinishTask finishTask)
+		{
+			MAXVALUE = 30;
+			InitializeComponent();
+			FinishTask = finishTask;
+			SetForColor();
+			SetStateText();
+		}
+
 		[MethodImpl(MethodImplOptions.NoInlining)]
         private void SetForColor()
 		{
@@ -130,7 +140,7 @@ namespace VideoConverter
 			int iStart;
 			switch (this.FinishTask)
 			{
-				case AppSettings.FinishTask.ShutDown:
+				case AppSettings.FinishTask.Shutdown:
 					Caption = CommonUtility.LangHelper.GetLang("GlobalForm:FormScheduleTaskCountDown.Interface.I2", "计算机将会关机");
 					this.imgicon.Image = Resources.ScheduleShutdown;
 					break;
@@ -142,7 +152,7 @@ namespace VideoConverter
 					Caption = CommonUtility.LangHelper.GetLang("GlobalForm:FormScheduleTaskCountDown.Interface.I4", "计算机将会锁定");
 					this.imgicon.Image = Resources.ScheduleLock;
 					break;
-				case AppSettings.FinishTask.DoNothing:
+				case AppSettings.FinishTask.None:
 					Caption = CommonUtility.LangHelper.GetLang("GlobalForm:FormScheduleTaskCountDown.Interface.I1", "任务将执行完成");
 					this.imgicon.Image = Resources.ScheduleDone;
 					break;

@@ -438,7 +438,7 @@ namespace VideoConverter
             [MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.Synchronized)]
             set
             {
-                EventHandler value2 = new EventHandler(this.btnOk_Click);
+                EventHandler value2 = new EventHandler(this.btnOK_Click);
                 if (this.m_btnOK != null)
                 {
                     this.m_btnOK.Click -= value2;

@@ -35,11 +35,11 @@ namespace VideoConverter
                 if (string.Equals(CurProfile.Presets[0].Key, "base", System.StringComparison.OrdinalIgnoreCase))
                 {
                     var codecs = CodecInfo.Codecs.Where(w => !w.IsEncoder).Select(s => s.Name).ToArray();
-                    cmbVideoEnc.Items.AddRange(baseVideo.Select(w => w.Name).Where(s => codecs.Contains(s)).OrderBy(x => x, new NaturalStringComparer()).Cast<object>());
+                    cmbVideoEnc.Items.AddRange(baseVideo.Select(w => w.Name).Where(s => codecs.Contains(s)).OrderBy(x => x, new NumericStringComparer()).Cast<object>().ToArray());
                 }
                 else
                 {
-                    cmbVideoEnc.Items.AddRange(baseVideo.Select(w => w.Name).Where(s => s.Contains("CPU 编码")).OrderBy(x => x, new NaturalStringComparer()).Cast<object>());
+                    cmbVideoEnc.Items.AddRange(baseVideo.Select(w => w.Name).Where(s => s.Contains("CPU 编码")).OrderBy(x => x, new NumericStringComparer()).Cast<object>().ToArray());
                 }
             }
 
@@ -49,41 +49,45 @@ namespace VideoConverter
                 cmbVideoEnc.Items.Add(LanguageKey.DefaultItem);
 
             cmbResolution.Items.Add(LanguageKey.DefaultItem);
-            cmbResolution.Items.AddRange(Qdur9kR0MA.Cast<object>());
+            cmbResolution.Items.AddRange(resolutionList.Cast<object>().ToArray());
 
             cmbFrame.Items.Add(LanguageKey.DefaultItem);
-            cmbFrame.Items.AddRange(a47r6Kat6p.Cast<object>());
+            cmbFrame.Items.AddRange(frameRateList.Cast<object>().ToArray());
 
             cmbBitRate.Items.Add(LanguageKey.DefaultItem);
-            cmbBitRate.Items.AddRange(AXqrM6JmGL.Cast<object>());
+            cmbBitRate.Items.AddRange(bitRateList.Cast<object>().ToArray());
 
             if (baseProfile.Audios != null)
             {
                 ProfileAudio[] baseAudio = baseProfile.Audios;
-                cmbAudioEnc.Items.AddRange(baseAudio.Select(w => w.Name).Where(s => s.Contains("CPU 编码")).OrderBy(x => x, new NaturalStringComparer()).Cast<object>());
+                cmbAudioEnc.Items.AddRange(baseAudio.Select(w => w.Name).Where(s => s.Contains("CPU 编码")).OrderBy(x => x, new NumericStringComparer()).Cast<object>().ToArray());
             }
 
             if (cmbAudioEnc.Items.Count <= 0)
                 cmbAudioEnc.Items.Add(LanguageKey.DefaultItem);
 
             cmbChannel.Items.Add(LanguageKey.DefaultItem);
-            cmbChannel.Items.AddRange(eVWrOCMrGC.Cast<object>());
+            cmbChannel.Items.AddRange(channelList.Cast<object>().ToArray());
 
             cmbSampleRate.Items.Add(LanguageKey.DefaultItem);
-            cmbSampleRate.Items.AddRange(GZpr7csoSg.Cast<object>());
+            cmbSampleRate.Items.AddRange(sampleRateList.Cast<object>().ToArray());
 
             cmbAudioBitRate.Items.Add(LanguageKey.DefaultItem);
-            cmbAudioBitRate.Items.AddRange(mfSrYMNWuQ.Cast<object>());
+            cmbAudioBitRate.Items.AddRange(audioBitRateList.Cast<object>().ToArray());
+
+            // Each list starts on its first item; OnLoad then selects the preset's own values.
+            foreach (var combo in new[] { cmbVideoEnc, cmbResolution, cmbFrame, cmbBitRate, cmbAudioEnc, cmbChannel, cmbSampleRate, cmbAudioBitRate })
+                combo.SelectedIndex = 0;
         }
 
         protected override void OnFormClosed(System.Windows.Forms.FormClosedEventArgs e)
         {
-            // Splits a resolution such as "1280×720" into "1280" and "720". For the default item
+            // Splits a resolution such as "1280x720" into "1280" and "720". For the default item
             // the parts are not read, because Width and Height then come from the current preset.
-            var WH = cmbResolution.SelectedItem.ToStr().Split(new string[] { "×" }, System.StringSplitOptions.RemoveEmptyEntries);
-            // Quality is 1 when both buttons are enabled, 0 when only the high-quality button is
-            // enabled, and -1 when the high-quality button is disabled.
-            Quality = btnHigheQ.Enabled ? (btnStandard.Enabled ? 1 : 0) : -1;
+            var WH = cmbResolution.SelectedItem.ToStr().Split(new string[] { "x" }, System.StringSplitOptions.RemoveEmptyEntries);
+            // The disabled button marks the chosen mode, as OnLoad reads it back: high quality is
+            // 1, standard 0, and custom (both buttons enabled) -1, the custom bitrate.
+            Quality = btnHigheQ.Enabled ? (btnStandard.Enabled ? -1 : 0) : 1;
 
             // The result is built on a copy of the current profile, and its single preset gets a
             // new Guid and the key "Temp".

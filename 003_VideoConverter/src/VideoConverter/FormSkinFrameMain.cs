@@ -61,6 +61,17 @@ namespace VideoConverter
 		private bool autoDisableMask;
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
+		public FormSkinFrameMain()
+		{
+			// The header buttons sit 14 pixels down, 20 pixels apart and 20 pixels in from the right.
+			buttonTop = 14;
+			buttonRightMargin = 20;
+			buttonSpacing = 20;
+			disableMask = new FormDisableMask();
+			InitializeComponent();
+		}
+
+		[MethodImpl(MethodImplOptions.NoInlining)]
 		[DebuggerNonUserCode()]
 		protected override void Dispose(bool disposing)
 		{

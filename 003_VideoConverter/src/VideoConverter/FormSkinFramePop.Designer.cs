@@ -1,7 +1,7 @@
 namespace VideoConverter
 {
     [global::Microsoft.VisualBasic.CompilerServices.DesignerGenerated()]
-    public class FormSkinFramePop : global::AppCore.FormSkinFrame, global::System.ComponentModel.INotifyPropertyChanged
+    public class FormSkinFramePop : FormSkinFrame, global::System.ComponentModel.INotifyPropertyChanged
     {
         private global::System.ComponentModel.IContainer components;
         private global::System.Drawing.Color headerColor;
@@ -27,6 +27,11 @@ namespace VideoConverter
             buttonRightMargin = 12;
             buttonTop = 12;
             buttonSpacing = 12;
+        }
+
+        public FormSkinFramePop()
+        {
+            InitializeComponent();
         }
 
         //Form 重写 Dispose，以清理组件列表。

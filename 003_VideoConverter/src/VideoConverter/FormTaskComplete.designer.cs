@@ -1,7 +1,6 @@
 using System.CodeDom.Compiler;
 using System.Diagnostics;
 using System.Diagnostics.CodeAnalysis;
-using ucForms;
 using System.Resources;
 using Microsoft.Win32;
 using System.Windows.Forms;

@@ -53,7 +53,7 @@ namespace VideoConverter
             }
             // Video info is read off the UI thread, and VideoInfoLoaded then runs back on the UI
             // context so it can touch controls.
-            Task.Factory.StartNew<bool>(new Func<bool>(this.LoadVideoInfo)).ContinueWith(new Action<Task<bool>>(this.VideoInfoLoaded), TaskScheduler.FromCurrentSynchronizationContext());
+            Task.Factory.StartNew<bool>(new Func<bool>(this.WaitPlayerReady)).ContinueWith(new Action<Task<bool>>(this.OnVideoOpened), TaskScheduler.FromCurrentSynchronizationContext());
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -76,7 +76,7 @@ namespace VideoConverter
             {
                 if (this.ClipRT == null)
                 {
-                    this.ClipRT = clipRange => new ClipTime { start_time = clipRange.Left, clip_duration = clipRange.Right - clipRange.Left };
+                    this.ClipRT = RangeToClipTime;
                 }
                 this.GetCurVideoFileInfo().clip_time_list = this.tbProgressBar.ClipRanges.Select(this.ClipRT).ToList<ClipTime>();
             }
@@ -84,7 +84,7 @@ namespace VideoConverter
             {
                 if (this.ClipTRT == null)
                 {
-                    this.ClipTRT = (times, clipRange) => times.EndWith<ClipTime>(new ClipTime[] { new ClipTime { start_time = clipRange.Left, clip_duration = clipRange.Right - clipRange.Left } }).ToArray<ClipTime>();
+                    this.ClipTRT = AddCutToSegments;
                 }
                 // In delete mode each range closes the open clip and starts the next one: the last
                 // element's start_time becomes the range's Left and its clip_duration becomes Left
@@ -219,13 +219,13 @@ namespace VideoConverter
             if (box.Checked)
             {
                 box.Tag = -2;
-                class2.VideoPlayProgressEvent += new VideoProgressEventHandler(this.OnVideoPlayProgress);
+                class2.VideoPlayProgressEvent += new VideoProgressEventHandler(this.picPlayer_onProgressChanged);
                 this.picPlayer.UpdatePlayState(true);
             }
             else
             {
                 this.picPlayer.UpdatePlayState(false);
-                class2.VideoPlayProgressEvent -= new VideoProgressEventHandler(this.OnVideoPlayProgress);
+                class2.VideoPlayProgressEvent -= new VideoProgressEventHandler(this.picPlayer_onProgressChanged);
                 box.Tag = -2;
             }
         }

@@ -9,11 +9,9 @@ using System.Linq;
 using System.Threading;
 using System.Threading.Tasks;
 using System.Windows.Forms;
-using FrameworkControl;
 
 namespace VideoConverter
 {
-    using COMUtility;
     using Microsoft.VisualBasic;
     using Microsoft.VisualBasic.CompilerServices;
 
@@ -34,7 +32,7 @@ namespace VideoConverter
                     return;
 
                 if (ConvertTask.IsTrimKeep)
-                    tbProgressBar.ClipRanges.AddRange(task.clip_time_list.Select(x => new ClipRange { Left = x.Left, Right = x.Right }));
+                    tbProgressBar.ClipRanges.AddRange(task.clip_time_list.Select(ClipTimeToRange));
                 else
                 {
                     //反向剪切片段
@@ -42,17 +40,12 @@ namespace VideoConverter
                     var list = task.clip_time_list;
                     // This turns the clips into the gaps between them. Each clip closes the open
                     // gap at its Left and opens a new one at its Right. For example, with low 0
-                    // and clips [10,20] and [30,40], the result is [0,10], [20,30] and [40,40].
-                    var ans = list.Aggregate(c, (left, right) =>
-                    {
-                        return left.SkipLast(1).EndWith(
-                          new ClipRange { Left = left.Last().Left, Right = right.Left },
-                          new ClipRange { Left = right.Right, Right = right.Right }).ToArray();
-                    });
+                    // and clips [10,20] and [30,40], the result is [0,10], [20,30] and an open gap at 40.
+                    var ans = list.Aggregate(c, AddSegmentToRanges);
 
                     if (ans.Length != 0)
                     {
-                        // The trailing placeholder starts at the last clip's Right. It is
+                        // The trailing open gap starts at the last clip's Right. It is
                         // stretched to MaxValue, or dropped when it already reaches the end. With
                         // max 100 the example above ends with [40,100].
                         var last = ans.Last().Left;
@@ -181,7 +174,7 @@ namespace VideoConverter
             VolumeAmend.Close(picPlayer);
             GC.Collect();
             if (DialogResult == DialogResult.OK)
-                ApplyTrim();
+                TrimRangesToClips();
             base.OnFormClosed(e);
         }
 

@@ -1,9 +1,39 @@
 using Framework.Controls;
+using Framework.Helper;
 using VideoConverter.Controls;
+using VideoConverter.Controls.Custom;
 
 namespace VideoConverter
 {
     public partial class FormTrim : FormSkinFramePop
     {
+        public FormTrim(TaskItem task)
+        {
+            ConvertTask = task;
+            MediaConvertTask = task.Task.DeepClone<AssemConverter.Media.FFMpeg.ConvertTask>();
+            QC1ksNUdvP = task.IsTrimKeep;
+            InitializeComponent();
+            tbProgressBar.IsKeepSections = QC1ksNUdvP;
+            InitForm();
+        }
+
+        // Shown after the trim labels; the labels are plain text.
+        private const string HtmlGrayEnd = "";
+
+        // True keeps the ranges, false cuts them out (the trim preference).
+        private bool QC1ksNUdvP;
+
+        // Set while ShowTask rebuilds the ranges, so the spinners do not write back.
+        private bool HwMkGIw3vU;
+
+        private AssemConverter.Media.FFMpeg.ConvertTask GetCurVideoFileInfo()
+        {
+            return MediaConvertTask;
+        }
+
+        private void EnableUpDown(UpDownBoxTime box, bool enabled)
+        {
+            box.Enabled = enabled;
+        }
     }
 }

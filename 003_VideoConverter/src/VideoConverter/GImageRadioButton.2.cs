@@ -15,7 +15,7 @@ namespace VideoConverter
 		{
 			// The radio colours start Empty and are then set through their properties below, so
 			// the constructor ends with Black on Transparent.
-			this.uTRNRHYaMd = Color.FromArgb(51, 161, 224);
+			this._checkedColor = Color.FromArgb(51, 161, 224);
 			this.yD2Nerc99y = Color.Empty;
 			this.hJHNp20sfQ = Color.Empty;
 			this.AcceptReturn = true;
@@ -56,6 +56,9 @@ namespace VideoConverter
 			base.Leave += this.gh;
 			base.TextChanged += value;
 			base.Paint += this.gi;
+			base.MouseEnter += this.HandleMouseEnter;
+			base.MouseDown += this.HandleMouseDown;
+			base.EnabledChanged += this.HandleEnabledChanged;
 		}
 
 		public Image DownImage

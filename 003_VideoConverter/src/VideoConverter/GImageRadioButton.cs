@@ -59,9 +59,10 @@ namespace VideoConverter
 				// no other thread replaced the field meanwhile; otherwise retry with the newer
 				// value. Duplicate handlers are kept and each runs.
 				EventHandler _disabledChangedEventHandler = this._disabledChanged;
+				EventHandler _disabledChangedEventHandler_Assumed;
 				do
 				{
-					EventHandler _disabledChangedEventHandler_Assumed = _disabledChangedEventHandler;
+					_disabledChangedEventHandler_Assumed = _disabledChangedEventHandler;
 					EventHandler value2 = (EventHandler)Delegate.Combine(_disabledChangedEventHandler_Assumed, value);
 					_disabledChangedEventHandler = Interlocked.CompareExchange<EventHandler>(ref this._disabledChanged, value2, _disabledChangedEventHandler_Assumed);
 				}
@@ -73,9 +74,10 @@ namespace VideoConverter
 				// Same compare-and-retry loop as add; removing a handler that was never added
 				// leaves the list unchanged.
 				EventHandler _disabledChangedEventHandler = this._disabledChanged;
+				EventHandler _disabledChangedEventHandler_Assumed;
 				do
 				{
-					EventHandler _disabledChangedEventHandler_Assumed = _disabledChangedEventHandler;
+					_disabledChangedEventHandler_Assumed = _disabledChangedEventHandler;
 					EventHandler value2 = (EventHandler)Delegate.Remove(_disabledChangedEventHandler_Assumed, value);
 					_disabledChangedEventHandler = Interlocked.CompareExchange<EventHandler>(ref this._disabledChanged, value2, _disabledChangedEventHandler_Assumed);
 				}

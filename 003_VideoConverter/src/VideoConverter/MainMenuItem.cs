@@ -5,7 +5,7 @@ using System.Drawing;
 using System.Windows.Forms;
 using CommonUtility;
 using Microsoft.VisualBasic.CompilerServices;
-using VideoConverter.lluGSQ4VVZC4MXxa9gT;
+using lluGSQ4VVZC4MXxa9gT;
 
 namespace VideoConverter
 {

@@ -1,5 +1,5 @@
 using CommonUtility;
-using Languages;
+using Languages = LanguageResources;
 
 using System;
 using System.IO;
@@ -13,6 +13,7 @@ using System.Collections.Generic;
 using System.Runtime.CompilerServices;
 
 using Framework.Extension;
+using VideoConverter.Controls;
 
 namespace VideoConverter
 {

@@ -1,5 +1,7 @@
+global using ProjectInfoManger = CommonUtility.ProjectInfoManger;
 using CommonUtility;
 using log4net;
+using log4net.Config;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using System;
@@ -57,6 +59,41 @@ internal sealed class StartupModule
 		{
 			mainForm = value;
 		}
+	}
+
+	[STAThread]
+	public static void Main()
+	{
+		Start();
+		RunMainForm(MainForm = FormMain.Instance);
+		Initialization.UnInitialize();
+		AppSettings.Save();
+		SingleInstance.ReleaseMutex();
+	}
+
+	/// <summary>
+	/// Everything Main does before the main window runs: logging, error handlers, styles, the
+	/// command line, the product's identity, settings, the single-instance check and the modules.
+	/// </summary>
+	internal static void Start()
+	{
+		// log4net.config writes the log file into the folder this variable names.
+		SetEnvironmentVariable("VIDEOCONVERTER_LOG_DIR", GetFullName(GetParentDirectory(GetUserAppDataPath())));
+		XmlConfigurator.Configure(new FileInfo(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "log4net.config")));
+		logger = (ILog)GetLogger(nameof(StartupModule));
+		SetUnhandledExceptionMode(UnhandledExceptionMode.CatchException);
+		AddThreadExceptionHandler(new ThreadExceptionEventHandler(OnThreadException));
+		((AppDomain)GetCurrentDomain()).UnhandledException += OnUnhandledException;
+		TaskScheduler.UnobservedTaskException += OnUnobservedTaskException;
+		LogStartup(logger);
+		EnableVisualStyles();
+		SetCompatibleTextRendering(false);
+		HandleCommandLineArgs(GetCommandLineArgs(), logger);
+		// Config and AppSettings build their paths from the product's identity, so it comes first.
+		InitAppInfo(default, ProjectInfoManger.Products.AppNameEnum.VideoConverterUltimate, Application.CompanyName, "license.ini");
+		AppSettings.Load();
+		StartSingleInstanceCheck();
+		Initialization.Initialize();
 	}
 
 	private static void CheckSingleInstance()
@@ -361,11 +398,6 @@ internal sealed class StartupModule
 		Application.SetCompatibleTextRenderingDefault(a);
 	}
 
-	internal static void InitializeDependencies()
-	{
-		LibraryBootstrap.RuntimeInitializer.Initialize();
-	}
-
 	internal static object GetCommandLineArgs()
 	{
 		return Environment.GetCommandLineArgs();
@@ -379,11 +411,6 @@ internal sealed class StartupModule
 	internal static void InitAppInfo(ProjectInfoManger.Companys.enumDomainsID a, ProjectInfoManger.Products.AppNameEnum e, object g, object h)
 	{
 		ProjectInfoManger.AppInfo.Init(a, e, (string)g, (string)h);
-	}
-
-	internal static void InitializeProjectCore()
-	{
-		ApplicationLauncher.StartupHelper.Run();
 	}
 
 	internal static void StartSingleInstanceCheck()

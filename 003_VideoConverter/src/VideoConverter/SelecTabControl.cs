@@ -30,6 +30,16 @@ namespace VideoConverter
 			}
 		}
 
+		/// <summary>
+		/// While set, a click raises no TSelected.
+		/// </summary>
+		public bool SuspendTeSelected { get; set; }
+
+		/// <summary>
+		/// Raised when the user clicks the tile to select it.
+		/// </summary>
+		public event EventHandler TSelected;
+
 		public bool IsHovered
 		{
 			get { return isHovered; }
@@ -38,6 +48,15 @@ namespace VideoConverter
 		protected virtual void OnIsSelectedChanged()
 		{
 			Invalidate();
+		}
+
+		protected override void OnClick(EventArgs e)
+		{
+			base.OnClick(e);
+			if (!SuspendTeSelected)
+			{
+				TSelected?.Invoke(this, e);
+			}
 		}
 
 		protected override void OnMouseEnter(EventArgs e)

@@ -105,8 +105,8 @@ namespace VideoConverter
         static TabPageTile()
         {
             TabPageTile.IconSize = new Size(16, 16);
-            TabPageTile.TextBrush = new SolidBrush(Style.TabTextColor());
-            TabPageTile.HoverTextBrush = new SolidBrush(Style.TabTextHoverColor());
+            TabPageTile.TextBrush = new SolidBrush(AppColors.ProgramWindowBrush);
+            TabPageTile.HoverTextBrush = new SolidBrush(AppColors.LightSidbarColor);
             TabPageTile.SelectedTextBrush = new SolidBrush(Color.FromArgb(249, 116, 95));
             TabPageTile.TitleFormat = new StringFormat(StringFormatFlags.NoWrap | StringFormatFlags.NoClip)
             {

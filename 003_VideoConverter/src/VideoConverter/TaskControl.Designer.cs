@@ -234,7 +234,6 @@ namespace VideoConverter
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public TaskControl()
 		{
-			TaskControl.PrepareControl(this);
 			this.headerHeight = 36;
 			this.title = "";
 			this.hoverIndex = -1;
@@ -357,7 +356,7 @@ namespace VideoConverter
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		public void SaveSelectedItem()
 		{
-			if (Enum.IsDefined(typeof(FinishTask), this.hoverIndex))
+			if (Enum.IsDefined(typeof(AppSettings.FinishTask), this.hoverIndex))
 			{
 				AppSettings.ConvertFinishTask = this.hoverIndex;
 			}

@@ -7,11 +7,10 @@ using System.IO;
 using System.Threading;
 using VideoConverter.ProfileManager;
 using Framework.SystemEx;
-using Framework.Forms;
 using System.Runtime.CompilerServices;
 using AssemConverter.Media.FFMpeg;
 using Framework.Helper;
-using Framework.Helper.Command;
+using Framework.Extension;
 using log4net;
 
 namespace VideoConverter
@@ -68,9 +67,11 @@ namespace VideoConverter
                 tmpDir = dir;
             }
             var fGuid = Guid.NewGuid();
-            // The 32-hex-digit GUID prefix keeps each attempt's temp file unique, so a stopped or
-            // failed run cannot overwrite another job's file or the previous result.
-            Task.out_file = Path.Combine(tmpDir, fGuid.ToString("N") + Task.out_fname);
+            // The 32-hex-digit GUID name keeps each attempt's temp file unique, so a stopped or
+            // failed run cannot overwrite another job's file or the previous result. out_fname is
+            // the output extension ("mp4"); ffmpeg picks the container from it.
+            string ext = "." + Task.out_fname.TrimStart('.');
+            Task.out_file = Path.Combine(tmpDir, fGuid.ToString("N") + ext);
 
             var convertResult = -1;
             try
@@ -114,10 +115,10 @@ namespace VideoConverter
             videoConvert.VideoConvertProgressEvent -= handler;
             videoConvert = null;
 
-            // The converter writes to a GUID-prefixed temp name so concurrent jobs and an existing
+            // The converter writes to a GUID-named temp file so concurrent jobs and an existing
             // output never collide; only this final move gives the file its real name in the
-            // output folder.
-            var destFile = Path.Combine(dir, Task.out_fname);
+            // output folder: the source's name with the output extension, numbered when taken.
+            var destFile = PathExt.GetValidPath(dir, Path.GetFileNameWithoutExtension(FileInfo.Name), ext, null);
             var newOutFile = new FileInfo(Task.out_file);
             // A stopped job leaves only a partial file, so it is deleted and never published,
             // whatever the converter returned.
@@ -148,9 +149,8 @@ namespace VideoConverter
             }
             try
             {
-                // MoveTo fails if the destination already exists or is on another volume; the
-                // fallback copy with overwrite covers both cases, and the temp file is removed
-                // only after the copy succeeds.
+                // MoveTo fails if the destination is on another volume; the fallback copy covers
+                // it, and the temp file is removed only after the copy succeeds.
                 newOutFile.MoveTo(destFile);
             }
             catch (Exception)
@@ -309,7 +309,7 @@ namespace VideoConverter
                 });
             inProfile.Subtitles = (!Task.subList.IsCollectionNullOrEmpty() ? new ProfileSubtitle[]
                 {
-                    new ProfileSubtitle(null)
+                    new ProfileSubtitle((ProfileManager.SubtitleInfo)null)
                     {
                         StreamInfos = Task.subList.Select(s => (ProfileManager.StreamInfo)s).ToArray()
                     }

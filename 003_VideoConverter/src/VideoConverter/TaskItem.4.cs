@@ -14,9 +14,7 @@ using System.Threading;
 using System.Windows.Forms;
 using CommonUtility;
 using Framework;
-using Framework.AppHelper;
 using VideoConverter.Properties;
-using Utils.WinAPI.GDIPlus;
 using System.IO;
 using log4net;
 
@@ -72,7 +70,7 @@ namespace VideoConverter
                     var watermarks = WatermarksSource.OfType<Watermark>().ToArray();
                     // An overlay is built when the copy is unregistered, even if no watermark is
                     // visible, so that the trial logo can be drawn.
-                    if (!CommonUtility.ProjectInfoManger.AppInfo.IsRegister || watermarks.Any(w => w.Visible))
+                    if (!CommonUtility.ProjectInfoManger.AppInfo.IsRegister || watermarks.Any(w => w.Enabled))
                     {
                         try
                         {
@@ -90,7 +88,7 @@ namespace VideoConverter
                                     graphics.PixelOffsetMode = PixelOffsetMode.Half;
                                     // Reverse order makes the first watermark in the source draw
                                     // last, so it ends up on top.
-                                    watermarks.Where(w => w.Visible).Reverse().ForEach(w =>
+                                    watermarks.Where(w => w.Enabled).Reverse().ForEach(w =>
                                     {
                                         w.DrawWatermark(graphics, rect);
                                     });

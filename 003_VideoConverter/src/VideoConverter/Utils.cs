@@ -10,7 +10,7 @@ namespace VideoConverter
     using System.Windows.Forms;
     using CommonUtility;
 
-    public class Utils
+    public partial class Utils
     {
         [MethodImpl(MethodImplOptions.NoInlining)]
         public Utils()

@@ -1,4 +1,3 @@
-using AssemConverter.Model;
 using Framework;
 using Framework.Component;
 using Framework.Extension;
@@ -24,7 +23,7 @@ namespace VideoConverter
 			// With no task the caption is empty instead of failing on the file name.
 			if (this.ConvertTask != null)
 			{
-				title = GetFileName(this.ConvertTask.Task.in_file);
+				title = System.IO.Path.GetFileName(this.ConvertTask.Task.in_file);
 			}
 			else
 			{
@@ -124,7 +123,7 @@ namespace VideoConverter
 			// This profile locks all editing. The crop page is chosen for display, but the whole
 			// TabControl is disabled, so nothing can be changed. The name match is ordinal and
 			// ignores case.
-			if (string.Equals(DecodeString(10572), Singleton<ConverterManager>.Instance.CurProfile.Name, StringComparison.OrdinalIgnoreCase))
+			if (string.Equals(DecodeString(10572), ConverterManager.Instance.CurProfile.Name, StringComparison.OrdinalIgnoreCase))
 			{
 				this.btnCrop.Enabled = false;
 				this.btnRotate.Enabled = false;

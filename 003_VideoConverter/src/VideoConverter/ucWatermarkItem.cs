@@ -11,7 +11,7 @@ namespace VideoConverter
     using VideoConverter.Controls;
     using VideoConverter.Properties;
 
-    internal class ucWatermarkItem : UserControl, INotifyPropertyChanged
+    internal class ucWatermarkItem : UserControl, INotifyPropertyChanged, IModalPanelBase
     {
         private const string FontTipKey = "WatermarkItem.ChangeFont";
         private const string FontTipDefault = "Change font";
@@ -131,6 +131,18 @@ namespace VideoConverter
             set
             {
                 this.watermark = value;
+            }
+        }
+
+        public object LayoutData =>
+            this.Watermark;
+
+        /// <summary>Opens the row for typing: it is selected and its text box takes the focus.</summary>
+        public void SetModalVisible(bool visible)
+        {
+            if (visible)
+            {
+                this.SelectItem(true);
             }
         }
 

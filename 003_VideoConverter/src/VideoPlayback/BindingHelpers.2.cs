@@ -173,7 +173,7 @@ namespace VideoPlayback
 
         internal static void EnqueueConvertTask(object viewModel, object task)
         {
-            ((MediaPlayerViewModel)viewModel).EnqueueConvertTask((ConvertTask)task);
+            ((MediaPlayerViewModel)viewModel).SubmitTask((ConvertTask)task);
         }
 
         internal static void SetTaskItem(object viewModel, object item)
@@ -183,7 +183,7 @@ namespace VideoPlayback
 
         internal static object GetSubscriptionSource(object viewModel)
         {
-            return ((MediaPlayerViewModel)viewModel).GetSubscriptionSource();
+            return ((MediaPlayerViewModel)viewModel).GetTaskItem();
         }
 
         internal static object GetDirectoryValue(object viewModel)

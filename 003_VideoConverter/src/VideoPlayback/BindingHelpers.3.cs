@@ -176,9 +176,9 @@ namespace VideoPlayback
                                 ((BindingSource)this.GetWatermarkForm().WatermarksSource.DataSource).PositionChanged-=new EventHandler(this.OnBindingSourceChanged);
                             }
                             this.SetCurrentTask(null);
-                            // SetProgressValue is called here rather than the Progress setter,
+                            // UpdateProgress is called here rather than the Progress setter,
                             // because the setter would also seek the player that was just stopped.
-                            this.SetProgressValue(TimeSpan.Zero);
+                            this.UpdateProgress(TimeSpan.Zero);
                             this.hasStarted=false;
                             this.GetWatermarkForm().Hide();
                         }
@@ -238,7 +238,7 @@ namespace VideoPlayback
                 {
                     // The player is only told to seek when the stored value actually changed, and
                     // only if a player is attached.
-                    if(this.SetProgressValue(value))
+                    if(this.UpdateProgress(value))
                     {
                         VideoPlayClass currentPlayer=GetPlayer();
                         if(currentPlayer is object)

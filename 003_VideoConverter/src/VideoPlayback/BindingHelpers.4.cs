@@ -78,7 +78,7 @@ namespace VideoPlayback
                 if (!string.Equals(handle.HostControl.Name, "NONAME", StringComparison.OrdinalIgnoreCase))
                     return;
 
-                Observable.FromEventPattern(handle.SubscribeVisibleChanged, handle.UnsubscribeVisibleChanged)
+                Observable.FromEventPattern<EventHandler, EventArgs>(handle.SubscribeVisibleChanged, handle.UnsubscribeVisibleChanged)
                     .Select(CallbackCache.Instance.IsControlVisible)
                     .Subscribe(SetVisible, token);
             }

@@ -46,7 +46,7 @@ namespace VideoPlayback
                 // zero never moves the position out of range.
                 double dProgress = MathExt.Clamp(a.currentTime, 0d, dDuration);
                 Duration = TimeSpan.FromSeconds(dDuration);
-                SetPosition(TimeSpan.FromSeconds(dProgress));
+                UpdateProgress(TimeSpan.FromSeconds(dProgress));
 
                 // End-of-clip handling runs only on TASK_FINISH with a live player.
                 if (GetPlayer() == null || a.taskstate != Taskstate.TASK_FINISH)

@@ -93,7 +93,7 @@ namespace VideoPlayback
                 // MinimumPosition; e.g. a minimum of 2 s turns null or 1 s into 2000 ms.
                 // Convert.ToInt32 throws OverflowException for spans beyond about 24.8 days of
                 // milliseconds.
-                args.Value = Convert.ToInt32(Extension.MathExt.Clamp((TimeSpan?)args.Value ?? MinimumPosition, MinimumPosition, TimeSpan.MaxValue).TotalMilliseconds);
+                args.Value = Convert.ToInt32(MathExt.Clamp((TimeSpan?)args.Value ?? MinimumPosition, MinimumPosition, TimeSpan.MaxValue).TotalMilliseconds);
             }
         }
 
@@ -173,14 +173,14 @@ namespace VideoPlayback
             {
                 // Null and negative spans become 0; e.g. 1.5 s gives 1500. Spans above
                 // Int32.MaxValue milliseconds make Convert.ToInt32 throw.
-                args.Value = Convert.ToInt32(Extension.MathExt.Clamp((TimeSpan?)args.Value ?? TimeSpan.Zero, TimeSpan.Zero, TimeSpan.MaxValue).TotalMilliseconds);
+                args.Value = Convert.ToInt32(MathExt.Clamp((TimeSpan?)args.Value ?? TimeSpan.Zero, TimeSpan.Zero, TimeSpan.MaxValue).TotalMilliseconds);
             }
 
             internal void NormalizeMillisecondsValue(object sender, ConvertEventArgs args)
             {
                 // Convert.ToInt32 throws for null or non-numeric values and for numbers outside
                 // the Int32 range; negative milliseconds are raised to TimeSpan.Zero.
-                args.Value = Extension.MathExt.Clamp(TimeSpan.FromMilliseconds(Convert.ToInt32(args.Value)), TimeSpan.Zero, TimeSpan.MaxValue);
+                args.Value = MathExt.Clamp(TimeSpan.FromMilliseconds(Convert.ToInt32(args.Value)), TimeSpan.Zero, TimeSpan.MaxValue);
             }
 
             internal bool IsTrackedPropertyChange(EventPattern<PropertyChangedEventArgs> pattern)

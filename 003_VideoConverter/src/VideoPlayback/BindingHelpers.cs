@@ -25,7 +25,7 @@ namespace VideoPlayback
         static readonly ConcurrentDictionary<PictureKey, MediaPlayerViewModel> StateByPictureBox = new ConcurrentDictionary<PictureKey, MediaPlayerViewModel>();
 
         static readonly object SyncGate = new AutoResetEvent(true);
-        static readonly object SyncRoot = GetLogger(GetTypeFromHandle(ResolveTypeHandle(33554628)));
+        static readonly object SyncRoot = GetLogger(GetTypeFromHandle(typeof(BindingHelpers).TypeHandle));
 
         public static object DefaultState;
         public static Action<PictureKey> OnKeyRemoved;

@@ -1,5 +1,4 @@
 using Framework;
-using Framework.Control;
 using Framework.Extension;
 using Microsoft.VisualBasic.CompilerServices;
 using System;
@@ -487,20 +486,6 @@ namespace VideoConverter.Controls
                 result = base.GetImage();
             }
             return result;
-        }
-
-        internal override LayoutData GetLayoutData(string text = null)
-        {
-            var args = LayoutOptions.CommonLayout(this, text);
-            // The extra pixel leaves room around the border. The checked context throws if
-            // BorderThickness is int.MaxValue, rather than wrapping to a negative size.
-            args.BorderSize = checked(BorderThickness + 1);
-            args.PaddingSize = 1;
-            args.HintTextUp = false;
-            args.TextOffset = true;
-            // Shadowed text is used only when Windows high-contrast mode is on.
-            args.ShadowedText = SystemInformation.HighContrast;
-            return args.Layout();
         }
 
         /// <summary>

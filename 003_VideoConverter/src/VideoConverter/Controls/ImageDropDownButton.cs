@@ -10,7 +10,6 @@ using System.Windows.Forms;
 
 using Framework;
 using Framework.Extension;
-using Framework.Localization;
 
 using Environment = System.Environment;
 
@@ -597,17 +596,5 @@ namespace VideoConverter.Controls {
 			return Convert.ToInt32(DropDownButtonWidth <= 0 ? size.Width / 3f : DropDownButtonWidth);
 		}
 
-		internal override LayoutData GetLayoutData(string text = null) {
-			var args = LayoutOptions.Create(this, text);
-			args.StackBorderWidth = BorderThickness + 1;
-			args.StackCount = 1;
-			args.GrowFromFormSize = false;
-			args.CheckTextExtent = true;
-			args.HighContrast = SystemInformation.HighContrast;
-			// Reserves the drop-down width on the right so laid-out text never runs under the
-			// arrow.
-			args.StackBorderPadding = new Padding(0, 0, DropDownButtonWidth <= 0 ? 0 : Convert.ToInt32(DropDownButtonWidth), 0);
-			return args.Layout();
-		}
 	}
 }

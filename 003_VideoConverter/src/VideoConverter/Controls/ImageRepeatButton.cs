@@ -8,9 +8,7 @@ using System.Reactive.Subjects;
 using System.Reactive.Disposables;
 using System.Windows.Forms;
 using Framework;
-using Framework.WinForms;
 using Framework.Extension;
-using Framework.WinForms.Controls;
 
 namespace VideoConverter.Controls
 {

@@ -26,6 +26,16 @@ namespace VideoConverter.Controls
         private Image normalBackgroundImageMuted;
         private Image normalImageMuted;
 
+        public ImageVolumeButton()
+        {
+            volumeTrackBar = new VolumeVertical();
+            volume = volumeTrackBar.VolumeValue;
+            volumeTrackBar.VisibleChanged += OnVolumeTrackBarVisibleChanged;
+            volumeTrackBar.VolumeValueChanged += OnVolumeTrackBarVolumeChanged;
+            DropDownForm = volumeTrackBar;
+            ShowAsForm = true;
+        }
+
         public Image DisableBackgroundImageMuted
         {
             [MethodImpl(MethodImplOptions.NoInlining)]
@@ -296,7 +306,7 @@ namespace VideoConverter.Layout
         internal Rectangle Rect8;
 
         [MethodImpl(MethodImplOptions.NoInlining)]
-        internal ItemLayout(ICZfYpY4HqHtUqRL9T.OSOC4UOhdXp02lZHkP owner)
+        internal ItemLayout(object owner)
         {
             Owner = owner;
         }

@@ -17,6 +17,17 @@ namespace VideoConverter.ListWatermarkStyle
         private Color _backColor;
         private Color _backColorWhenEmpty;
 
+        public ImageFlowLayoutPanelStartPage()
+        {
+            Layout += flp_Layout;
+            ControlAdded += flp_ControlAdded;
+            ControlRemoved += flp_ControlRemoved;
+            SizeChanged += flp_SizeChanged;
+            Scroll += flp_Scroll;
+            MouseEnter += flp_MouseEnter;
+            HandleCreated += flp_HandleCreated;
+        }
+
         /// <summary>
         /// Hides Control.BackColor: setting it only stores the value, and base.BackColor is applied
         /// later by the added, removed and handle-created handlers.

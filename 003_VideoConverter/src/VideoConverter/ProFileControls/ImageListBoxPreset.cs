@@ -15,6 +15,10 @@ namespace VideoConverter.ProFileControls {
     public class ImageListBoxPreset : ImageListBox {
         Profile _Profile;
 
+        public ImageListBoxPreset() {
+            this.DrawItem += ImageListBoxPreset_DrawItem;
+        }
+
         public Profile Item {
             get { return _Profile; }
             set {

@@ -47,6 +47,13 @@ public class ImageListBoxProfile : ImageListBox
 	{
 	}
 
+	public ImageListBoxProfile()
+	{
+		DrawItem += ImageListBoxProfile_DrawItem;
+		MouseMove += ImageListBoxProfile_MouseMove;
+		MouseClick += ImageListBoxProfile_MouseClick;
+	}
+
 	private static Dictionary<string, string> GetProfileTipInfo()
 	{
 		return null;

@@ -22,6 +22,9 @@ namespace VideoConverter.ProfileManager
     [XmlAttribute]
     public string FK;
 
+    [XmlAttribute]
+    public bool IsEncoder;
+
     [XmlText]
     public string Value;
 

@@ -1,3 +1,4 @@
+using System.IO;
 using Microsoft.VisualBasic.CompilerServices;
 
 namespace VideoConverter.ProfileManager
@@ -41,13 +42,14 @@ namespace VideoConverter.ProfileManager
 		}
 
 		/// <summary>
-		/// Resets both profile and charset to the user's documents folder, discarding any values
-		/// assigned since.
+		/// Resets both profile and charset to the profile data document built into the program
+		/// (Resources/Profiles.xml), discarding any values assigned since.
 		/// </summary>
 		public static void Refresh()
 		{
-			profile = (string) Applicationx.MyDocuments;
-			charset = (string) Applicationx.MyDocuments;
+			using (var reader = new StreamReader(typeof(Documents).Assembly.GetManifestResourceStream("VideoConverter.Resources.Profiles.xml")))
+				profile = reader.ReadToEnd();
+			charset = profile;
 		}
 	}
 }

@@ -1,7 +1,6 @@
 using System;
 using AssemConverter.Media;
 using AssemConverter.Media.FFMpeg;
-using AssemConverter.Media.MediaInfo;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 

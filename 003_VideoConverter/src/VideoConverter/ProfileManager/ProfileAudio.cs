@@ -13,6 +13,7 @@ namespace VideoConverter.ProfileManager
         [XmlAttribute] public string BitRate;
         [XmlAttribute] public string Channels;
         [XmlAttribute] public string Codec;
+        [XmlAttribute] public string Name;
         [XmlIgnore]
         public static readonly ProfileAudio Empty;
         [XmlIgnore]
@@ -45,6 +46,7 @@ namespace VideoConverter.ProfileManager
             if (other != null)
             {
                 Codec = other.Codec;
+                Name = other.Name;
                 Channels = other.Channels;
                 SampleRate = other.SampleRate;
                 BitRate = other.BitRate;

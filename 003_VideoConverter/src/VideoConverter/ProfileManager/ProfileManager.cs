@@ -22,6 +22,10 @@ namespace VideoConverter.ProfileManager
         public string BitRate;
         [XmlAttribute()]
         public string FrameSize;
+        [XmlAttribute()]
+        public string Name;
+
+        partial void OnCreate();
 
         public ProfileVideo()
         {
@@ -35,6 +39,7 @@ namespace VideoConverter.ProfileManager
             if(other != null)
             {
                 Codec = other.Codec;
+                Name = other.Name;
                 Height = other.Height;
                 Width = other.Width;
                 FrameRate = other.FrameRate;
@@ -105,6 +110,8 @@ namespace VideoConverter.ProfileManager
         public string CodecName;
         public int Index;
         public string Language;
+
+        partial void OnCreate();
 
         public StreamInfo()
         {

@@ -1,6 +1,7 @@
 using System;
 using System.Xml.Serialization;
 using System.ComponentModel;
+using Framework.Helper;
 namespace VideoConverter.ProfileManager
 {
     [Serializable()]
@@ -31,6 +32,8 @@ namespace VideoConverter.ProfileManager
 
         [XmlArray("Videos"), XmlArrayItem("Item")]
         public ProfileVideo[] Videos;
+
+        partial void Init();
 
         public ProfilePreset()
         {

@@ -1,6 +1,7 @@
 using System;
 using VideoConverter;
 using CommonUtility;
+using Framework.Helper;
 
 namespace VideoConverter.ProfileManager
 {
@@ -59,6 +60,8 @@ namespace VideoConverter.ProfileManager
             New = new ProfileSubtitle((SubtitleInfo)null);
             New.IsNew = true;
         }
+
+        partial void Init();
 
         public ProfileSubtitle(ProfileSubtitle other)
         {

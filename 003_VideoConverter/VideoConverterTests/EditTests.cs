@@ -1,0 +1,105 @@
+using System;
+using System.Drawing;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Threading;
+using System.Windows.Forms;
+using AssemConverter.Media.FFMpeg;
+using VideoConverter;
+using Xunit;
+
+namespace VideoConverterTests;
+
+/// <summary>Edit: what the dialog saves into the row's task, and the ffmpeg command built from it.</summary>
+public class EditTests
+{
+	[Fact]
+	public void SavedEditsReachTheTaskAndTheFfmpegArguments()
+	{
+		SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
+		string dir = Clips.NewFolder();
+		TaskItem item = Clips.Item(dir);
+		string srt = Path.Combine(dir, "clip.srt");
+		File.WriteAllText(srt, "1\n00:00:00,000 --> 00:00:09,000\nHello\n");
+
+		using (var form = new FormEdit(item))
+		{
+			// Crop 200x100 from (60,70); a left edge past the picture is held inside it.
+			form.chkCrop.Checked = true;
+			form.udCropW.Value = 200;
+			form.udCropH.Value = 100;
+			form.udCropX.Value = 1000;
+			Assert.Equal(120, form.udCropX.Value);
+			form.udCropX.Value = 60;
+			form.udCropY.Value = 70;
+			form.chkCrop.Checked = false;
+			Clips.Call(form, "InitCropTab");
+			form.cmbAspectRatio.ComboBox.SelectedItem = S.Crop_Original;
+
+			Invoke(form, "BtnRotateLeft_Click");
+			form.tbBrightness.Value = 40;
+			Invoke(form, "Brightness_ValueChanged");
+			form.tbVolume.Value = 150;
+			Invoke(form, "Volume_ValueChanged");
+
+			Clips.Call(form, "InitSubtitleTab");
+			form.txtSubtitle.Text = srt;
+
+			// Two text watermarks; the one left without text is not drawn and spoils nothing.
+			Invoke(form, "BtnAddText_Click");
+			Invoke(form, "BtnAddText_Click");
+			item.WatermarksSource.OfType<Watermark>().First().Text = "Watermark";
+
+			Clips.Call(form, "SaveToTask");
+		}
+
+		ConvertTask task = item.Task;
+		Assert.Equal(new Rectangle(60, 70, 200, 100), task.crop_rect);
+		Assert.True(item.IsCrop);
+		Assert.Equal(1, task.transpose);
+		Assert.Equal(150, task.volume);
+
+		typeof(TaskItem).GetMethod("InternalSetTask", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(item, new object[] { task });
+		item.Task.out_file = Path.Combine(dir, "out.mp4");
+		string args = new VideoConvert().BuildArguments(item.Task);
+		Assert.Contains("crop=200:100:60:70", args);
+		Assert.Contains("transpose=cclock", args);
+		Assert.Contains("eq=brightness=0.4:", args);
+		Assert.Contains("volume=1.5", args);
+		Assert.Contains("subtitles=filename=", args);
+		Assert.Contains("PrimaryColour=&H0000FFFF", args);
+		Assert.Contains("overlay=", args);
+		// The text watermark sits in the middle of the overlay picture.
+		using (var overlay = new Bitmap(item.Task.warter_img_path))
+			Assert.Contains(Enumerable.Range(overlay.Width / 3, overlay.Width / 3), x => overlay.GetPixel(x, overlay.Height / 2).A > 0);
+	}
+
+	[Fact]
+	public void AnAudioDelayTakesThePlaceOfTheSpeed()
+	{
+		SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
+		TaskItem item = Clips.Item(Clips.NewFolder());
+		using (var form = new FormEdit(item))
+		{
+			Clips.Call(form, "InitCropTab");
+			form.tbSpeed.Value = 2000;
+			Invoke(form, "Speed_ValueChanged");
+			form.udTimeDelaySynchronize.Value = 1500;
+			Assert.Equal(0, form.tbSpeed.Value);
+			Clips.Call(form, "SaveToTask");
+		}
+
+		Assert.Equal(1.0, item.Task.pts_rate);
+		Assert.Equal(-1500000, item.Task.adelay);
+		item.Task.out_file = "out.mp4";
+		string args = new VideoConvert().BuildArguments(item.Task);
+		Assert.Contains("atrim=start=1.5", args);
+		Assert.DoesNotContain("atempo", args);
+	}
+
+	private static void Invoke(Form form, string handler)
+	{
+		typeof(FormEdit).GetMethod(handler, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(form, new object[] { null, EventArgs.Empty });
+	}
+}

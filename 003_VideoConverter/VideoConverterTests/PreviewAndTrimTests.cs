@@ -1,0 +1,140 @@
+using System;
+using System.Diagnostics;
+using System.Drawing;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Threading;
+using System.Windows.Forms;
+using AssemConverter.Media.FFMpeg;
+using CommonUtility;
+using VideoConverter;
+using VideoConverter.Controls.Custom;
+using VideoPlayback;
+using Xunit;
+
+namespace VideoConverterTests;
+
+/// <summary>The preview player: a snapshot taken through the player's view model.</summary>
+public class PreviewTests
+{
+	[Fact]
+	public void SnapshotAtThreeSecondsIsAPictureOfTheClipsFrameSize()
+	{
+		string dir = Clips.NewFolder();
+		TaskItem item = Clips.Item(dir);
+		string snapDir = Path.Combine(dir, "snap");
+
+		SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
+		using (var form = new Form())
+		{
+			var player = new PicturePlayer { Dock = DockStyle.Fill };
+			form.Controls.Add(player);
+			form.Show();
+			BindingHelpers.BindPreview(new BindingHelpers.PictureKey(player));
+			player.PlayTask = item;
+			player.UpdatePlayState(false);
+			Clips.Pump(() => player.Ready != null && player.Ready.IsSet);
+			player.VPCls.Seek_Bar(0.3);
+
+			player.CaptureVideo(snapDir);
+			Clips.Pump(() => Directory.Exists(snapDir) && Directory.GetFiles(snapDir).Length > 0);
+			player.CloseMedia();
+
+			using (var picture = Image.FromFile(Directory.GetFiles(snapDir).Single()))
+				Assert.Equal(new Size(320, 240), picture.Size);
+		}
+	}
+}
+
+/// <summary>Trim: the dialog's ranges become the task's clips, and the conversion keeps just those.</summary>
+public class TrimTests
+{
+	[Fact]
+	public void KeptRangesConvertToTheirTotalLength()
+	{
+		string dir = Clips.NewFolder();
+		TaskItem item = Clips.Item(dir);
+		using (var form = new FormTrim(item))
+		{
+			AddRanges(form);
+			Clips.Call(form, "TrimRangesToClips");
+		}
+
+		ConverterConfig.OutputDir = dir;
+		item.StartConvert(dir);
+		long microseconds = CommonClass.GetMediaDuration(Path.Combine(dir, item.Task.out_fname), true);
+		Assert.InRange(microseconds / 1e6, 2.8, 3.2);
+	}
+
+	[Fact]
+	public void DeleteModeKeepsTheRestOfTheClip()
+	{
+		TaskItem item = Clips.Item(Clips.NewFolder());
+		using (var form = new FormTrim(item))
+		{
+			typeof(FormTrim).GetField("QC1ksNUdvP", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(form, false);
+			AddRanges(form);
+			Clips.Call(form, "TrimRangesToClips");
+		}
+
+		Assert.False(item.IsTrimKeep);
+		Assert.Equal(new[] { (0L, 2000000L), (4000000L, 2000000L), (7000000L, 3000000L) },
+			item.Task.clip_time_list.Select(c => (c.start_time, c.clip_duration)).ToArray());
+	}
+
+	// 2-4 s and 6-7 s, in the track bar's milliseconds.
+	private static void AddRanges(FormTrim form)
+	{
+		var bar = (CustTrackBar)typeof(FormTrim).GetField("tbProgressBar", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(form);
+		bar.ClipRanges.Add(new ClipRange { Left = 2000, Right = 4000 });
+		bar.ClipRanges.Add(new ClipRange { Left = 6000, Right = 7000 });
+	}
+}
+
+internal static class Clips
+{
+	static Clips()
+	{
+		StartupModule.InitAppInfo(default, ProjectInfoManger.Products.AppNameEnum.VideoConverterUltimate, Application.CompanyName, "license.ini");
+		AppSettings.Load();
+		Initialization.Initialize();
+	}
+
+	public static string NewFolder()
+	{
+		string dir = Path.Combine(Path.GetTempPath(), "vc-tests-" + Guid.NewGuid().ToString("N"));
+		Directory.CreateDirectory(dir);
+		return dir;
+	}
+
+	/// <summary>A probed task item of a 10 s, 320x240 test clip with sound.</summary>
+	public static TaskItem Item(string dir)
+	{
+		string clip = Path.Combine(dir, "clip.mp4");
+		using (var ffmpeg = Process.Start(new ProcessStartInfo("ffmpeg",
+			"-v error -y -f lavfi -i testsrc=size=320x240:rate=25:duration=10 -f lavfi -i sine=duration=10 -c:v libx264 -pix_fmt yuv420p -c:a aac -shortest \"" + clip + "\"")
+			{ UseShellExecute = false }))
+			ffmpeg.WaitForExit();
+		var item = new TaskItem(clip);
+		Assert.True(item.IsValidMedia());
+		return item;
+	}
+
+	/// <summary>Runs the UI message loop until the condition holds (at most 30 s).</summary>
+	public static void Pump(Func<bool> condition)
+	{
+		var watch = Stopwatch.StartNew();
+		while (!condition())
+		{
+			Assert.True(watch.Elapsed < TimeSpan.FromSeconds(30), "timed out");
+			Application.DoEvents();
+			Thread.Sleep(20);
+		}
+	}
+
+	public static void Call(object target, string method)
+	{
+		target.GetType().GetMethod(method, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(target, null);
+	}
+}

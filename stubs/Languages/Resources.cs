@@ -1,0 +1,22 @@
+// Stand-in for the missing language-resource library "Languages" (its Resources and Properties.Resources),
+// with the members ProfileBox uses. It sits in namespace LanguageResources, which ProfileBox imports under
+// the alias Languages: a global namespace "Languages" would hide CommonUtility.LangUtils.Languages.
+namespace LanguageResources
+{
+	public static class Resources
+	{
+		/// <summary>Lookup key of the profile tab titles.</summary>
+		public const string Menu = "Menu";
+		public const string Menu_223 = "Video";
+		public const string Menu_224 = "Audio";
+		public const string Menu_225 = "Device";
+	}
+
+	namespace Properties
+	{
+		public static class Resources
+		{
+			public static string Font8 => AppCore.PFonts.DefaultFontFamily.Name;
+		}
+	}
+}
