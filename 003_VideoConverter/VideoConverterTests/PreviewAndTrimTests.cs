@@ -25,7 +25,6 @@ public class PreviewTests
 		TaskItem item = Clips.Item(dir);
 		string snapDir = Path.Combine(dir, "snap");
 
-		SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
 		using (var form = new Form())
 		{
 			var player = new PicturePlayer { Dock = DockStyle.Fill };
@@ -33,12 +32,16 @@ public class PreviewTests
 			form.Show();
 			BindingHelpers.BindPreview(new BindingHelpers.PictureKey(player));
 			player.PlayTask = item;
+			// The player is loaded through a context that Pump runs on this thread.
+			SynchronizationContext previous = SynchronizationContext.Current;
+			SynchronizationContext.SetSynchronizationContext(Clips.Loop);
 			player.UpdatePlayState(false);
-			Clips.Pump(() => player.Ready != null && player.Ready.IsSet);
+			SynchronizationContext.SetSynchronizationContext(previous);
+			Clips.Pump(() => player.VPCls != null && player.VPCls.sdl_init_done);
 			player.VPCls.Seek_Bar(0.3);
 
 			player.CaptureVideo(snapDir);
-			Clips.Pump(() => Directory.Exists(snapDir) && Directory.GetFiles(snapDir).Length > 0);
+			Clips.Pump(() => Directory.Exists(snapDir) && Directory.GetFiles(snapDir).Any(f => new FileInfo(f).Length > 0));
 			player.CloseMedia();
 
 			using (var picture = Image.FromFile(Directory.GetFiles(snapDir).Single()))
@@ -53,7 +56,7 @@ public class TrimTests
 	[Fact]
 	public void KeptRangesConvertToTheirTotalLength()
 	{
-		string dir = Clips.NewFolder();
+		string dir = Clips.NewFolder(), output = Clips.NewFolder();
 		TaskItem item = Clips.Item(dir);
 		using (var form = new FormTrim(item))
 		{
@@ -61,9 +64,9 @@ public class TrimTests
 			Clips.Call(form, "TrimRangesToClips");
 		}
 
-		ConverterConfig.OutputDir = dir;
+		ConverterConfig.OutputDir = output;
 		item.StartConvert(dir);
-		long microseconds = CommonClass.GetMediaDuration(Path.Combine(dir, item.Task.out_fname), true);
+		long microseconds = CommonClass.GetMediaDuration(Directory.GetFiles(output).Single(), true);
 		Assert.InRange(microseconds / 1e6, 2.8, 3.2);
 	}
 
@@ -96,7 +99,7 @@ internal static class Clips
 {
 	static Clips()
 	{
-		StartupModule.InitAppInfo(default, ProjectInfoManger.Products.AppNameEnum.VideoConverterUltimate, Application.CompanyName, "license.ini");
+		StartupModule.InitAppInfo(default, CommonUtility.ProjectInfoManger.Products.AppNameEnum.VideoConverterUltimate, Application.CompanyName, "license.ini");
 		AppSettings.Load();
 		Initialization.Initialize();
 	}
@@ -129,7 +132,27 @@ internal static class Clips
 		{
 			Assert.True(watch.Elapsed < TimeSpan.FromSeconds(30), "timed out");
 			Application.DoEvents();
+			Loop.RunPending();
 			Thread.Sleep(20);
+		}
+	}
+
+	public static readonly PumpedContext Loop = new PumpedContext();
+
+	/// <summary>
+	/// A synchronization context that Pump runs on the test's own thread: under Mono the WinForms
+	/// context posts to the first UI thread of the process, which another test may have used.
+	/// </summary>
+	public sealed class PumpedContext : SynchronizationContext
+	{
+		private readonly System.Collections.Concurrent.ConcurrentQueue<Action> pending = new System.Collections.Concurrent.ConcurrentQueue<Action>();
+
+		public override void Post(SendOrPostCallback d, object state) => pending.Enqueue(() => d(state));
+
+		public void RunPending()
+		{
+			while (pending.TryDequeue(out Action work))
+				work();
 		}
 	}
 

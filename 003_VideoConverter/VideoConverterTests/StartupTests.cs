@@ -12,7 +12,7 @@ public class StartupTests
 	[Fact]
 	public void StartUpOpensMainWindowOnConvertPage()
 	{
-		StartupModule.Start();
+		TestApp.Start();
 		FormMain form = FormMain.Instance;
 		form.Show();
 		Assert.Contains(form.pnlContent.Controls.OfType<ConverterPage>(), page => page.Visible);

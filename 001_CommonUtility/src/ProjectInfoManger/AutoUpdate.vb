@@ -77,7 +77,7 @@ Public Class AutoUpdate
                     newVer = productNode.InnerText.Replace("v", "").ToString().Trim()
                     oldVer = AppInfo.Version.Replace("v", "").ToString().Trim()
 
-                    isValid5 = CInt(oldVer) < CInt(newVer)
+                    isValid5 = New Version(oldVer) < New Version(newVer)
                     If isValid5 Then
                         isValid = True
                     End If

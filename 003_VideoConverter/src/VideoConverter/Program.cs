@@ -13,6 +13,9 @@ using System.Threading.Tasks;
 using System.Windows.Forms;
 using Utils.WinAPI;
 
+// The csproj does not generate assembly attributes, so its InternalsVisibleTo item needs this line.
+[assembly: System.Runtime.CompilerServices.InternalsVisibleTo("VideoConverterTests")]
+
 namespace VideoConverter;
 
 internal sealed class StartupModule

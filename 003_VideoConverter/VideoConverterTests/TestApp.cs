@@ -1,0 +1,49 @@
+using System.Collections.Generic;
+using System.Linq;
+using System.Windows.Forms;
+using VideoConverter;
+using Xunit;
+
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
+namespace VideoConverterTests;
+
+/// <summary>
+/// The program's own start-up (StartupModule.Start, as Main runs it), done once for all tests.
+/// </summary>
+internal static class TestApp
+{
+	private static readonly object gate = new object();
+
+	private static bool started;
+
+	public static void Start()
+	{
+		lock (gate)
+		{
+			if (!started)
+			{
+				StartupModule.Start();
+				started = true;
+			}
+		}
+	}
+
+	/// <summary>The controls under a control, at every depth.</summary>
+	public static IEnumerable<Control> All(Control root)
+	{
+		foreach (Control c in root.Controls)
+		{
+			yield return c;
+			foreach (Control d in All(c))
+			{
+				yield return d;
+			}
+		}
+	}
+
+	public static T Find<T>(Control root, string name = null) where T : Control
+	{
+		return All(root).OfType<T>().First(c => name == null || c.Name == name);
+	}
+}
