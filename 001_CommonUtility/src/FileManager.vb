@@ -208,14 +208,7 @@ Public Module FileManager
   End Sub
 
 
-  <System.Runtime.InteropServices.DllImport("shell32.dll", CharSet:=System.Runtime.InteropServices.CharSet.Unicode)>
-  Private Function ILCreateFromPath(ByVal p As String) As IntPtr
-  End Function
-
-  <System.Runtime.InteropServices.DllImport("shell32.dll", CharSet:=System.Runtime.InteropServices.CharSet.Unicode, PreserveSig:=False)>
-  Private Sub SHOpenFolderAndSelectItems(ByVal pidlFolder As IntPtr, ByVal cidl As UInteger, <System.Runtime.InteropServices.In> ByVal apidl() As IntPtr, ByVal dwFlags As UInteger)
-  End Sub
-
+  ' ILCreateFromPath and SHOpenFolderAndSelectItems: Shell32Api (stubs/Windows).
   <System.Runtime.InteropServices.DllImport("shell32.dll", CharSet:=System.Runtime.InteropServices.CharSet.Unicode, PreserveSig:=False)>
   Private Sub SHParseDisplayName(<System.Runtime.InteropServices.[In]()> ByVal name As [String], <System.Runtime.InteropServices.[In]()> ByVal bindingContext As IBindCtx, <System.Runtime.InteropServices.Out()> ByRef pidl As IntPtr, <System.Runtime.InteropServices.[In]()> ByVal sfgaoIn As Integer, <System.Runtime.InteropServices.Out()> ByRef psfgaoOut As Integer)
   End Sub
@@ -246,8 +239,7 @@ Public Module FileManager
         Try
 
           If (pidls.Length <> 0) Then
-            ' PreserveSig:=False turns a failing HRESULT into an exception. The Finally still
-            ' frees every item pidl.
+            ' The Finally frees every item pidl, also when the call throws.
             SHOpenFolderAndSelectItems(pidlFolder, CType(pidls.Length, UInteger), pidls, 0)
           Else
 

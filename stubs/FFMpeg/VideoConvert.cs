@@ -179,7 +179,16 @@ namespace AssemConverter.Media.FFMpeg
                 }
                 if (watermarkInput > 0)
                 {
-                    graph.Add(v + "[" + watermarkInput + ":v]overlay=" + t.Water_rect.X + ":" + t.Water_rect.Y + "[vo]");
+                    // The overlay picture is drawn at out_reso_w x out_reso_h; when the frame is
+                    // turned it is stretched onto the frame, so the watermarks keep their places.
+                    var frame = OutputFrame(t);
+                    string mark = "[" + watermarkInput + ":v]";
+                    if (!frame.IsEmpty && (Math.Abs(t.Water_rect.Width - frame.Width) > 1 || Math.Abs(t.Water_rect.Height - frame.Height) > 1))
+                    {
+                        graph.Add(mark + "scale=" + frame.Width + ":" + frame.Height + "[wm]");
+                        mark = "[wm]";
+                    }
+                    graph.Add(v + mark + "overlay=" + t.Water_rect.X + ":" + t.Water_rect.Y + "[vo]");
                     v = "[vo]";
                 }
             }
@@ -281,17 +290,18 @@ namespace AssemConverter.Media.FFMpeg
             var crop = t.crop_rect;
             if (crop.Width > 0 && crop.Height > 0)
                 vf.Add("crop=" + crop.Width + ":" + crop.Height + ":" + crop.X + ":" + crop.Y);
-            // transpose counts clockwise quarter turns; the flips apply to the turned picture.
-            switch (((t.transpose % 4) + 4) % 4)
+            // transpose counts counter-clockwise quarter turns (the edit dialog's left button adds
+            // one); the flips apply to the turned picture.
+            switch (Turns(t))
             {
                 case 1:
-                    vf.Add("transpose=clock");
+                    vf.Add("transpose=cclock");
                     break;
                 case 2:
                     vf.Add("hflip,vflip");
                     break;
                 case 3:
-                    vf.Add("transpose=cclock");
+                    vf.Add("transpose=clock");
                     break;
             }
             if (t.hflip)
@@ -307,23 +317,39 @@ namespace AssemConverter.Media.FFMpeg
             return vf;
         }
 
+        private static int Turns(ConvertTask t) => ((t.transpose % 4) + 4) % 4;
+
         private static double Clamp(double value, double min, double max) => Math.Max(min, Math.Min(max, value));
 
-        /// <summary>Display aspect, then the output size: the picture is fitted and letterboxed into out_reso_w x out_reso_h.</summary>
+        /// <summary>
+        /// The output frame: out_reso_w x out_reso_h, turned to out_reso_h x out_reso_w when the edit
+        /// turns the picture by an odd number of quarter turns; empty when the size is kept.
+        /// </summary>
+        internal static Size OutputFrame(ConvertTask t)
+        {
+            if (t.out_reso_w <= 0 || t.out_reso_h <= 0)
+                return Size.Empty;
+            int w = t.out_reso_w / 2 * 2;
+            int h = t.out_reso_h / 2 * 2;
+            return Turns(t) % 2 != 0 ? new Size(h, w) : new Size(w, h);
+        }
+
+        /// <summary>Display aspect, then the output size: the picture is fitted and letterboxed into OutputFrame.</summary>
         private static List<string> SizeFilters(ConvertTask t)
         {
             var vf = new List<string>();
             // aspect_ratio is measured on the stored picture, so it is applied only while the
             // picture is neither cropped nor turned (ffmpeg turns a tagged source by itself).
-            bool turned = t.transpose % 2 != 0 || t.in_rotate == RotateFlipType.Rotate90FlipNone || t.in_rotate == RotateFlipType.Rotate270FlipNone;
+            bool turned = Turns(t) % 2 != 0 || t.in_rotate == RotateFlipType.Rotate90FlipNone || t.in_rotate == RotateFlipType.Rotate270FlipNone;
             if (t.crop_rect.IsEmpty && !turned && t.in_reso_w > 0 && t.in_reso_h > 0
                 && double.TryParse(t.aspect_ratio, NumberStyles.Float, CultureInfo.InvariantCulture, out double aspect) && aspect > 0
                 && Math.Abs(aspect - (double)t.in_reso_w / t.in_reso_h) > 0.01)
                 vf.Add("scale=trunc(ih*" + FFTool.Num(aspect) + "/2)*2:ih,setsar=1");
-            if (t.out_reso_w > 0 && t.out_reso_h > 0)
+            var frame = OutputFrame(t);
+            if (!frame.IsEmpty)
             {
-                int w = t.out_reso_w / 2 * 2;
-                int h = t.out_reso_h / 2 * 2;
+                int w = frame.Width;
+                int h = frame.Height;
                 vf.Add("scale=" + w + ":" + h + ":force_original_aspect_ratio=decrease:force_divisible_by=2,pad=" + w + ":" + h + ":(ow-iw)/2:(oh-ih)/2,setsar=1");
             }
             return vf;
@@ -349,15 +375,26 @@ namespace AssemConverter.Media.FFMpeg
             {
                 if (info.codec_page > 0)
                     sb.Append(":charenc=").Append(FFTool.FilterValue(info.codec_page == 65001 ? "UTF-8" : info.codec_page == 1200 ? "UTF-16LE" : "CP" + info.codec_page));
-                string style = ForceStyle(info.subtitle_params);
+                string style = ForceStyle(info.subtitle_params, ScriptHeight(file) / (double)BurnHeight(t));
                 if (style.Length > 0)
                     sb.Append(":force_style=").Append(FFTool.FilterValue(style));
             }
             return sb.ToString();
         }
 
-        private static string ForceStyle(FontParam p)
+        /// <summary>
+        /// The style fields for force_style. FontSize and MarginV come in picture pixels; libass reads
+        /// them in script units (the script's PlayResY over the picture height), so they are scaled by <paramref name="scale"/>.
+        /// </summary>
+        private static string ForceStyle(FontParam p, double scale)
         {
+            if (scale > 0 && !double.IsInfinity(scale))
+            {
+                if (double.TryParse(p.pFontSize, NumberStyles.Float, CultureInfo.InvariantCulture, out double size))
+                    p.pFontSize = FFTool.Num(Math.Round(size * scale, 2));
+                if (double.TryParse(p.pMarginV, NumberStyles.Float, CultureInfo.InvariantCulture, out double margin))
+                    p.pMarginV = FFTool.Num(Math.Round(margin * scale));
+            }
             var fields = new[]
             {
                 Tuple.Create("FontName", p.pFontname), Tuple.Create("FontSize", p.pFontSize),
@@ -369,6 +406,38 @@ namespace AssemConverter.Media.FFMpeg
                 Tuple.Create("Alignment", p.pAlignment), Tuple.Create("MarginV", p.pMarginV)
             };
             return string.Join(",", fields.Where(f => !string.IsNullOrEmpty(f.Item2)).Select(f => f.Item1 + "=" + f.Item2));
+        }
+
+        /// <summary>Height of the picture the subtitles are drawn on: the source (set upright by ffmpeg when tagged), cropped, then turned.</summary>
+        private static int BurnHeight(ConvertTask t)
+        {
+            bool tagged = t.in_rotate == RotateFlipType.Rotate90FlipNone || t.in_rotate == RotateFlipType.Rotate270FlipNone;
+            var size = tagged ? new Size(t.in_reso_h, t.in_reso_w) : new Size(t.in_reso_w, t.in_reso_h);
+            if (t.crop_rect.Width > 0 && t.crop_rect.Height > 0)
+                size = t.crop_rect.Size;
+            return Turns(t) % 2 != 0 ? size.Width : size.Height;
+        }
+
+        /// <summary>The script height libass scales by: PlayResY of an ASS/SSA file, else 288 (ffmpeg's header for converted text subtitles).</summary>
+        private static int ScriptHeight(string file)
+        {
+            try
+            {
+                string ext = Path.GetExtension(file).ToLowerInvariant();
+                if (File.Exists(file) && (ext == ".ass" || ext == ".ssa"))
+                {
+                    foreach (var line in File.ReadLines(file).TakeWhile(l => !l.StartsWith("[Events]", StringComparison.OrdinalIgnoreCase)))
+                    {
+                        if (line.StartsWith("PlayResY:", StringComparison.OrdinalIgnoreCase)
+                            && int.TryParse(line.Substring(9).Trim(), NumberStyles.Integer, CultureInfo.InvariantCulture, out int height) && height > 0)
+                            return height;
+                    }
+                }
+            }
+            catch (Exception)
+            {
+            }
+            return 288;
         }
 
         /// <summary>Runs ffmpeg with the given arguments and reports its progress against <paramref name="seconds"/>.</summary>

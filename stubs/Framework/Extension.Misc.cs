@@ -132,8 +132,8 @@ namespace Framework.Extension
 
 		public static Color IfDefaultThen(this Color color, Color defaultValue, Color otherwise) => color.IsEmpty || color == default(Color) ? defaultValue : otherwise;
 
-		/// <summary>The colour as a subtitle-style colour "&amp;HAABBGGRR" (alpha inverted: 00 is opaque).</summary>
-		public static string ARGBToBGR(this Color color) => string.Format(CultureInfo.InvariantCulture, "&H{0:X2}{1:X2}{2:X2}{3:X2}", 255 - color.A, color.B, color.G, color.R);
+		/// <summary>The colour as a subtitle-style colour "&amp;HAABBGGRR", its alpha written as it is.</summary>
+		public static string ARGBToBGR(this Color color) => string.Format(CultureInfo.InvariantCulture, "&H{0:X2}{1:X2}{2:X2}{3:X2}", color.A, color.B, color.G, color.R);
 	}
 
 	public static class StringExt

@@ -16,8 +16,10 @@ using Framework.Extension;
 namespace Framework.Helper
 {
 	/// <summary>Base of observable models: raises PropertyChanged when a property really changes.</summary>
+	[Serializable]
 	public abstract class BindableBase : INotifyPropertyChanged, IDisposable
 	{
+		[field: NonSerialized]
 		public event PropertyChangedEventHandler PropertyChanged;
 
 		protected virtual void OnPropertyChanged(string propertyName)
@@ -84,6 +86,7 @@ namespace Framework.Component
 	public class SyncBindingSource : BindingSource
 	{
 		private readonly SynchronizationContext context = SynchronizationContext.Current;
+		private readonly Thread thread = Thread.CurrentThread;
 
 		public SyncBindingSource() { }
 
@@ -93,7 +96,7 @@ namespace Framework.Component
 
 		protected override void OnListChanged(ListChangedEventArgs e)
 		{
-			if (context != null && context != SynchronizationContext.Current)
+			if (context != null && Thread.CurrentThread != thread)
 			{
 				context.Send(_ => OnListChanged(e), null);
 				return;

@@ -92,6 +92,9 @@ namespace VideoConverter
                                       TextBackColor =  (i == 1) ? color : Color.Empty,
                                       TextBorderColor =  (i != 1) ? color : Color.Empty
                                   }).ToArray()).ToArray();
+            // The list offers "no style" first, then the three rows in order.
+            Items.Add(SubtitleStyleColors.Empty);
+            Items.AddRange(_originalItems.SelectMany(row => row).ToArray<object>());
         }
         #endregion
     }

@@ -165,6 +165,12 @@ namespace VideoConverter {
             this.ForeColor = color;
             this.BackColor = color;
             this.BorderStyle = BorderStyle.None;
+            // Row colours of the dark theme (ProfileBox.ApplyColors, TabPageTile): grey text on the
+            // panel colour, white text on the darker selected row. Hover falls back to these.
+            this.normalBackColor = Color.FromArgb(61, 57, 58);
+            this.normalForeColor = AppColors.ProgramWindowBrush;
+            this.downBackColor = Color.FromArgb(47, 43, 44);
+            this.downForeColor = Color.White;
             // On entering, the parent's cursor is reset so a cursor set on the parent does not
             // carry over onto the list.
             this.MouseEnter += delegate(object o, EventArgs eventArgs) {

@@ -67,7 +67,7 @@ internal sealed class StartupModule
 	[STAThread]
 	public static void Main()
 	{
-		Start();
+		Start(true);
 		RunMainForm(MainForm = FormMain.Instance);
 		Initialization.UnInitialize();
 		AppSettings.Save();
@@ -77,8 +77,9 @@ internal sealed class StartupModule
 	/// <summary>
 	/// Everything Main does before the main window runs: logging, error handlers, styles, the
 	/// command line, the product's identity, settings, the single-instance check and the modules.
+	/// The check (which ends a second copy) is Main's alone: a test host is not the program's process.
 	/// </summary>
-	internal static void Start()
+	internal static void Start(bool checkSingleInstance = false)
 	{
 		// log4net.config writes the log file into the folder this variable names.
 		SetEnvironmentVariable("VIDEOCONVERTER_LOG_DIR", GetFullName(GetParentDirectory(GetUserAppDataPath())));
@@ -95,7 +96,10 @@ internal sealed class StartupModule
 		// Config and AppSettings build their paths from the product's identity, so it comes first.
 		InitAppInfo(default, ProjectInfoManger.Products.AppNameEnum.VideoConverterUltimate, Application.CompanyName, "license.ini");
 		AppSettings.Load();
-		StartSingleInstanceCheck();
+		if (checkSingleInstance)
+		{
+			StartSingleInstanceCheck();
+		}
 		Initialization.Initialize();
 	}
 

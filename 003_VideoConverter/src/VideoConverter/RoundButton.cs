@@ -345,6 +345,8 @@ public class RoundButton : RoundControl, IButtonControl
 		base.Dispose(disposing);
 	}
 
+	public RoundButton() { InitializeComponent(); }
+
 	[MethodImpl(MethodImplOptions.NoInlining)]
 	[DebuggerStepThrough]
 	private void InitializeComponent()

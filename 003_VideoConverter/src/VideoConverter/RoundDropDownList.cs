@@ -12,6 +12,8 @@ namespace VideoConverter
             hoverBorderPen = new Pen(Color.FromArgb(63, 58, 59));
             normalBorderPen = new Pen(Color.FromArgb(63, 58, 59));
         }
+        public RoundDropDownList() { InitializeComponent(); }
+
         private static Pen hoverBorderPen;
 
         private static Pen normalBorderPen;

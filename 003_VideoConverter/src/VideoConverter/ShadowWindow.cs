@@ -204,7 +204,8 @@ namespace VideoConverter
         static ShadowWindow()
         {
             // This is evaluated once per process. Every instance, and CreateParams, depends on it.
-            SupportsLayered = OSFeature.Feature.GetVersionPresent(OSFeature.LayeredWindows) != null;
+            // Layered windows need user32, so off Windows (Mono) the transparency-key path is used.
+            SupportsLayered = Environment.OSVersion.Platform == PlatformID.Win32NT && OSFeature.Feature.GetVersionPresent(OSFeature.LayeredWindows) != null;
         }
 
         public ShadowWindow(Control parentControl)

@@ -37,6 +37,8 @@ namespace VideoConverter
             base.Dispose(disposing);
         }
 
+        public TabPageTile() { InitializeComponent(); }
+
         [DebuggerStepThrough]
         private void InitializeComponent()
         {

@@ -26,6 +26,7 @@ namespace VideoConverter
 		private static readonly Brush SelectedTextBrush;
 		private static readonly StringFormat TitleFormat;
 		private IContainer components;
+		public TileButton() { InitializeComponent(); }
 		[DebuggerStepThrough()]
 		private void InitializeComponent()
 		{

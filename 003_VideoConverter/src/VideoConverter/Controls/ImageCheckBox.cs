@@ -520,6 +520,8 @@ namespace VideoConverter.Controls
             return result;
         }
 
+        public ImageCheckBox() { InitializeComponent(); }
+
         private void InitializeComponent()
         {
             SuspendLayout();

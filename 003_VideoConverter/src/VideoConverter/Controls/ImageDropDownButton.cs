@@ -426,6 +426,8 @@ namespace VideoConverter.Controls {
 			return TooltipText;
 		}
 
+		public ImageDropDownButton() { InitializeComponent(); }
+
 		private void InitializeComponent() {
 			SuspendLayout();
 			FlatButtonAppearance FlatButtonApp = FlatAppearance;

@@ -28,6 +28,7 @@ namespace VideoConverter.Controls
 
         public ImageVolumeButton()
         {
+            InitializeComponent();
             volumeTrackBar = new VolumeVertical();
             volume = volumeTrackBar.VolumeValue;
             volumeTrackBar.VisibleChanged += OnVolumeTrackBarVisibleChanged;

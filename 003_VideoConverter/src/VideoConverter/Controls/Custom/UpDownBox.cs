@@ -23,6 +23,16 @@ namespace VideoConverter.Controls.Custom
                                                                                 IFormattable, IConvertible,
                                                                                 IComparable<TValue>, IEquatable<TValue>
     {
+        /// <summary>Creates the inner text box and tooltip; a step of one, drawn at 96 DPI.</summary>
+        public UpDownBox()
+        {
+            this.components = new Container();
+            this.ToolTip = new ToolTip(this.components);
+            this.TextBoxContent = new TextBoxEx();
+            this.scaleFactor = new PointF(1f, 1f);
+            this.increment = (TValue)Convert.ChangeType(1, typeof(TValue), CultureInfo.InvariantCulture);
+        }
+
         #region Events
 
         #region PropertyChanged
