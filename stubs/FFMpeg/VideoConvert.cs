@@ -273,7 +273,13 @@ namespace AssemConverter.Media.FFMpeg
                     opts.AddRange(new[] { "-q:v", FFTool.Num(Math.Min(31, 1 + 3 * level)) });
             }
             else if (t.out_vbitrate > 0)
+            {
                 opts.AddRange(new[] { "-b:v", FFTool.Num(t.out_vbitrate) });
+                // x264/x265 with an average rate alone fall well short of it on short clips (a size
+                // target came out at 84%); a rate buffer of two seconds brings them near the target.
+                if (x26x)
+                    opts.AddRange(new[] { "-maxrate", FFTool.Num(t.out_vbitrate), "-bufsize", FFTool.Num(2L * t.out_vbitrate) });
+            }
             if (x26x)
             {
                 if (t.highquality)
