@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Concurrent;
 using System.Diagnostics;
 using System.Drawing;
 using System.IO;
@@ -7,7 +8,6 @@ using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
 using AssemConverter.Media.FFMpeg;
-using CommonUtility;
 using VideoConverter;
 using VideoConverter.Controls.Custom;
 using VideoPlayback;
@@ -21,6 +21,7 @@ public class PreviewTests
 	[Fact]
 	public void SnapshotAtThreeSecondsIsAPictureOfTheClipsFrameSize()
 	{
+		Clips.UseLoopContext();
 		string dir = Clips.NewFolder();
 		TaskItem item = Clips.Item(dir);
 		string snapDir = Path.Combine(dir, "snap");
@@ -32,11 +33,7 @@ public class PreviewTests
 			form.Show();
 			BindingHelpers.BindPreview(new BindingHelpers.PictureKey(player));
 			player.PlayTask = item;
-			// The player is loaded through a context that Pump runs on this thread.
-			SynchronizationContext previous = SynchronizationContext.Current;
-			SynchronizationContext.SetSynchronizationContext(Clips.Loop);
 			player.UpdatePlayState(false);
-			SynchronizationContext.SetSynchronizationContext(previous);
 			Clips.Pump(() => player.VPCls != null && player.VPCls.sdl_init_done);
 			player.VPCls.Seek_Bar(0.3);
 
@@ -56,6 +53,7 @@ public class TrimTests
 	[Fact]
 	public void KeptRangesConvertToTheirTotalLength()
 	{
+		Clips.UseLoopContext();
 		string dir = Clips.NewFolder(), output = Clips.NewFolder();
 		TaskItem item = Clips.Item(dir);
 		using (var form = new FormTrim(item))
@@ -73,6 +71,7 @@ public class TrimTests
 	[Fact]
 	public void DeleteModeKeepsTheRestOfTheClip()
 	{
+		Clips.UseLoopContext();
 		TaskItem item = Clips.Item(Clips.NewFolder());
 		using (var form = new FormTrim(item))
 		{
@@ -132,20 +131,24 @@ internal static class Clips
 		{
 			Assert.True(watch.Elapsed < TimeSpan.FromSeconds(30), "timed out");
 			Application.DoEvents();
-			Loop.RunPending();
+			(SynchronizationContext.Current as LoopContext)?.RunPending();
 			Thread.Sleep(20);
 		}
 	}
 
-	public static readonly PumpedContext Loop = new PumpedContext();
-
 	/// <summary>
-	/// A synchronization context that Pump runs on the test's own thread: under Mono the WinForms
-	/// context posts to the first UI thread of the process, which another test may have used.
+	/// Gives this thread a synchronization context that Pump runs. Under Mono the WinForms context
+	/// posts to the first thread of the process that made one, which may be another test's.
 	/// </summary>
-	public sealed class PumpedContext : SynchronizationContext
+	public static void UseLoopContext()
 	{
-		private readonly System.Collections.Concurrent.ConcurrentQueue<Action> pending = new System.Collections.Concurrent.ConcurrentQueue<Action>();
+		WindowsFormsSynchronizationContext.AutoInstall = false;
+		SynchronizationContext.SetSynchronizationContext(new LoopContext());
+	}
+
+	private sealed class LoopContext : SynchronizationContext
+	{
+		private readonly ConcurrentQueue<Action> pending = new ConcurrentQueue<Action>();
 
 		public override void Post(SendOrPostCallback d, object state) => pending.Enqueue(() => d(state));
 

@@ -29,6 +29,25 @@ internal static class TestApp
 		}
 	}
 
+	/// <summary>
+	/// Does what a user does when the unregistered copy's trial reminder comes up: presses Continue.
+	/// The timer runs inside the reminder's own modal loop.
+	/// </summary>
+	public static void ContinueTrialWhenReminded()
+	{
+		var timer = new Timer { Interval = 200 };
+		timer.Tick += (s, e) =>
+		{
+			FormTrialReminder reminder = Application.OpenForms.OfType<FormTrialReminder>().FirstOrDefault();
+			if (reminder != null)
+			{
+				timer.Dispose();
+				((IButtonControl)reminder.btnEvaluate).PerformClick();
+			}
+		};
+		timer.Start();
+	}
+
 	/// <summary>The controls under a control, at every depth.</summary>
 	public static IEnumerable<Control> All(Control root)
 	{

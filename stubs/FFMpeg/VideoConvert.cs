@@ -391,6 +391,8 @@ namespace AssemConverter.Media.FFMpeg
         /// <summary>
         /// The style fields for force_style. FontSize and MarginV come in picture pixels; libass reads
         /// them in script units (the script's PlayResY over the picture height), so they are scaled by <paramref name="scale"/>.
+        /// Alignment keeps the legacy SSA numbers the edit dialog writes (2 bottom, 6 top, 10 middle):
+        /// Debian's libass 0.17 reads force_style's Alignment in that numbering.
         /// </summary>
         private static string ForceStyle(FontParam p, double scale)
         {

@@ -80,5 +80,8 @@ public class PopupEx : ToolStripDropDown
             Padding = new Padding(0);
             Margin = new Padding(10);
         }
+
+        /// <summary>The hosted control's own size, as WinForms gives it (Mono would measure its children).</summary>
+        public override Size GetPreferredSize(Size constrainingSize) => Control.Size + Padding.Size;
     }
 }

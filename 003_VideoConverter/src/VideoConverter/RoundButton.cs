@@ -345,7 +345,15 @@ public class RoundButton : RoundControl, IButtonControl
 		base.Dispose(disposing);
 	}
 
-	public RoundButton() { InitializeComponent(); }
+	public RoundButton()
+	{
+		// The caption is centred in its box (the client area, or what the image leaves of it).
+		textFormat = new StringFormat { Alignment = StringAlignment.Center, LineAlignment = StringAlignment.Center };
+		// The defaults the designers leave out (see the DefaultValue attributes).
+		m_AutoWidth = true;
+		m_ColorStyle = ButtonColorStyle.HollowedGray;
+		InitializeComponent();
+	}
 
 	[MethodImpl(MethodImplOptions.NoInlining)]
 	[DebuggerStepThrough]

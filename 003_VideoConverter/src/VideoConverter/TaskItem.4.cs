@@ -75,8 +75,8 @@ namespace VideoConverter
                         try
                         {
                             // The overlay covers the full output frame, so watermark positions are
-                            // relative to the output resolution.
-                            var rect = new Rectangle(Point.Empty, new Size(task.out_reso_w, task.out_reso_h));
+                            // relative to the output resolution; a quarter turn swaps its sides.
+                            var rect = new Rectangle(Point.Empty, task.transpose % 2 != 0 ? new Size(task.out_reso_h, task.out_reso_w) : new Size(task.out_reso_w, task.out_reso_h));
                             var imagePath = Path.ChangeExtension(Path.GetTempFileName(), "png");
                             using (var bitmap = new Bitmap(rect.Width, rect.Height))
                             {

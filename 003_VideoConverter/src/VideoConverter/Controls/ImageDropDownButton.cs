@@ -426,7 +426,12 @@ namespace VideoConverter.Controls {
 			return TooltipText;
 		}
 
-		public ImageDropDownButton() { InitializeComponent(); }
+		public ImageDropDownButton() {
+			// The defaults the designer leaves out (see their DefaultValue attributes).
+			DropDownButtonWidth = 16;
+			DropDownTriangleHeight = 6;
+			InitializeComponent();
+		}
 
 		private void InitializeComponent() {
 			SuspendLayout();

@@ -591,6 +591,9 @@ namespace VideoConverter.Controls.Custom
                 // Horizontal layout is three columns: down button, text, up button. Each button
                 // column is 22 px wide times the scale factor.
                 tableLayoutPanelEx.ColumnCount = 3;
+                // One full-height row, so the text and buttons fill the box (Mono otherwise sizes
+                // an auto row from the inner panel's default 100 px height).
+                tableLayoutPanelEx.RowStyles.Add(new RowStyle(SizeType.Percent, 100f));
                 tableLayoutPanelEx.ColumnStyles.Add(new ColumnStyle(SizeType.Absolute, 22f * this.scaleFactor.X));
                 tableLayoutPanelEx.ColumnStyles.Add(new ColumnStyle(SizeType.Percent, 100f));
                 tableLayoutPanelEx.ColumnStyles.Add(new ColumnStyle(SizeType.Absolute, 22f * this.scaleFactor.X));
