@@ -98,9 +98,7 @@ internal static class Clips
 {
 	static Clips()
 	{
-		StartupModule.InitAppInfo(default, CommonUtility.ProjectInfoManger.Products.AppNameEnum.VideoConverterUltimate, Application.CompanyName, "license.ini");
-		AppSettings.Load();
-		Initialization.Initialize();
+		TestApp.Start();
 	}
 
 	public static string NewFolder()
