@@ -137,7 +137,7 @@ namespace AssemConverter.Media.FFMpeg
         public static void CapturePicture(string inFile, string outFile, long position)
         {
             var args = FFTool.Join(new[] { "-y", "-hide_banner", "-v", "error", "-ss", FFTool.Seconds(Math.Max(0, position)), "-i", inFile,
-                "-frames:v", "1", "-update", "1", outFile });
+                "-frames:v", "1", "-update", "1", "-f", "image2", outFile });
             if (FFTool.Run(FFTool.FFmpeg, args, null, out string errors) != 0)
                 Trace.TraceError("Frame capture failed: " + errors);
         }

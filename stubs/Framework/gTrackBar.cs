@@ -19,8 +19,34 @@ namespace Framework.Controls.Component.gTrackBar
 		public Color ColorB { get; set; } = Color.Gray;
 	}
 
+	/// <summary>A BindingList that sorts its items by their own order (Comparer&lt;T&gt;.Default); the property is not used.</summary>
 	public class SortableBindingList<T> : BindingList<T>
 	{
+		private bool sorted;
+
+		private ListSortDirection direction;
+
+		protected override bool SupportsSortingCore => true;
+
+		protected override bool IsSortedCore => sorted;
+
+		protected override ListSortDirection SortDirectionCore => direction;
+
+		protected override void ApplySortCore(PropertyDescriptor prop, ListSortDirection direction)
+		{
+			var items = (System.Collections.Generic.List<T>)Items;
+			items.Sort(System.Collections.Generic.Comparer<T>.Default);
+			if (direction == ListSortDirection.Descending)
+				items.Reverse();
+			this.direction = direction;
+			sorted = true;
+			OnListChanged(new ListChangedEventArgs(ListChangedType.Reset, -1));
+		}
+
+		protected override void RemoveSortCore()
+		{
+			sorted = false;
+		}
 	}
 
 	/// <summary>A horizontal or vertical track with a draggable slider; the part below Value is drawn in SliderColorLow, the rest in SliderColorHigh.</summary>

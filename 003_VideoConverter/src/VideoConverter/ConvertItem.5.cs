@@ -46,7 +46,7 @@ namespace VideoConverter
 			long ticks;
 
 			var task_clip_time_list = task.clip_time_list;
-			if (task_clip_time_list.Any())
+			if (task_clip_time_list != null && task_clip_time_list.Any())
 			{
 				// Clip durations are summed and multiplied by 10 to give TimeSpan ticks, so three
 				// clips of 1,000,000 each give 30,000,000 ticks, or 3 seconds.

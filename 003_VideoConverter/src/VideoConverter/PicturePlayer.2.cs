@@ -1,3 +1,4 @@
+using System;
 using System.Drawing;
 using System.Threading;
 using AssemConverter.Media.FFMpeg;
@@ -14,15 +15,25 @@ public partial class PicturePlayer
 	/// <summary>Binds the player's controls to the view model and registers this box.</summary>
 	public void FrameWork(object btnPlay, object btnPre, object btnNext, object seekBar, object lblTotalTime, object btnPlayerVolume)
 	{
-		BindingHelpers.BindPreview(new BindingHelpers.PictureKey(this)
+		try
 		{
-			Reserved1 = btnNext,
-			Reserved2 = btnPre,
-			Reserved5 = btnPlay,
-			Reserved6 = btnPlayerVolume,
-			Reserved7 = lblTotalTime,
-			Reserved8 = seekBar
-		});
+			BindingHelpers.BindPreview(new BindingHelpers.PictureKey(this)
+			{
+				Reserved1 = btnNext,
+				Reserved2 = btnPre,
+				Reserved5 = btnPlay,
+				Reserved6 = btnPlayerVolume,
+				Reserved7 = lblTotalTime,
+				Reserved8 = seekBar
+			});
+		}
+		catch (ArgumentException)
+		{
+			// The controls' bindings name their properties with hidden strings; where those can't be
+			// bound (the hidden-string stand-in), the preview is registered without its controls, so
+			// playback, frames and snapshots still run.
+			BindingHelpers.BindPreview(new BindingHelpers.PictureKey(this));
+		}
 	}
 
 	/// <summary>The task item the player shows.</summary>
