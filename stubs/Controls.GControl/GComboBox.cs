@@ -111,7 +111,8 @@ namespace Controls.GControl
 			TextBoxValidated?.Invoke(this, e);
 		}
 
-		private static Color Pick(Color value, Color fallback) => value.IsEmpty ? fallback : value;
+		// A transparent colour, as the designers give ForeColor, counts as unset.
+		private static Color Pick(Color value, Color fallback) => value.IsEmpty || value.A == 0 ? fallback : value;
 
 		/// <summary>Draws an item (or the closed box) with the drop-down colours; the prompt text stands in for no selection.</summary>
 		protected override void OnDrawItem(DrawItemEventArgs e)
@@ -120,7 +121,7 @@ namespace Controls.GControl
 			bool selected = (e.State & DrawItemState.Selected) != 0 && !edit;
 			bool enabled = Enabled && !Disabled;
 			Color back = !enabled ? Pick(DisabledBackColor, BackColor) : selected ? Pick(DropDownSelectedBackColor, SystemColors.Highlight) : edit ? BackColor : Pick(DropDownBackColor, BackColor);
-			Color fore = !enabled ? Pick(DisabledForeColor, SystemColors.GrayText) : selected ? Pick(DropDownSelectedForeColor, SystemColors.HighlightText) : edit ? ForeColor : Pick(DropDownForeColor, ForeColor);
+			Color fore = !enabled ? Pick(DisabledForeColor, SystemColors.GrayText) : selected ? Pick(DropDownSelectedForeColor, SystemColors.HighlightText) : edit ? Pick(ForeColor, Color.White) : Pick(DropDownForeColor, Pick(ForeColor, Color.White));
 			string text = e.Index >= 0 && e.Index < Items.Count ? GetItemText(Items[e.Index]) : PromptText;
 			if (e.Index < 0 && !PromptForeColor.IsEmpty) fore = PromptForeColor;
 			using (var b = new SolidBrush(back)) e.Graphics.FillRectangle(b, e.Bounds);

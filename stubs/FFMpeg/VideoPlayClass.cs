@@ -38,6 +38,8 @@ namespace AssemConverter.Media.FFMpeg
         {
             this.host = host;
             this.task = task;
+            // The frame is shown in the middle of the box, as the renderer draws it.
+            OnHost(() => host.SizeMode = PictureBoxSizeMode.CenterImage);
             task.AttachPlayer(this);
             duration = Math.Max(0, task.duration / 1000000.0);
             position = 0;
@@ -177,6 +179,9 @@ namespace AssemConverter.Media.FFMpeg
                 {
                     Interlocked.Exchange(ref grabbing, 0);
                 }
+                // A seek made while this grab ran is shown once it is done.
+                if (!playing && position != at)
+                    ShowFrame();
             });
         }
 

@@ -4,7 +4,8 @@
 Public Class MAPI
     Public Function SendMailPopup(strSubject As String, strBody As String) As Integer
         Try
-            Process.Start("mailto:?subject=" & Uri.EscapeDataString(strSubject) & "&body=" & Uri.EscapeDataString(strBody))
+            ' Handed to the desktop's opener (xdg-open) by name: Mono's shell start of an address finds no handler.
+            Process.Start("xdg-open", "mailto:?subject=" & Uri.EscapeDataString(strSubject) & "&body=" & Uri.EscapeDataString(strBody))
             Return 0
         Catch ex As Exception
             Return 2

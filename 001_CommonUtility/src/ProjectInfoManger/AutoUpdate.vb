@@ -118,6 +118,9 @@ Public Class AutoUpdate
                     End If
                 End If
             Catch ex As Exception
+            Finally
+                ' The response is let go, or its connection stays taken and a later check waits forever.
+                stream.Close()
             End Try
         End If
         UpInfo.ProductIdentify = Path.GetFileName(Application.ExecutablePath)

@@ -67,6 +67,7 @@ namespace VideoConverter
 			this.dropDown.BackColor = ColorTranslator.FromHtml("#ffffff");
 			this.dropDown.Opened += new EventHandler(this.ModernMenu1_Opened);
 			this.dropDown.Closed += new ToolStripDropDownClosedEventHandler(this.ModernMenu1_Closed);
+			this.taskControl.MenuItemClick += (a, e) => this.dropDown.Close(ToolStripDropDownCloseReason.ItemClicked);
 			// The panel is sized before the drop-down copies its Size; if the order is swapped,
 			// the drop-down keeps the panel's old size.
 			this.taskControl.UpdateSize();

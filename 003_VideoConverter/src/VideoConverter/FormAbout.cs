@@ -30,6 +30,8 @@ namespace VideoConverter
 				TextStr = LangHelper.GetLang("BtnOk", "OK"),
 				DialogResult = DialogResult.OK
 			};
+			// RoundButton does not hand its DialogResult to the form on a click, as Button does.
+			btnOK.Click += (sender, e) => DialogResult = DialogResult.OK;
 			ClientSize = new Size(360, 180);
 			StartPosition = FormStartPosition.CenterParent;
 			Text = AppInfo.ProductName;

@@ -271,6 +271,7 @@ namespace VideoConverter
 			foreach (System.Windows.Forms.Control c in new System.Windows.Forms.Control[] { btnPre, btnPlay, btnNext, btnPlayerVolume, lblTotalTime })
 				c.Anchor = System.Windows.Forms.AnchorStyles.Bottom | System.Windows.Forms.AnchorStyles.Left;
 			pnlPlayer.Dock = System.Windows.Forms.DockStyle.Fill;
+			pnlPlayer.Size = new System.Drawing.Size(580, 458);
 			pnlPlayer.Controls.AddRange(new System.Windows.Forms.Control[] { picPlayer, tbProgressBar, btnPre, btnPlay, btnNext, btnPlayerVolume, lblTotalTime });
 
 			// Crop page: the crop switch with its position and size boxes, the aspect ratio.
@@ -396,20 +397,22 @@ namespace VideoConverter
 			tbAudio.Controls.AddRange(new System.Windows.Forms.Control[] { lbVolume, tbVolume, lbVolumeV, lbSynchronize, udTimeDelaySynchronize, ImageLine6, btnAudioReset });
 
 			TabControl.Dock = System.Windows.Forms.DockStyle.Fill;
+			TabControl.Size = new System.Drawing.Size(320, 418);
 			TabControl.TabPages.AddRange(pages);
 			pnlTabControl.Dock = System.Windows.Forms.DockStyle.Right;
-			pnlTabControl.Width = 320;
+			pnlTabControl.Size = new System.Drawing.Size(320, 418);
 			pnlTabControl.Controls.Add(TabControl);
 
 			btnOK.Bounds = new System.Drawing.Rectangle(670, 10, 110, 30);
 			btnCancel.Bounds = new System.Drawing.Rectangle(790, 10, 110, 30);
 			btnOK.Anchor = btnCancel.Anchor = System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Right;
 			pnlBottom.Dock = System.Windows.Forms.DockStyle.Bottom;
-			pnlBottom.Height = 50;
+			pnlBottom.Size = new System.Drawing.Size(916, 50);
 			pnlBottom.Controls.AddRange(new System.Windows.Forms.Control[] { btnOK, btnCancel });
 
 			// Buttons whose handlers the code holds.
 			chkCrop.CheckedChanged += chkCrop_CheckedChanged;
+			tpCrop.VisibleChanged += PrePlayer_MouseKeyState;
 			btnCropReset.Click += BtnInitialize_Click;
 			btnL90.Click += BtnRotateLeft_Click;
 			btnR90.Click += BtnRotateRight_Click;

@@ -64,7 +64,7 @@ namespace VideoConverter
 
             picPlayer.BackColor = System.Drawing.Color.Black;
             picPlayer.Anchor = AnchorStyles.Top | AnchorStyles.Bottom | AnchorStyles.Left | AnchorStyles.Right;
-            picPlayer.Bounds = new System.Drawing.Rectangle(0, 0, 620, 410);
+            picPlayer.Bounds = new System.Drawing.Rectangle(0, 0, 636, 414);
             picPlayer.TabStop = false;
             tbProgressBar.Bounds = new System.Drawing.Rectangle(0, 0, 620, 23);
             tbProgressBar.Anchor = AnchorStyles.Top | AnchorStyles.Left | AnchorStyles.Right;
@@ -75,9 +75,10 @@ namespace VideoConverter
             btnPlayerVolume.Bounds = new System.Drawing.Rectangle(118, 30, 27, 27);
             lbTotalTime.Bounds = new System.Drawing.Rectangle(160, 36, 200, 18);
             pnlPlayer.Dock = DockStyle.Bottom;
-            pnlPlayer.Height = 64;
+            pnlPlayer.Size = new System.Drawing.Size(636, 64);
             pnlPlayer.Controls.AddRange(new Control[] { tbProgressBar, btnPre, btnPlay, btnNext, btnPlayerVolume, lbTotalTime });
             pnltop.Dock = DockStyle.Fill;
+            pnltop.Size = new System.Drawing.Size(636, 478);
             pnltop.Controls.AddRange(new Control[] { picPlayer, pnlPlayer });
 
             lbTrimPreferences.Bounds = new System.Drawing.Rectangle(10, 10, 200, 18);
@@ -92,14 +93,14 @@ namespace VideoConverter
             btnReset.Bounds = new System.Drawing.Rectangle(50, 190, 32, 32);
             chkTrimPlayback.Bounds = new System.Drawing.Rectangle(90, 190, 32, 32);
             pnlleft.Dock = DockStyle.Right;
-            pnlleft.Width = 220;
+            pnlleft.Size = new System.Drawing.Size(220, 478);
             pnlleft.Controls.AddRange(new Control[] { lbTrimPreferences, cmbTrimPreferences, lbTrimStart, UpDownTrimStart, lbTrimStop, UpDownTrimStop, btnTrimAddTrim, btnReset, chkTrimPlayback });
 
             btnOK.Bounds = new System.Drawing.Rectangle(600, 10, 110, 30);
             btnCancel.Bounds = new System.Drawing.Rectangle(720, 10, 110, 30);
             btnOK.Anchor = btnCancel.Anchor = AnchorStyles.Top | AnchorStyles.Right;
             pnlBottom.Dock = DockStyle.Bottom;
-            pnlBottom.Height = 50;
+            pnlBottom.Size = new System.Drawing.Size(856, 50);
             pnlBottom.Controls.AddRange(new Control[] { btnOK, btnCancel });
 
             btnOK.Click += btnOK_Click;
@@ -110,6 +111,7 @@ namespace VideoConverter
             cmbTrimPreferences.ComboBox.SelectionChangeCommitted += cmbTrimPreferences_SelectionChangeCommitted;
             UpDownTrimStart.ValueChanged += tbProgressBar_ValueMinChanged;
             UpDownTrimStop.ValueChanged += tbProgressBar_NowValueChanged;
+            tbProgressBar.PropertyChanged += ShowSelectedRange;
 
             ClientSize = new System.Drawing.Size(860, 560);
             Padding = new Padding(2, 32, 2, 0);

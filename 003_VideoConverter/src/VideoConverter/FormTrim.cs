@@ -35,5 +35,16 @@ namespace VideoConverter
         {
             box.Enabled = enabled;
         }
+
+        // The start and stop spinners show the selected range's ends within their limits.
+        private void ShowSelectedRange(object sender, System.ComponentModel.PropertyChangedEventArgs e)
+        {
+            UpDownTrimStart.MinValue = tbProgressBar.MinClipRangeLow;
+            UpDownTrimStart.MaxValue = tbProgressBar.MaxClipRangeLow;
+            UpDownTrimStart.Value = tbProgressBar.ClipRangeLow;
+            UpDownTrimStop.MinValue = tbProgressBar.MinClipRangeHigh;
+            UpDownTrimStop.MaxValue = tbProgressBar.MaxClipRangeHigh;
+            UpDownTrimStop.Value = tbProgressBar.ClipRangeHigh;
+        }
     }
 }

@@ -2,6 +2,9 @@ using System;
 using System.Drawing;
 using System.Threading;
 using AssemConverter.Media.FFMpeg;
+using System.Windows.Forms;
+using VideoConverter.Controls;
+using VideoConverter.Controls.Custom;
 using VideoPlayback;
 
 namespace VideoConverter;
@@ -15,25 +18,55 @@ public partial class PicturePlayer
 	/// <summary>Binds the player's controls to the view model and registers this box.</summary>
 	public void FrameWork(object btnPlay, object btnPre, object btnNext, object seekBar, object lblTotalTime, object btnPlayerVolume)
 	{
-		try
+		BindingHelpers.BindPreview(new BindingHelpers.PictureKey(this)
 		{
-			BindingHelpers.BindPreview(new BindingHelpers.PictureKey(this)
+			Reserved1 = btnNext,
+			Reserved2 = btnPre,
+			Reserved5 = btnPlay,
+			Reserved6 = btnPlayerVolume,
+			Reserved7 = lblTotalTime,
+			Reserved8 = seekBar
+		});
+		// The play button, seek bar and time label are bound by property names that are hidden
+		// strings; where those bindings could not be made, they follow the view model here.
+		BindingHelpers.MediaPlayerViewModel model = BindingHelpers.GetViewModel(this);
+		var play = btnPlay as ImageCheckBox;
+		var bar = seekBar as CustTrackBar;
+		var label = lblTotalTime as Control;
+		if (play != null && play.DataBindings.Count == 0)
+			play.CheckedChanged += (s, e) =>
 			{
-				Reserved1 = btnNext,
-				Reserved2 = btnPre,
-				Reserved5 = btnPlay,
-				Reserved6 = btnPlayerVolume,
-				Reserved7 = lblTotalTime,
-				Reserved8 = seekBar
-			});
-		}
-		catch (ArgumentException)
+				if (play.Checked != (model.Playing == true))
+					model.Playing = play.Checked;
+			};
+		else
+			play = null;
+		if (bar != null && bar.DataBindings.Count == 0)
+			bar.CustomScrollChange += (s, e) => model.Progress = TimeSpan.FromMilliseconds(bar.Value);
+		else
+			bar = null;
+		if (label != null && label.DataBindings.Count != 0)
+			label = null;
+		model.PropertyChanged += (s, e) => PostToUi(() =>
 		{
-			// The controls' bindings name their properties with hidden strings; where those can't be
-			// bound (the hidden-string stand-in), the preview is registered without its controls, so
-			// playback, frames and snapshots still run.
-			BindingHelpers.BindPreview(new BindingHelpers.PictureKey(this));
-		}
+			if (play != null && e.PropertyName == nameof(model.Playing))
+				play.Checked = model.Playing == true;
+			else if (bar != null && e.PropertyName == nameof(model.Duration))
+				bar.MaxValue = (int)Math.Max(1000d, model.Duration.TotalMilliseconds);
+			else if (bar != null && e.PropertyName == nameof(model.Progress))
+				bar.Value = (int)model.Progress.TotalMilliseconds;
+			if (label != null)
+				label.Text = model.ProgressString;
+		});
+	}
+
+	private void PostToUi(Action action)
+	{
+		// Posted, so the view model has finished the change (the time text follows the position).
+		if (!IsHandleCreated)
+			action();
+		else if (!IsDisposed)
+			BeginInvoke(action);
 	}
 
 	/// <summary>The task item the player shows.</summary>

@@ -10,10 +10,20 @@ namespace VideoConverter
 	{
 		public bool NeedSaveConfig { get; set; }
 
+		// A page that is never shown gets no Load but is still saved on OK, so its values are read
+		// as soon as it is placed in the dialog.
+		protected override void OnParentChanged(EventArgs e)
+		{
+			base.OnParentChanged(e);
+			if (Parent != null)
+			{
+				LoadConfigs();
+			}
+		}
+
 		protected override void OnLoad(EventArgs e)
 		{
 			base.OnLoad(e);
-			LoadConfigs();
 			UpdateLanguage();
 		}
 

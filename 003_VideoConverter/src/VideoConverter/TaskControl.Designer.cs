@@ -297,6 +297,14 @@ namespace VideoConverter
 			this.miLock.IsCheckedChanged += new EventHandler(this.MenuItem_IsCheckedChanged);
 			this.miSleep.IsCheckedChanged += new EventHandler(this.MenuItem_IsCheckedChanged);
 			this.miQuit.IsCheckedChanged += new EventHandler(this.MenuItem_IsCheckedChanged);
+			// A click on a choice is handed on, so the drop-down that hosts this panel can close.
+			foreach (MainMenuItem mainMenuItem in new MainMenuItem[] { this.miDoNothing, this.miShutdown, this.miLock, this.miSleep, this.miQuit })
+			{
+				mainMenuItem.Click += delegate(object o, EventArgs e)
+				{
+					this.MenuItemClick?.Invoke(o, e);
+				};
+			}
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]

@@ -135,7 +135,23 @@ namespace VideoPlayback
 
         internal static void AddBinding(object bindings, object binding)
         {
-            ((ControlBindingsCollection)bindings).Add((Binding)binding);
+            try
+            {
+                ((ControlBindingsCollection)bindings).Add((Binding)binding);
+            }
+            catch (ArgumentException)
+            {
+                // The property names are hidden strings; where they can't be bound (the
+                // hidden-string stand-in), the binding is left out and the rest of the preview's
+                // controls are still wired (PicturePlayer.FrameWork joins the left-out ones).
+            }
+        }
+
+        /// <summary>The view model registered for the box, or null.</summary>
+        public static MediaPlayerViewModel GetViewModel(object pictureBox)
+        {
+            StateByPictureBox.TryGetValue(new PictureKey((PictureBox)pictureBox), out MediaPlayerViewModel viewModel);
+            return viewModel;
         }
 
         internal static void AddClickHandler(object control, object handler)

@@ -109,6 +109,9 @@ namespace VideoConverter.ProFileControls {
             using (BufferedGraphics bg = BufferedGraphicsManager.Current.Allocate(args.Graphics, rect))
             {
                 Graphics g = bg.Graphics;
+                // Mono's buffer starts at the row's corner; moved to the row, as on Windows, so rows below the first land in it.
+                if (g.Transform.OffsetX == 0 && g.Transform.OffsetY == 0)
+                    g.TranslateTransform(-rect.X, -rect.Y);
                 g.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.AntiAlias;
                 g.TextRenderingHint = System.Drawing.Text.TextRenderingHint.ClearTypeGridFit;
                 g.PixelOffsetMode = System.Drawing.Drawing2D.PixelOffsetMode.Half;

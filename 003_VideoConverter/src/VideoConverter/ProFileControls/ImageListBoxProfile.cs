@@ -114,6 +114,11 @@ public class ImageListBoxProfile : ImageListBox
 		try
 		{
 			Graphics graphics = bufferedGraphics.Graphics;
+			// Mono's buffer starts at the row's corner; moved to the row, as on Windows, so rows below the first land in it.
+			if (graphics.Transform.OffsetX == 0 && graphics.Transform.OffsetY == 0)
+			{
+				graphics.TranslateTransform(-bounds.X, -bounds.Y);
+			}
 			graphics.SmoothingMode = SmoothingMode.AntiAlias;
 			graphics.TextRenderingHint = System.Drawing.Text.TextRenderingHint.ClearTypeGridFit;
 			graphics.PixelOffsetMode = PixelOffsetMode.Half;
