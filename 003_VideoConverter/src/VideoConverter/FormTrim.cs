@@ -36,15 +36,25 @@ namespace VideoConverter
             box.Enabled = enabled;
         }
 
-        // The start and stop spinners show the selected range's ends within their limits.
+        // The start and stop spinners show the selected range's ends within their limits; shown
+        // values are not written back.
         private void ShowSelectedRange(object sender, System.ComponentModel.PropertyChangedEventArgs e)
         {
-            UpDownTrimStart.MinValue = tbProgressBar.MinClipRangeLow;
-            UpDownTrimStart.MaxValue = tbProgressBar.MaxClipRangeLow;
-            UpDownTrimStart.Value = tbProgressBar.ClipRangeLow;
-            UpDownTrimStop.MinValue = tbProgressBar.MinClipRangeHigh;
-            UpDownTrimStop.MaxValue = tbProgressBar.MaxClipRangeHigh;
-            UpDownTrimStop.Value = tbProgressBar.ClipRangeHigh;
+            bool showing = HwMkGIw3vU;
+            HwMkGIw3vU = true;
+            try
+            {
+                UpDownTrimStart.MinValue = tbProgressBar.MinClipRangeLow;
+                UpDownTrimStart.MaxValue = tbProgressBar.MaxClipRangeLow;
+                UpDownTrimStart.Value = tbProgressBar.ClipRangeLow;
+                UpDownTrimStop.MinValue = tbProgressBar.MinClipRangeHigh;
+                UpDownTrimStop.MaxValue = tbProgressBar.MaxClipRangeHigh;
+                UpDownTrimStop.Value = tbProgressBar.ClipRangeHigh;
+            }
+            finally
+            {
+                HwMkGIw3vU = showing;
+            }
         }
     }
 }

@@ -18,17 +18,25 @@ public partial class PicturePlayer
 	/// <summary>Binds the player's controls to the view model and registers this box.</summary>
 	public void FrameWork(object btnPlay, object btnPre, object btnNext, object seekBar, object lblTotalTime, object btnPlayerVolume)
 	{
-		BindingHelpers.BindPreview(new BindingHelpers.PictureKey(this)
+		try
 		{
-			Reserved1 = btnNext,
-			Reserved2 = btnPre,
-			Reserved5 = btnPlay,
-			Reserved6 = btnPlayerVolume,
-			Reserved7 = lblTotalTime,
-			Reserved8 = seekBar
-		});
-		// The play button, seek bar and time label are bound by property names that are hidden
-		// strings; where those bindings could not be made, they follow the view model here.
+			BindingHelpers.BindPreview(new BindingHelpers.PictureKey(this)
+			{
+				Reserved1 = btnNext,
+				Reserved2 = btnPre,
+				Reserved5 = btnPlay,
+				Reserved6 = btnPlayerVolume,
+				Reserved7 = lblTotalTime,
+				Reserved8 = seekBar
+			});
+		}
+		catch (ArgumentException)
+		{
+			// The controls' bindings name their properties with hidden strings; where those can't be
+			// bound (the hidden-string stand-in), the preview is registered without its controls.
+			BindingHelpers.BindPreview(new BindingHelpers.PictureKey(this));
+		}
+		// The play button, seek bar and time label then follow the view model here.
 		BindingHelpers.MediaPlayerViewModel model = BindingHelpers.GetViewModel(this);
 		var play = btnPlay as ImageCheckBox;
 		var bar = seekBar as CustTrackBar;

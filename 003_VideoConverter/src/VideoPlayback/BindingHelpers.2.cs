@@ -135,16 +135,7 @@ namespace VideoPlayback
 
         internal static void AddBinding(object bindings, object binding)
         {
-            try
-            {
-                ((ControlBindingsCollection)bindings).Add((Binding)binding);
-            }
-            catch (ArgumentException)
-            {
-                // The property names are hidden strings; where they can't be bound (the
-                // hidden-string stand-in), the binding is left out and the rest of the preview's
-                // controls are still wired (PicturePlayer.FrameWork joins the left-out ones).
-            }
+            ((ControlBindingsCollection)bindings).Add((Binding)binding);
         }
 
         /// <summary>The view model registered for the box, or null.</summary>
