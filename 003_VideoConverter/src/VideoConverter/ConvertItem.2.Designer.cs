@@ -181,6 +181,9 @@ namespace VideoConverter
 		protected override void OnMouseLeave(EventArgs e)
 		{
 			base.OnMouseLeave(e);
+			// Moving onto a child (the play or remove button) leaves the row too; it stays hovered.
+			if (ClientRectangle.Contains(PointToClient(MousePosition)))
+				return;
 			this.ControlState = VideoConverter.ControlState.Normal;
 			btnPlay.Visible = false;
 			btnRemove.Visible = false;
