@@ -518,12 +518,7 @@ namespace VideoConverter
 
         private void ConvertItem_MouseLeave(object sender, EventArgs e)
         {
-            // Leaving a child control raises this too; the row stays hovered while the pointer is inside it.
-            if (ClientRectangle.Contains(PointToClient(MousePosition)))
-                return;
-            this.ControlState = VideoConverter.ControlState.Normal;
-            btnPlay.Visible = false;
-            btnRemove.Visible = false;
+            // The hover state is reset in OnMouseLeave (ConvertItem.2.Designer.cs), which raises this.
         }
 
         /// <summary>True while the row's source is usable media that is still on disk.</summary>
