@@ -103,7 +103,7 @@ internal static class Clips
 
 	public static string NewFolder()
 	{
-		string dir = Path.Combine(Path.GetTempPath(), "vc-tests-" + Guid.NewGuid().ToString("N"));
+		string dir = Path.Combine(TestApp.Root, Guid.NewGuid().ToString("N"));
 		Directory.CreateDirectory(dir);
 		return dir;
 	}

@@ -16,7 +16,7 @@ namespace VideoConverterTests;
 /// </summary>
 public class ProfileTests
 {
-	private static readonly string Dir = Path.Combine(Path.GetTempPath(), "vc-profile-tests");
+	private static readonly string Dir = Path.Combine(TestApp.Root, "profile");
 
 	/// <summary>A 2 s, 320x240 H.264/AAC clip.</summary>
 	private static readonly Lazy<string> Input = new Lazy<string>(() =>

@@ -16,7 +16,7 @@ public class SettingsTests
 	public void OkSavesSettingsThatTheNextLoadReadsBack()
 	{
 		TestApp.Start();
-		string outDir = Path.Combine(Path.GetTempPath(), "vc-settings-" + Guid.NewGuid().ToString("N"));
+		string outDir = Path.Combine(TestApp.Root, "settings-out");
 		using (var form = new FormSetting())
 		{
 			form.Show();

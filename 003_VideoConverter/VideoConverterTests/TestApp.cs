@@ -1,4 +1,6 @@
+using System;
 using System.Collections.Generic;
+using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using VideoConverter;
@@ -17,12 +19,18 @@ internal static class TestApp
 
 	private static bool started;
 
+	/// <summary>This run's folder: the per-user settings and every test's files, gone when the run ends.</summary>
+	public static readonly string Root = Path.Combine(Path.GetTempPath(), "vc-tests-" + Guid.NewGuid().ToString("N"));
+
 	public static void Start()
 	{
 		lock (gate)
 		{
 			if (!started)
 			{
+				// The per-user configuration folder (Mono's ApplicationData) is this run's, not the user's.
+				Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Root, "config"));
+				AppDomain.CurrentDomain.DomainUnload += (s, e) => Directory.Delete(Root, true);
 				StartupModule.Start();
 				started = true;
 			}
