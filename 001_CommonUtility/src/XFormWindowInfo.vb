@@ -1,5 +1,3 @@
-Imports System.Windows.Forms
-
 ''' <summary>
 ''' Base form of XFormMsgBox: a plain fixed dialog shown in the centre of the screen.
 ''' </summary>

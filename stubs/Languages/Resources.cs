@@ -7,9 +7,9 @@ namespace LanguageResources
 	{
 		/// <summary>Lookup key of the profile tab titles.</summary>
 		public const string Menu = "Menu";
-		public const string Menu_223 = "Video";
-		public const string Menu_224 = "Audio";
-		public const string Menu_225 = "Device";
+		public const string Menu_223 = "Menu_223";
+		public const string Menu_224 = "Menu_224";
+		public const string Menu_225 = "Menu_225";
 	}
 
 	namespace Properties

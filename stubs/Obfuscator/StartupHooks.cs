@@ -20,3 +20,24 @@ namespace Bootstrap
         }
     }
 }
+
+// The two hooks Main calls: before it reads the command line, and after the product's identity is set.
+namespace LibraryBootstrap
+{
+    internal static class RuntimeInitializer
+    {
+        internal static void Initialize()
+        {
+        }
+    }
+}
+
+namespace ApplicationLauncher
+{
+    internal static class StartupHelper
+    {
+        internal static void Run()
+        {
+        }
+    }
+}

@@ -1,7 +1,3 @@
-Imports System.IO
-Imports System.Windows.Forms
-Imports System.Xml
-
 Namespace LangUtils
 ''' <summary>
 ''' Finds the language files the program ships: Lang\*.xml beside the program, each

@@ -1,5 +1,3 @@
-Imports System.Windows.Forms
-
 Namespace ProjectInfoManger
 ''' <summary>
 ''' The running product's identity, set once by Init at start-up (before Config, the licence

@@ -1,6 +1,3 @@
-Imports System.IO
-Imports System.Windows.Forms
-
 Namespace ProjectInfoManger
 ''' <summary>
 ''' Web addresses of the product. The pages are only handed to the browser. The two that are

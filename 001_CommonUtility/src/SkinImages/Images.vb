@@ -1,5 +1,3 @@
-Imports System.Drawing
-
 Namespace SkinImages
 ''' <summary>
 ''' The skin's image table (ResMgr.Table). Each image is read from the skin folder as

@@ -1,5 +1,3 @@
-Imports System.Drawing
-
 ''' <summary>Images the message boxes of AutoUpdate show; read from the skin folder like ResMgr.Table.</summary>
 Public Class ImgManager
     Public Shared ReadOnly Property Taskbar As Image

@@ -1,5 +1,3 @@
-Imports System.Drawing
-
 ' Shared look of the program's controls: the mask painted over a disabled control, the main colours,
 ' and the check-mark and check-box images (blank placeholders: the art is missing).
 Public Class ShowDisableMask

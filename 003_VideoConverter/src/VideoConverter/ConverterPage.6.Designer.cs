@@ -49,7 +49,7 @@ namespace VideoConverter
             {
                 return;
             }
-            ShowFormDialogOwned(new FormTrialReminder(), FindParentForm(this));
+            ShowFormDialogOwned(GetFormTrialReminder(GetTrialSettingsValue()), FindParentForm(this));
             UcSwitchMerge.IsOn = false;
         }
 

@@ -274,6 +274,12 @@ namespace VideoConverter {
         internal static double ParseNumericValue(object value) {
             return Microsoft.VisualBasic.Conversion.Val(value);
         }
+        internal static object GetTrialSettingsValue() {
+            return TrialServices.TrialState.u6Ix6Er3Jj;
+        }
+        internal static object GetFormTrialReminder(object forms) {
+            return ((TrialServices.TrialState.TrialForm)(forms)).FormTrialReminder;
+        }
         internal static object FindParentForm(object control) {
             return ((System.Windows.Forms.Control)(control)).FindForm();
         }

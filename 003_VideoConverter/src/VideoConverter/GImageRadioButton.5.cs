@@ -350,6 +350,12 @@ public partial class GImageRadioButton : RadioButton
     }
 
     [MethodImpl(MethodImplOptions.NoInlining)]
+    internal static void InitializeRuntime()
+    {
+        K8Mm4Y4rW64B2np3XQj.CrH84N4xB2LTrpjNZvf.mvbcSwIzxmZfa();
+    }
+
+    [MethodImpl(MethodImplOptions.NoInlining)]
     internal static Color ColorFromRgb(int a, int e, int g)
     {
         return Color.FromArgb(a, e, g);

@@ -13,9 +13,6 @@ using System.Threading.Tasks;
 using System.Windows.Forms;
 using Utils.WinAPI;
 
-// The csproj does not generate assembly attributes, so its InternalsVisibleTo item needs this line.
-[assembly: System.Runtime.CompilerServices.InternalsVisibleTo("VideoConverterTests")]
-
 namespace VideoConverter;
 
 internal sealed class StartupModule
@@ -92,9 +89,11 @@ internal sealed class StartupModule
 		LogStartup(logger);
 		EnableVisualStyles();
 		SetCompatibleTextRendering(false);
+		InitializeDependencies();
 		HandleCommandLineArgs(GetCommandLineArgs(), logger);
 		// Config and AppSettings build their paths from the product's identity, so it comes first.
 		InitAppInfo(default, ProjectInfoManger.Products.AppNameEnum.VideoConverterUltimate, Application.CompanyName, "license.ini");
+		InitializeProjectCore();
 		AppSettings.Load();
 		if (checkSingleInstance)
 		{
@@ -405,6 +404,11 @@ internal sealed class StartupModule
 		Application.SetCompatibleTextRenderingDefault(a);
 	}
 
+	internal static void InitializeDependencies()
+	{
+		LibraryBootstrap.RuntimeInitializer.Initialize();
+	}
+
 	internal static object GetCommandLineArgs()
 	{
 		return Environment.GetCommandLineArgs();
@@ -418,6 +422,11 @@ internal sealed class StartupModule
 	internal static void InitAppInfo(ProjectInfoManger.Companys.enumDomainsID a, ProjectInfoManger.Products.AppNameEnum e, object g, object h)
 	{
 		ProjectInfoManger.AppInfo.Init(a, e, (string)g, (string)h);
+	}
+
+	internal static void InitializeProjectCore()
+	{
+		ApplicationLauncher.StartupHelper.Run();
 	}
 
 	internal static void StartSingleInstanceCheck()
