@@ -9,13 +9,14 @@ using System.Threading;
 using System.Windows.Forms;
 using AssemConverter.Media.FFMpeg;
 using VideoConverter;
+using VideoConverter.Controls;
 using VideoConverter.Controls.Custom;
 using VideoPlayback;
 using Xunit;
 
 namespace VideoConverterTests;
 
-/// <summary>The preview player: a snapshot taken through the player's view model.</summary>
+/// <summary>The preview player: snapshot, Next/Prev, volume and the end of the clip, through the player's view model.</summary>
 public class PreviewTests
 {
 	[Fact]
@@ -24,7 +25,7 @@ public class PreviewTests
 		Clips.UseLoopContext();
 		string dir = Clips.NewFolder();
 		TaskItem item = Clips.Item(dir);
-		string snapDir = Path.Combine(dir, "snap");
+		string snapDir = Path.Combine(dir, "Snap");
 
 		using (var form = new Form())
 		{
@@ -45,6 +46,60 @@ public class PreviewTests
 				Assert.Equal(new Size(320, 240), picture.Size);
 		}
 	}
+
+	[Fact]
+	public void NextAndPrevMoveFiveSecondsAndTheVolumeReachesThePlayer()
+	{
+		using (FormPlayer form = OpenPlayer(out BindingHelpers.MediaPlayerViewModel model))
+		{
+			// Paused, so the position stands still until a click moves it (which plays on).
+			model.Playing = false;
+			Application.DoEvents();
+			double before = model.Progress.TotalSeconds;
+			Click(TestApp.Find<Control>(form, "btnNext"));
+			Assert.InRange(model.Progress.TotalSeconds, before + 4.9, before + 5.6);
+
+			before = model.Progress.TotalSeconds;
+			Click(TestApp.Find<Control>(form, "btnPre"));
+			Assert.InRange(model.Progress.TotalSeconds, before - 5, before - 4.4);
+
+			TestApp.Find<ImageVolumeButton>(form).Volume = 30;
+			Assert.Equal(30, model.Volume);
+			form.Close();
+		}
+	}
+
+	[Fact]
+	public void PlaybackGoesOnFromTheStartAfterTheEnd()
+	{
+		using (FormPlayer form = OpenPlayer(out BindingHelpers.MediaPlayerViewModel model))
+		{
+			model.Progress = TimeSpan.FromSeconds(9.5);
+			Clips.Pump(() => model.Progress.TotalSeconds < 1);
+			Clips.Pump(() => model.Progress.TotalSeconds >= 1);
+			Assert.True(model.Playing);
+			form.Close();
+		}
+	}
+
+	// The preview window as the list's play button opens it, playing a 10 s clip.
+	private static FormPlayer OpenPlayer(out BindingHelpers.MediaPlayerViewModel model)
+	{
+		Clips.UseLoopContext();
+		var form = new FormPlayer { PlayTask = Clips.Item(Clips.NewFolder()) };
+		form.Show();
+		var player = TestApp.Find<PicturePlayer>(form);
+		Clips.Pump(() => player.VPCls != null && player.VPCls.sdl_init_done);
+		model = BindingHelpers.GetViewModel(player);
+		Assert.True(model.Playing);
+		return form;
+	}
+
+	// A click on a picture button, as the mouse gives it.
+	private static void Click(Control button)
+	{
+		typeof(Control).GetMethod("OnClick", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(button, new object[] { EventArgs.Empty });
+	}
 }
 
 /// <summary>Trim: the dialog's ranges become the task's clips, and the conversion keeps just those.</summary>
@@ -61,6 +116,7 @@ public class TrimTests
 			AddRanges(form);
 			Clips.Call(form, "TrimRangesToClips");
 		}
+		Assert.Equal(TimeSpan.FromSeconds(3), item.OutDuration);
 
 		ConverterConfig.OutputDir = output;
 		item.StartConvert(dir);

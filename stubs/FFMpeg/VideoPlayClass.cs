@@ -124,9 +124,8 @@ namespace AssemConverter.Media.FFMpeg
                 var now = DateTime.UtcNow;
                 position = Math.Min(duration, position + (now - lastTick).TotalSeconds);
                 lastTick = now;
+                // At the end playback goes on: the caller seeks back to loop, or pauses.
                 finished = position >= duration;
-                if (finished)
-                    playing = false;
             }
             ShowFrame();
             Report(finished ? Taskstate.TASK_FINISH : Taskstate.TASK_PROCESS);

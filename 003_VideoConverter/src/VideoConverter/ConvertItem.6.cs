@@ -391,6 +391,7 @@ namespace VideoConverter
         private void InvokeThirdHandler(object sender, EventArgs args)
         {
             base.Invoke(new Action(this.RefreshTaskItem), new object[0]);
+            base.Invoke(new Action(this.pnlDestInfo.Invalidate), new object[0]);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]

@@ -33,10 +33,11 @@ public partial class PicturePlayer
 		catch (ArgumentException)
 		{
 			// The controls' bindings name their properties with hidden strings; where those can't be
-			// bound (the hidden-string stand-in), the preview is registered without its controls.
-			BindingHelpers.BindPreview(new BindingHelpers.PictureKey(this));
+			// bound (the hidden-string stand-in), the preview is registered with only its Prev/Next
+			// buttons, which take no binding.
+			BindingHelpers.BindPreview(new BindingHelpers.PictureKey(this) { Reserved1 = btnNext, Reserved2 = btnPre });
 		}
-		// The play button, seek bar and time label then follow the view model here.
+		// The play button, seek bar, time label and volume then follow the view model here.
 		BindingHelpers.MediaPlayerViewModel model = BindingHelpers.GetViewModel(this);
 		var play = btnPlay as ImageCheckBox;
 		var bar = seekBar as CustTrackBar;
@@ -55,6 +56,8 @@ public partial class PicturePlayer
 			bar = null;
 		if (label != null && label.DataBindings.Count != 0)
 			label = null;
+		if (btnPlayerVolume is ImageVolumeButton volume && volume.DataBindings.Count == 0)
+			volume.PropertyChanged += (s, e) => model.Volume = volume.Volume;
 		model.PropertyChanged += (s, e) => PostToUi(() =>
 		{
 			if (play != null && e.PropertyName == nameof(model.Playing))

@@ -175,7 +175,7 @@ namespace VideoConverter
             if (convertTask.video_stream == -1)
                 return Resources.AudioThumb;
 
-            pathOrExt = string.IsNullOrEmpty(pathOrExt) ? "png" : pathOrExt.ToLower();
+            pathOrExt = string.IsNullOrEmpty(pathOrExt) ? "png" : pathOrExt;
             string filePath;
             // A value with a path separator, or with a dot that is not leading, is used as the
             // output path. A bare extension such as "png" or ".jpg" instead renames a fresh temp
@@ -338,6 +338,7 @@ namespace VideoConverter
         protected internal void SetTask(ConvertTask task)
         {
             Task = task;
+            SetOutputMediaInfo();
         }
 
         [CLSCompliant(false)]
