@@ -1,3 +1,4 @@
+using System;
 using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
@@ -28,8 +29,7 @@ public class ConvertTests
 		using (var form = new Form())
 		{
 			ConverterPage page = Show(form);
-			var drop = new DragEventArgs(new DataObject(DataFormats.FileDrop, new[] { plain, tracks, text }), 0, 0, 0, DragDropEffects.All, DragDropEffects.None);
-			typeof(ConverterPage).GetMethod("ConvertPage_DragDrop", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(page, new object[] { page.ConvertPage, drop });
+			Assert.Equal(DragDropEffects.Copy, Drop(page, plain, tracks, text));
 
 			var rows = page.ConvertPage.ItemsList.Select(i => i.TaskItem_).ToList();
 			Assert.Equal(new[] { plain, tracks }, rows.Select(r => r.FileInfo.FullName));
@@ -42,6 +42,32 @@ public class ConvertTests
 			Assert.Equal(2, rows[1].Task.audioList.Count);
 			Assert.Single(rows[1].Task.subList);
 		}
+	}
+
+	[Fact]
+	public void AFileThatIsNotMediaBecomesAnInvalidRowWithoutErrors()
+	{
+		string fake = Path.Combine(Clips.NewFolder(), "x.mp4");
+		File.WriteAllText(fake, "not media");
+		var errors = new List<Exception>();
+		ThreadExceptionEventHandler record = (s, e) => errors.Add(e.Exception);
+		Application.ThreadException += record;
+		try
+		{
+			using (var form = new Form())
+			{
+				ConverterPage page = Show(form);
+				Drop(page, fake);
+				form.Refresh();
+				Application.DoEvents();
+				Assert.Equal(TaskItem.TaskState.Invalid, page.ConvertPage.ItemsList.Single().TaskItem_.ConvertState);
+			}
+		}
+		finally
+		{
+			Application.ThreadException -= record;
+		}
+		Assert.Empty(errors);
 	}
 
 	[Fact]
@@ -100,6 +126,20 @@ public class ConvertTests
 		form.Controls.Add(page);
 		form.Show();
 		return page;
+	}
+
+	/// <summary>
+	/// Drags the files over the empty page and drops them there, as an X11 drag source does, which
+	/// offers Copy only; returns the effect the page answers while the files are dragged over it.
+	/// </summary>
+	private static DragDropEffects Drop(ConverterPage page, params string[] files)
+	{
+		Panel content = TestApp.Find<Panel>(page, "pnlContent");
+		var data = new DataObject(DataFormats.FileDrop, files);
+		var over = new DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None);
+		typeof(Control).GetMethod("OnDragOver", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(content, new object[] { over });
+		typeof(Control).GetMethod("OnDragDrop", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(content, new object[] { new DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, over.Effect) });
+		return over.Effect & over.AllowedEffect;
 	}
 
 	private static string Make(string dir, string name, string args)

@@ -17,9 +17,10 @@ namespace Framework.Extension
 {
 	public static class MathExt
 	{
+		/// <summary>value kept within min..max; max wins when it is below min, so (Count - 2).Clamp(0, Count - 1) of an empty list is -1.</summary>
 		public static T Clamp<T>(this T value, T min, T max) where T : IComparable<T>
 		{
-			if (value.CompareTo(min) < 0) return min;
+			if (value.CompareTo(min) < 0) value = min;
 			if (value.CompareTo(max) > 0) return max;
 			return value;
 		}

@@ -104,7 +104,7 @@ namespace VideoConverter
                     // The filter has the form "label(*.list)|*.list", so the display text and the
                     // pattern share the same joined extension string; the third format argument is
                     // not referenced by the format.
-                    ofdExtAudio.Filter = string.Format("{0}(*.{1})|*.{1}", LangHelper.GetLang("*Select audio stream file", "SelectAudio"), audio2_exts2, audio1_exts.Aggregate(string.Empty, filterFunc).Trim(";".ToCharArray()));
+                    ofdExtAudio.Filter = string.Format("{0}(*.{1})|*.{1}", LangHelper.GetLang("SelectAudio", "*Select audio stream file"), audio2_exts2, audio1_exts.Aggregate(string.Empty, filterFunc).Trim(";".ToCharArray()));
                     // Without automatic upgrade the dialog keeps the older look.
                     ofdExtAudio.AutoUpgradeEnabled = false;
                     try
@@ -196,7 +196,7 @@ namespace VideoConverter
                     // ';' at the ends.
                     openFileDialog2.Filter = new string[]
                     {
-                        LangHelper.GetLang("Subtitles files(*.ass;*.ssa;*.srt;*.scc;*.stl;*.dfxp;*.ttml;*.xml;*.sami;*.smi;*.ttxt;*.powerdivx;*.vobsub)|*.ass;*.ssa;*.srt;*.scc;*.stl;*.dfxp;*.xml;*.sami;*.smi;*.ttxt;*.powerdivx;*.idx|*|*.*", "SelectSubtitlesFile"),
+                        LangHelper.GetLang("SelectSubtitlesFile", "Subtitles files(*.ass;*.ssa;*.srt;*.scc;*.stl;*.dfxp;*.ttml;*.xml;*.sami;*.smi;*.ttxt;*.powerdivx;*.vobsub)|*.ass;*.ssa;*.srt;*.scc;*.stl;*.dfxp;*.xml;*.sami;*.smi;*.ttxt;*.powerdivx;*.idx|*|*.*"),
                         "*.ass;*.ssa;*.srt;*.scc;*.stl;*.dfxp;*.xml;*.sami;*.smi;*.ttxt;*.powerdivx;*.idx|*.*"
                     }.Aggregate(string.Empty, func).Trim(";".ToCharArray());
                     openFileDialog2.AutoUpgradeEnabled = false;
@@ -268,7 +268,7 @@ namespace VideoConverter
             }
             // The prompt appears only when the ConfirmOnDelete setting is on; any answer except
             // Yes cancels.
-            if (ConverterConfig.ConfirmOnDelete && FormMsgBox.Show(this.FindForm(), LangHelper.GetLang("*Confirm Delete", "IDS_delete_confirm_title"), LangHelper.GetLang("*Are you sure you want to delete this item?", "IDS_delete_confirm_content"), MessageBoxButtons.YesNo, MessageBoxIcon.Question) != DialogResult.Yes)
+            if (ConverterConfig.ConfirmOnDelete && FormMsgBox.Show(this.FindForm(), LangHelper.GetLang("IDS_delete_confirm_title", "*Confirm Delete"), LangHelper.GetLang("IDS_delete_confirm_content", "*Are you sure you want to delete this item?"), MessageBoxButtons.YesNo, MessageBoxIcon.Question) != DialogResult.Yes)
             {
                 return;
             }

@@ -160,7 +160,7 @@ namespace VideoConverter
 		private void ConvertPage_DragOver(object sender, DragEventArgs e)
 		{
 			if(e.Data.GetDataPresent(DataFormats.FileDrop))
-				e.Effect = DragDropEffects.Link;
+				e.Effect = DragDropEffects.Copy;
 		}
 		private void ConvertPage_DragDrop(object sender, DragEventArgs e)
 		{
@@ -240,8 +240,8 @@ namespace VideoConverter
 			if(isConverting)
 				return;
 
-			// Opens with the third filter entry preselected each time.
-			dlgOpenFile.FilterIndex = 3;
+			// Opens on the first filter entry, the summary of every media type, each time.
+			dlgOpenFile.FilterIndex = 1;
 			DialogResult result = dlgOpenFile.ShowDialog();
 			this.Refresh();
 			if(result != DialogResult.OK)

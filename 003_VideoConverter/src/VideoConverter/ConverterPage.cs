@@ -49,6 +49,10 @@ namespace VideoConverter
 			ConvertPage.DragEnter += ListItems_DragEnter;
 			ConvertPage.DragOver += ConvertPage_DragOver;
 			ConvertPage.DragDrop += ConvertPage_DragDrop;
+			pnlContent.AllowDrop = true;
+			pnlContent.DragEnter += ListItems_DragEnter;
+			pnlContent.DragOver += ConvertPage_DragOver;
+			pnlContent.DragDrop += ConvertPage_DragDrop;
 			Load += ConverterPage_Load;
 			InitializeProfilePopup();
 			ApplySkin();

@@ -309,7 +309,7 @@ namespace VideoConverter
         public void TaskItemOutInfo(TaskItem Item)
         {
             lbTitile.Text = LangHelper.GetLang("AgtVideoConverter_OUT", "OUT");
-            lbFormat.Text = Item.Task.out_fname.ToUpper();
+            lbFormat.Text = (Item.Task.out_fname ?? string.Empty).ToUpper();
 
             TimeSpan time = Item.OutDuration;
 
