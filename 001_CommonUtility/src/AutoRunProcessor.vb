@@ -56,7 +56,8 @@ Public Class AutoRunProcessor
 
         Try
 
-            Dim rk5 As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run", True)
+            ' Created where it is missing, as in a fresh Mono registry; Windows always has it.
+            Dim rk5 As RegistryKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run")
 
             ' An existing entry with the same name is overwritten with this executable path and
             ' its arguments.

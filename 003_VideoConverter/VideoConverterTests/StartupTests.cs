@@ -1,5 +1,8 @@
+using System;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
+using CommonUtility.LangUtils;
 using VideoConverter;
 using Xunit;
 
@@ -25,5 +28,85 @@ public class StartupTests
 		}
 		Assert.Contains(form.pnlContent.Controls.OfType<ConverterPage>(), page => page.Visible);
 		Assert.Empty(Application.OpenForms.OfType<FormTrialReminder>());
+	}
+
+	/// <summary>
+	/// The first start's language (which no file holds) gives the English texts, so the trial
+	/// reminder's buttons have captions; picked in FormLanguage, Chinese gives the Chinese ones.
+	/// </summary>
+	[Fact]
+	public void TrialReminderButtonsHaveCaptionsInTheChosenLanguage()
+	{
+		TestApp.Start();
+		Assert.Equal(new[] { "Register", "Buy Now", "Continue" }, ReminderCaptions());
+		string language = AppSettings.languageCurrent;
+		try
+		{
+			PickLanguage("zh-CN");
+			Assert.Equal(new[] { "请输入购买的授权码", "购买授权", "继续评估体验" }, ReminderCaptions());
+		}
+		finally
+		{
+			PickLanguage("en");
+			AppSettings.languageCurrent = language;
+		}
+	}
+
+	private static string[] ReminderCaptions()
+	{
+		using (var reminder = new FormTrialReminder())
+			return new[] { reminder.btnRegister.TextStr, reminder.btnPurchase.TextStr, reminder.btnEvaluate.TextStr };
+	}
+
+	private static void PickLanguage(string name)
+	{
+		using (var form = new FormLanguage())
+			Raise(form.Controls.OfType<LangItem>().First(item => item.LangName == name), "OnClick", EventArgs.Empty);
+	}
+
+	/// <summary>Closed to the tray, the main window comes back on a click of the tray icon.</summary>
+	[Fact]
+	public void TrayIconClickShowsWindowClosedToTray()
+	{
+		FormMain form = ShownMainForm();
+		AppSettings.ConfirmOnClose = false;
+		AppSettings.CloseToTray = true;
+		form.Close();
+		Assert.False(form.Visible);
+		var icon = (NotifyIcon)typeof(FormMain).GetProperty("notifyIcon", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(form);
+		Raise(icon, "OnMouseUp", new MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0));
+		Clips.Pump(() => form.Visible);
+	}
+
+	/// <summary>
+	/// The shown main window's handle is where a second copy's check (just after AppSettings.Load)
+	/// finds it, and the copy-data message that copy sends (Win32.SendArgs) brings the window up.
+	/// </summary>
+	[Fact]
+	public void SecondCopyFindsMainWindowAndItsMessageShowsIt()
+	{
+		FormMain form = ShownMainForm();
+		AppSettings.Load();
+		Assert.Equal(form.Handle.ToInt32(), AppSettings.GetMainWindowHandle());
+		form.Hide();
+		Raise(form, "WndProc", Message.Create(form.Handle, 74, IntPtr.Zero, IntPtr.Zero));
+		Clips.Pump(() => form.Visible);
+	}
+
+	private static FormMain ShownMainForm()
+	{
+		TestApp.Start();
+		if (!FormMain.Instance.Visible)
+		{
+			TestApp.ContinueTrialWhenReminded();
+			FormMain.Instance.Show();
+		}
+		return FormMain.Instance;
+	}
+
+	/// <summary>Calls a control's or component's own non-public handler, as a real event does.</summary>
+	private static void Raise(object target, string method, object args)
+	{
+		target.GetType().GetMethod(method, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(target, new[] { args });
 	}
 }

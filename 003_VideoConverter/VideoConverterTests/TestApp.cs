@@ -32,6 +32,10 @@ internal static class TestApp
 				Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Root, "config"));
 				AppDomain.CurrentDomain.DomainUnload += (s, e) => Directory.Delete(Root, true);
 				StartupModule.Start();
+				// The test host is the process, so Application.StartupPath is its folder: the language files
+				// copied beside the program are loaded from here, as Initialization.Initialize loads them.
+				new CommonUtility.LangUtils.LangUtils().GetLangFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Lang"), true);
+				CommonUtility.LangHelper.Load(AppSettings.languageCurrent);
 				started = true;
 			}
 		}

@@ -17,9 +17,10 @@ Public Class LangHelper
     ''' <summary>Two-letter code of the loaded language, e.g. "en", "zh".</summary>
     Public Shared Property lang As String = "en"
 
-    ''' <summary>Loads the language whose LanguageName is languageName (from Languages.LangInfo).</summary>
+    ''' <summary>Loads the language whose LanguageName is languageName (from Languages.LangInfo), else English.</summary>
     Public Shared Sub Load(languageName As String)
-        UseLanguage(Languages.LangInfo.Find(Function(l) l IsNot Nothing AndAlso l.LanguageName = languageName))
+        Dim info As LangInfo = Languages.LangInfo.Find(Function(l) l IsNot Nothing AndAlso l.LanguageName = languageName)
+        UseLanguage(If(info, Languages.LangInfo.Find(Function(l) l IsNot Nothing AndAlso l.LanguageName = "en")))
     End Sub
 
     ''' <summary>Switches to the given language and tells every listener.</summary>

@@ -104,6 +104,8 @@ namespace VideoConverter
         [MethodImpl(MethodImplOptions.NoInlining)]
         public static void SaveMainWindowHandle(int mainWindowHandle)
         {
+            // Into the settings file, which the second copy's check reads just after Load.
+            IniFile.IniFilePath = appSettingsFilePath;
             IniFile.Write("PAAS", "OverlayWindowHandle", mainWindowHandle);
         }
 

@@ -424,6 +424,8 @@ namespace VideoConverter
             {
                 if (disposing && this.components != null)
                 {
+                    // Mono's NotifyIcon does not join the container it is given; its tray icon goes here.
+                    this.notifyIcon.Dispose();
                     this.components.Dispose();
                 }
             }
@@ -472,7 +474,9 @@ namespace VideoConverter
             this.SuspendLayout();
 
             this.notifyIcon.Text = "Pelmerel® Video Converter Pro";
+            this.notifyIcon.Icon = VideoConverter.Properties.Resources.Icon;
             this.notifyIcon.Visible = true;
+            this.notifyIcon.Click += delegate { ShowForm(); };
 
             this.MenuMain.Items.AddRange(new System.Windows.Forms.ToolStripItem[] {
             this.miSettings,
@@ -869,6 +873,8 @@ namespace VideoConverter
         protected override void OnShown(EventArgs e)
         {
             base.OnShown(e);
+            // A second copy reads this handle (CheckSingleInstance) and hands its arguments here.
+            AppSettings.SaveMainWindowHandle(this.Handle.ToInt32());
 
             foreach (var itemset in m_controlPages)
             {

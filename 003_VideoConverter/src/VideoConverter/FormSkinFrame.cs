@@ -694,6 +694,11 @@ namespace VideoConverter
             {
                 flag = this.HandleHitTest(ref m);
             }
+            else if (msg == 74)
+            {
+                // WM_COPYDATA: a second copy of the program (Win32.SendArgs) brings up the main window.
+                FormMain.ShowForm();
+            }
             else
             {
                 // Without this check, a maximise request from the system menu, the keyboard or
