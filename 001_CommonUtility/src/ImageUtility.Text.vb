@@ -1,5 +1,3 @@
-Imports System.Drawing.Drawing2D
-
 Partial Public Class ImageUtility
     ''' <summary>
     ''' Draws a text watermark in the corner mp, 10 pixels in from the edges like DrawPic, in

@@ -1,9 +1,3 @@
-Imports System.ComponentModel
-Imports System.IO
-Imports System.Security.Cryptography
-Imports System.Text
-Imports System.Text.RegularExpressions
-
 ' Members of Utils that its other parts call and no file of the first commit defines.
 Partial Public Class Utils
 

@@ -117,6 +117,109 @@ public class ConvertTests
 		Assert.Empty(Directory.GetFiles(output, "*", SearchOption.AllDirectories));
 	}
 
+	/// <summary>The unregistered copy can't merge: switching merge on brings up the trial reminder, and the switch goes back off.</summary>
+	[Fact]
+	public void MergeIsRefusedToTheUnregisteredCopy()
+	{
+		string dir = Clips.NewFolder();
+		using (var form = new Form())
+		{
+			ConverterPage page = Show(form);
+			page.ConvertPage.AddItem(Make(dir, "a.mp4", Short));
+			page.ConvertPage.AddItem(Make(dir, "b.mp4", Short));
+			var merge = TestApp.Find<ucSwitch>(page, "UcSwitchMerge");
+			Assert.True(merge.Enabled);
+			Func<bool> reminded = TestApp.ContinueTrialWhenReminded();
+			TestApp.Raise(merge, "OnMouseClick", new MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0));
+			Assert.True(reminded());
+			Assert.False(merge.IsOn);
+		}
+	}
+
+	/// <summary>
+	/// The list's commands on the selected row: media information shows its probed streams, open file
+	/// location and the output folder's open button go to the file manager.
+	/// </summary>
+	[Fact]
+	public void SelectedRowsInformationAndLocation()
+	{
+		string dir = Clips.NewFolder();
+		File.WriteAllText(Path.Combine(dir, "sub.srt"), "1\n00:00:00,000 --> 00:00:01,000\nHello\n");
+		string clip = Make(dir, "tracks.mkv", Short + " -f lavfi -i sine=frequency=880:duration=1 -i \"" + Path.Combine(dir, "sub.srt") + "\" -map 0 -map 1 -map 2 -map 3 -c:s srt");
+		using (var form = new Form())
+		{
+			ConverterPage page = Show(form);
+			page.ConvertPage.AddItem(clip);
+			string shown = null;
+			TestApp.WhenShown<FormInformation>(info =>
+			{
+				shown = info.Controls[0].Text;
+				info.Close();
+			});
+			TestApp.Raise(page, "HandleInfoButtonClick", null, EventArgs.Empty);
+			Assert.Contains("Video: h264, 160x120", shown);
+			Assert.Contains("Audio track #2", shown);
+			Assert.Contains("Subtitle track #3: subrip", shown);
+
+			TestApp.Raise(page, "HandleOpenFileClick", null, EventArgs.Empty);
+			ConverterConfig.OutputDir = Path.Combine(dir, "Out");
+			TestApp.Raise(page, "BtnSaveto_Click", null, EventArgs.Empty);
+			Clips.Pump(() => TestApp.StubRecord.Contains("explorer.exe /n,/select," + clip)
+				&& TestApp.StubRecord.Contains("explorer.exe /n,/select," + ConverterConfig.OutputDir));
+		}
+	}
+
+	/// <summary>Add folder: the media of the folder picked in the dialog, and of its subfolders, become rows.</summary>
+	[Fact]
+	public void AddFolderAddsTheMediaOfTheFolderAndItsSubfolders()
+	{
+		string dir = Clips.NewFolder();
+		Directory.CreateDirectory(Path.Combine(dir, "sub"));
+		string top = Make(dir, "top.mp4", Short), nested = Make(Path.Combine(dir, "sub"), "nested.avi", Short);
+		File.WriteAllText(Path.Combine(dir, "notes.txt"), "not media");
+		using (var form = new Form())
+		{
+			ConverterPage page = Show(form);
+			TestApp.WhenShown<Form>(dialog =>
+			{
+				Control tree = TestApp.All(dialog).First(c => c.GetType().Name == "FolderBrowserTreeView");
+				((FolderBrowserDialog)tree.GetType().GetField("parentDialog", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(tree)).SelectedPath = dir;
+				((IButtonControl)TestApp.All(dialog).OfType<Button>().First(b => b == dialog.AcceptButton)).PerformClick();
+			}, dialog => TestApp.All(dialog).Any(c => c.GetType().Name == "FolderBrowserTreeView"));
+			TestApp.Raise(page, "AddFolder_Click", null, EventArgs.Empty);
+			Assert.Equal(new[] { nested, top }, page.ConvertPage.ItemsList.Select(i => i.TaskItem_.FileInfo.FullName).OrderBy(f => f));
+		}
+	}
+
+	/// <summary>A row's remove button takes that row once confirmed; Clear takes the rest once confirmed.</summary>
+	[Fact]
+	public void RemoveTakesTheRowAndClearTheRest()
+	{
+		string dir = Clips.NewFolder();
+		string a = Make(dir, "a.mp4", Short), b = Make(dir, "b.mp4", Short), c = Make(dir, "c.mp4", Short);
+		ConverterConfig.ConfirmOnDelete = true;
+		using (var form = new Form())
+		{
+			ConverterPage page = Show(form);
+			foreach (string clip in new[] { a, b, c })
+				page.ConvertPage.AddItem(clip);
+			string question = null;
+			TestApp.WhenShown<FormMsgBox>(box =>
+			{
+				question = box.Text + box.lbMessage.Text;
+				((IButtonControl)box.btnOK).PerformClick();
+			});
+			TestApp.Raise(page.ConvertPage.ItemsList[1], "OnDeleteClick", null, EventArgs.Empty);
+			Assert.Equal(new[] { a, c }, page.ConvertPage.ItemsList.Select(i => i.TaskItem_.FileInfo.FullName));
+			Assert.DoesNotContain("IDS_", question);
+
+			Func<bool> asked = TestApp.WhenShown<FormMsgBox>(box => ((IButtonControl)box.btnOK).PerformClick());
+			TestApp.Raise(page, "BtnClear_Click", null, EventArgs.Empty);
+			Assert.True(asked());
+			Assert.Empty(page.ConvertPage.ItemsList);
+		}
+	}
+
 	/// <summary>The convert page in a shown window; the completion message and folder opening are turned off, as in the settings.</summary>
 	private static ConverterPage Show(Form form)
 	{
@@ -141,6 +244,9 @@ public class ConvertTests
 		typeof(Control).GetMethod("OnDragDrop", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(content, new object[] { new DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, over.Effect) });
 		return over.Effect & over.AllowedEffect;
 	}
+
+	/// <summary>The ffmpeg inputs of a 1 s, 160x120 clip with sound.</summary>
+	private const string Short = "-f lavfi -i testsrc=size=160x120:rate=25:duration=1 -f lavfi -i sine=duration=1";
 
 	private static string Make(string dir, string name, string args)
 	{

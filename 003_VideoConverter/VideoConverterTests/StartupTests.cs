@@ -2,6 +2,7 @@ using System;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
+using CommonUtility;
 using CommonUtility.LangUtils;
 using VideoConverter;
 using Xunit;
@@ -17,16 +18,14 @@ public class StartupTests
 	[Fact]
 	public void StartUpOpensMainWindowOnConvertPage()
 	{
-		TestApp.Start();
-		FormMain form = FormMain.Instance;
-		TestApp.ContinueTrialWhenReminded();
-		form.Show();
+		FormMain form = TestApp.ShownMainForm();
 		for (int i = 0; i < 50; i++)
 		{
 			Application.DoEvents();
 			System.Threading.Thread.Sleep(20);
 		}
 		Assert.Contains(form.pnlContent.Controls.OfType<ConverterPage>(), page => page.Visible);
+		Assert.True(TestApp.Reminded());
 		Assert.Empty(Application.OpenForms.OfType<FormTrialReminder>());
 	}
 
@@ -60,21 +59,36 @@ public class StartupTests
 
 	private static void PickLanguage(string name)
 	{
+		// Pages that earlier tests made and disposed stay on the static event (the program has one page all
+		// its life): drop their handlers first.
+		FieldInfo changed = typeof(LangHelper).GetField("LanguageChangedEvent", BindingFlags.Static | BindingFlags.NonPublic);
+		var live = ((Delegate)changed.GetValue(null)).GetInvocationList().Where(h => !(h.Target is Control c && c.IsDisposed));
+		changed.SetValue(null, Delegate.Combine(live.ToArray()));
 		using (var form = new FormLanguage())
-			Raise(form.Controls.OfType<LangItem>().First(item => item.LangName == name), "OnClick", EventArgs.Empty);
+			TestApp.Raise(form.Controls.OfType<LangItem>().First(item => item.LangName == name), "OnClick", EventArgs.Empty);
 	}
 
-	/// <summary>Closed to the tray, the main window comes back on a click of the tray icon.</summary>
+	/// <summary>
+	/// Closing the main window, the user picks the tray in FormClose: the window hides, and comes back
+	/// on a click of the tray icon.
+	/// </summary>
 	[Fact]
 	public void TrayIconClickShowsWindowClosedToTray()
 	{
-		FormMain form = ShownMainForm();
-		AppSettings.ConfirmOnClose = false;
-		AppSettings.CloseToTray = true;
+		FormMain form = TestApp.ShownMainForm();
+		AppSettings.ConfirmOnClose = true;
+		AppSettings.CloseToTray = false;
+		Func<bool> asked = TestApp.WhenShown<FormClose>(dialog =>
+		{
+			dialog.radCloseToTray.PerformClick();
+			((IButtonControl)dialog.btnOK).PerformClick();
+		});
 		form.Close();
+		Assert.True(asked());
+		Assert.True(AppSettings.CloseToTray);
 		Assert.False(form.Visible);
 		var icon = (NotifyIcon)typeof(FormMain).GetProperty("notifyIcon", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(form);
-		Raise(icon, "OnMouseUp", new MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0));
+		TestApp.Raise(icon, "OnMouseUp", new MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0));
 		Clips.Pump(() => form.Visible);
 	}
 
@@ -85,28 +99,11 @@ public class StartupTests
 	[Fact]
 	public void SecondCopyFindsMainWindowAndItsMessageShowsIt()
 	{
-		FormMain form = ShownMainForm();
+		FormMain form = TestApp.ShownMainForm();
 		AppSettings.Load();
 		Assert.Equal(form.Handle.ToInt32(), AppSettings.GetMainWindowHandle());
 		form.Hide();
-		Raise(form, "WndProc", Message.Create(form.Handle, 74, IntPtr.Zero, IntPtr.Zero));
+		TestApp.Raise(form, "WndProc", Message.Create(form.Handle, 74, IntPtr.Zero, IntPtr.Zero));
 		Clips.Pump(() => form.Visible);
-	}
-
-	private static FormMain ShownMainForm()
-	{
-		TestApp.Start();
-		if (!FormMain.Instance.Visible)
-		{
-			TestApp.ContinueTrialWhenReminded();
-			FormMain.Instance.Show();
-		}
-		return FormMain.Instance;
-	}
-
-	/// <summary>Calls a control's or component's own non-public handler, as a real event does.</summary>
-	private static void Raise(object target, string method, object args)
-	{
-		target.GetType().GetMethod(method, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(target, new[] { args });
 	}
 }

@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using VideoConverter;
 using Xunit;
@@ -22,6 +23,21 @@ internal static class TestApp
 	/// <summary>This run's folder: the per-user settings and every test's files, gone when the run ends.</summary>
 	public static readonly string Root = Path.Combine(Path.GetTempPath(), "vc-tests-" + Guid.NewGuid().ToString("N"));
 
+	/// <summary>What the host stand-ins (file manager, browser, system) were asked to do in this run.</summary>
+	public static string StubRecord => File.Exists(Path.Combine(Root, "stubs.log")) ? File.ReadAllText(Path.Combine(Root, "stubs.log")) : "";
+
+	/// <summary>The repository's stubs folder.</summary>
+	public static string Stubs
+	{
+		get
+		{
+			string dir = AppDomain.CurrentDomain.BaseDirectory;
+			while (!Directory.Exists(Path.Combine(dir, "stubs")))
+				dir = Path.GetDirectoryName(dir.TrimEnd(Path.DirectorySeparatorChar));
+			return Path.Combine(dir, "stubs");
+		}
+	}
+
 	public static void Start()
 	{
 		lock (gate)
@@ -31,6 +47,9 @@ internal static class TestApp
 				// The per-user configuration folder (Mono's ApplicationData) is this run's, not the user's.
 				Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Root, "config"));
 				AppDomain.CurrentDomain.DomainUnload += (s, e) => Directory.Delete(Root, true);
+				// The host stand-ins first on PATH, recording into this run's folder, as the start command has them.
+				Environment.SetEnvironmentVariable("PATH", Path.Combine(Stubs, "bin") + Path.PathSeparator + Environment.GetEnvironmentVariable("PATH"));
+				Environment.SetEnvironmentVariable("VC_STUB_LOG", Path.Combine(Root, "stubs.log"));
 				StartupModule.Start();
 				// The test host is the process, so Application.StartupPath is its folder: the language files
 				// copied beside the program are loaded from here, as Initialization.Initialize loads them.
@@ -43,21 +62,50 @@ internal static class TestApp
 
 	/// <summary>
 	/// Does what a user does when the unregistered copy's trial reminder comes up: presses Continue.
-	/// The timer runs inside the reminder's own modal loop.
 	/// </summary>
-	public static void ContinueTrialWhenReminded()
+	public static Func<bool> ContinueTrialWhenReminded()
 	{
+		return WhenShown<FormTrialReminder>(reminder => ((IButtonControl)reminder.btnEvaluate).PerformClick());
+	}
+
+	/// <summary>
+	/// When a window of type T that matches comes up, does in it what the user does; the timer runs
+	/// inside the window's own modal loop. The answer tells whether it came up.
+	/// </summary>
+	public static Func<bool> WhenShown<T>(Action<T> act, Func<T, bool> match = null) where T : Form
+	{
+		bool shown = false;
 		var timer = new Timer { Interval = 200 };
 		timer.Tick += (s, e) =>
 		{
-			FormTrialReminder reminder = Application.OpenForms.OfType<FormTrialReminder>().FirstOrDefault();
-			if (reminder != null)
+			T form = Application.OpenForms.OfType<T>().FirstOrDefault(f => f.Visible && (match == null || match(f)));
+			if (form != null)
 			{
 				timer.Dispose();
-				((IButtonControl)reminder.btnEvaluate).PerformClick();
+				shown = true;
+				act(form);
 			}
 		};
 		timer.Start();
+		return () => shown;
+	}
+
+	/// <summary>Whether the trial reminder came up at the main window's first showing.</summary>
+	public static Func<bool> Reminded;
+
+	/// <summary>The main window, shown as Main runs it; the first time, past the trial reminder.</summary>
+	public static FormMain ShownMainForm()
+	{
+		Start();
+		Reminded ??= ContinueTrialWhenReminded();
+		FormMain.Instance.Show();
+		return FormMain.Instance;
+	}
+
+	/// <summary>Calls an object's own non-public method (a handler, or the control's On... that a real event calls).</summary>
+	public static object Raise(object target, string method, params object[] args)
+	{
+		return target.GetType().GetMethod(method, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.FlattenHierarchy).Invoke(target, args);
 	}
 
 	/// <summary>The controls under a control, at every depth.</summary>

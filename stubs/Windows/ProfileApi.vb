@@ -1,7 +1,5 @@
 ' Stand-in for the Windows profile (ini file) calls of kernel32, which Mono on Linux doesn't have:
 ' GetPrivateProfileString and WritePrivateProfileString, done in managed code on the same ini files.
-Imports System.IO
-Imports System.Text
 
 Friend Module ProfileApi
 

@@ -1,7 +1,6 @@
 ' Stand-in for the Windows shell calls of shell32 that Mono on Linux doesn't have: ILCreateFromPath
 ' and SHOpenFolderAndSelectItems. An item id here is the path itself in task memory (freed with
 ' FreeCoTaskMem like a real one); showing the items is handed to the file manager, explorer.exe.
-Imports System.Runtime.InteropServices
 
 Friend Module Shell32Api
 

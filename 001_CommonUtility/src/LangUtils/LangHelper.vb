@@ -1,6 +1,3 @@
-Imports System.Xml
-Imports CommonUtility.LangUtils
-
 ''' <summary>
 ''' Text of the interface in the chosen language. A language file (see LangUtils.GetLangFiles)
 ''' holds &lt;Item Key="..."&gt;text&lt;/Item&gt; entries; a key it lacks gives the caller's default.
