@@ -1,12 +1,16 @@
 using System;
+using System.Diagnostics;
 using System.Drawing;
+using System.Globalization;
 using System.IO;
 using System.Linq;
 using System.Reflection;
+using System.Text.RegularExpressions;
 using System.Threading;
 using System.Windows.Forms;
 using AssemConverter.Media.FFMpeg;
 using VideoConverter;
+using VideoConverter.Controls.Custom;
 using Xunit;
 
 namespace VideoConverterTests;
@@ -76,26 +80,70 @@ public class EditTests
 	}
 
 	[Fact]
-	public void AnAudioDelayTakesThePlaceOfTheSpeed()
+	public void AnAudioDelayTakesThePlaceOfTheSpeedAndPutsTheSoundLater()
 	{
-		SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
-		TaskItem item = Clips.Item(Clips.NewFolder());
+		Clips.UseLoopContext();
+		string dir = Clips.NewFolder(), output = Clips.NewFolder();
+		TaskItem item = Clips.Item(dir);
 		using (var form = new FormEdit(item))
 		{
 			Clips.Call(form, "InitCropTab");
 			form.tbSpeed.Value = 2000;
 			Invoke(form, "Speed_ValueChanged");
-			form.udTimeDelaySynchronize.Value = 1500;
+			form.udTimeDelaySynchronize.Value = 500;
 			Assert.Equal(0, form.tbSpeed.Value);
+			// Leaving the box reads back the "0.5s" it shows.
+			typeof(UpDownBox<long>).GetMethod("TextBoxContent_Validated", BindingFlags.Instance | BindingFlags.NonPublic)
+				.Invoke(form.udTimeDelaySynchronize, new object[] { new TextBox { Text = form.udTimeDelaySynchronize.Text }, EventArgs.Empty });
 			Clips.Call(form, "SaveToTask");
 		}
 
 		Assert.Equal(1.0, item.Task.pts_rate);
-		Assert.Equal(-1500000, item.Task.adelay);
-		item.Task.out_file = "out.mp4";
-		string args = new VideoConvert().BuildArguments(item.Task);
-		Assert.Contains("atrim=start=1.5", args);
-		Assert.DoesNotContain("atempo", args);
+		Assert.Equal(-500000, item.Task.adelay);
+		ConverterConfig.OutputDir = output;
+		item.StartConvert(dir);
+		Assert.InRange(SoundStart(Directory.GetFiles(output).Single()), 0.45, 0.55);
+	}
+
+	[Fact]
+	public void RemovingTheSecondOfTwoTextWatermarksKeepsTheFirst()
+	{
+		SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
+		TaskItem item = Clips.Item(Clips.NewFolder());
+		using (var form = new FormEdit(item))
+		{
+			Clips.Call(form, "InitWatermarkTab");
+			Invoke(form, "BtnAddText_Click");
+			Watermark hello = item.WatermarksSource.OfType<Watermark>().Single();
+			hello.Text = "HELLO";
+			Invoke(form, "BtnAddText_Click");
+			Invoke(form, "BtnWaterMarkRemove_Click");
+			Assert.Equal(new[] { hello }, TestApp.All(form).OfType<ucWatermarkItem>().Select(i => i.Watermark));
+			Clips.Call(form, "SaveToTask");
+			Assert.Equal(new[] { hello }, item.WatermarksSource.OfType<Watermark>());
+		}
+	}
+
+	[Fact]
+	public void TheImageAndSubtitleDialogsTakeTheirFilters()
+	{
+		using (var dialog = new OpenFileDialog())
+		{
+			dialog.Filter = FileTypes.GetImagesFilter(false);
+			dialog.Filter = FileTypes.GetSubtitlesFilter(false);
+		}
+	}
+
+	/// <summary>Seconds of silence before the first sound of a file's audio.</summary>
+	private static double SoundStart(string file)
+	{
+		using (var ffmpeg = Process.Start(new ProcessStartInfo("ffmpeg", "-nostats -i \"" + file + "\" -af silencedetect=d=0.1 -f null -")
+			{ UseShellExecute = false, RedirectStandardError = true }))
+		{
+			Match start = Regex.Match(ffmpeg.StandardError.ReadToEnd(), @"silence_start: 0\b.*?silence_end: ([\d.]+)", RegexOptions.Singleline);
+			ffmpeg.WaitForExit();
+			return start.Success ? double.Parse(start.Groups[1].Value, CultureInfo.InvariantCulture) : 0;
+		}
 	}
 
 	private static void Invoke(Form form, string handler)

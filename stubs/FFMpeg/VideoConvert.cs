@@ -195,10 +195,12 @@ namespace AssemConverter.Media.FFMpeg
             if (audio)
             {
                 var af = new List<string>();
-                if (t.adelay > 0)
-                    af.Add("adelay=delays=" + FFTool.Num(t.adelay / 1000) + ":all=1");
-                else if (t.adelay < 0)
-                    af.Add("atrim=start=" + FFTool.Seconds(-t.adelay) + ",asetpts=PTS-STARTPTS");
+                // adelay is the sound's delay negated (FormEdit stores -delay): below 0 the sound
+                // comes later, above 0 it starts sooner.
+                if (t.adelay < 0)
+                    af.Add("adelay=delays=" + FFTool.Num(-t.adelay / 1000) + ":all=1");
+                else if (t.adelay > 0)
+                    af.Add("atrim=start=" + FFTool.Seconds(t.adelay) + ",asetpts=PTS-STARTPTS");
                 if (t.pts_rate > 0 && Math.Abs(t.pts_rate - 1.0) > 1e-6)
                 {
                     // atempo takes 0.5 to 100 per instance, so slower rates are chained.

@@ -278,8 +278,8 @@ namespace VideoConverter {
                 return result;
             }
 
-            // Without a summary, the result is just the per-entry string built above.
-            result = item;
+            // Without a summary, the result is the per-entry string built above, less its leading "|".
+            result = item.TrimStart('|');
 
             return result;
         }

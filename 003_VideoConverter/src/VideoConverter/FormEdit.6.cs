@@ -125,7 +125,7 @@ namespace VideoConverter
             if (watermark == null)
               break;
 
-            ucWatermarkItem item = new ucWatermarkItem(watermark);
+            ucWatermarkItem item = new ucWatermarkItem(watermark) { Tag = watermark };
             item.ReferenceSize = watermark.ReferenceSize;
             // Clicking a preview selects its watermark, found through the control's Tag.
             item.Click += (s, args) => source.Position = source.IndexOf(((Control) s).Tag);

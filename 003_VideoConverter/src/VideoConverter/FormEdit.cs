@@ -179,6 +179,9 @@ namespace VideoConverter
 				OnWatermarksListChanged(H6VFngNOx8, new System.ComponentModel.ListChangedEventArgs(System.ComponentModel.ListChangedType.ItemAdded, i));
 			watermarkMask = new FormPlayerWatermarkMask(picPlayer, this);
 			watermarkMask.WatermarksSource.DataSource = H6VFngNOx8;
+			// The window follows the list's selection, as the player's does; else its own stale
+			// position, copied back to the list, would undo a selection made here.
+			H6VFngNOx8.CurrentChanged += (s, e) => watermarkMask.WatermarksSource.Position = H6VFngNOx8.Position;
 			watermarkMask.Show();
 		}
 

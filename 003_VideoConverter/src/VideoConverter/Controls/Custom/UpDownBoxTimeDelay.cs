@@ -52,9 +52,9 @@ namespace VideoConverter.Controls.Custom
                 try
                 {
                     double test;
-                    // Typed seconds are scaled to milliseconds, so "1.5" gives 1500. A failed
-                    // parse leaves 0.
-                    if (double.TryParse(text, NumberStyles.Any, CultureInfo.InvariantCulture, out test))
+                    // Typed or shown seconds are scaled to milliseconds, so "1.5" and "1.5s" give
+                    // 1500. A failed parse leaves 0.
+                    if (double.TryParse(text.TrimEnd('s'), NumberStyles.Any, CultureInfo.InvariantCulture, out test))
                         r = Convert.ToInt64(test * 1000);
                 }
                 catch (Exception)
