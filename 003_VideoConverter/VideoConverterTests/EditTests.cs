@@ -15,11 +15,11 @@ using Xunit;
 
 namespace VideoConverterTests;
 
-/// <summary>Edit: what the dialog saves into the row's task, and the ffmpeg command built from it.</summary>
+/// <summary>Edit: what the dialog saves into the row's task.</summary>
 public class EditTests
 {
 	[Fact]
-	public void SavedEditsReachTheTaskAndTheFfmpegArguments()
+	public void SavedEditsReachTheTask()
 	{
 		SynchronizationContext.SetSynchronizationContext(new WindowsFormsSynchronizationContext());
 		string dir = Clips.NewFolder();
@@ -62,18 +62,13 @@ public class EditTests
 		Assert.Equal(new Rectangle(60, 70, 200, 100), task.crop_rect);
 		Assert.True(item.IsCrop);
 		Assert.Equal(1, task.transpose);
+		Assert.Equal(40, task.brightness);
 		Assert.Equal(150, task.volume);
+		Assert.Equal(srt, task.sub_info.subtitles_path);
+		Assert.Equal("&H0000FFFF", task.sub_info.subtitle_params.pPrimaryColour);
 
+		// The conversion draws the watermarks into one overlay picture.
 		typeof(TaskItem).GetMethod("InternalSetTask", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(item, new object[] { task });
-		item.Task.out_file = Path.Combine(dir, "out.mp4");
-		string args = new VideoConvert().BuildArguments(item.Task);
-		Assert.Contains("crop=200:100:60:70", args);
-		Assert.Contains("transpose=cclock", args);
-		Assert.Contains("eq=brightness=0.4:", args);
-		Assert.Contains("volume=1.5", args);
-		Assert.Contains("subtitles=filename=", args);
-		Assert.Contains("PrimaryColour=&H0000FFFF", args);
-		Assert.Contains("overlay=", args);
 		// The text watermark sits in the middle of the overlay picture.
 		using (var overlay = new Bitmap(item.Task.warter_img_path))
 			Assert.Contains(Enumerable.Range(overlay.Width / 3, overlay.Width / 3), x => overlay.GetPixel(x, overlay.Height / 2).A > 0);

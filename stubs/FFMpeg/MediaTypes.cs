@@ -60,7 +60,7 @@ namespace AssemConverter.Media.FFMpeg
         public int contrast;
         public int saturation;
         public int volume = 100;
-        /// <summary>Audio offset in microseconds; positive delays the audio.</summary>
+        /// <summary>Audio offset in microseconds, as FormEdit stores it (the delay negated): below 0 the sound starts later.</summary>
         public long adelay;
         public double pts_rate = 1.0;
         public List<ClipTime> clip_time_list = new List<ClipTime>();
