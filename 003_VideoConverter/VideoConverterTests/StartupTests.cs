@@ -62,8 +62,9 @@ public class StartupTests
 		// Pages that earlier tests made and disposed stay on the static event (the program has one page all
 		// its life): drop their handlers first.
 		FieldInfo changed = typeof(LangHelper).GetField("LanguageChangedEvent", BindingFlags.Static | BindingFlags.NonPublic);
-		var live = ((Delegate)changed.GetValue(null)).GetInvocationList().Where(h => !(h.Target is Control c && c.IsDisposed));
-		changed.SetValue(null, Delegate.Combine(live.ToArray()));
+		var handlers = (Delegate)changed.GetValue(null);
+		if (handlers != null)
+			changed.SetValue(null, Delegate.Combine(handlers.GetInvocationList().Where(h => !(h.Target is Control c && c.IsDisposed)).ToArray()));
 		using (var form = new FormLanguage())
 			TestApp.Raise(form.Controls.OfType<LangItem>().First(item => item.LangName == name), "OnClick", EventArgs.Empty);
 	}
