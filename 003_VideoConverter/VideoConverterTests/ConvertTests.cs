@@ -91,6 +91,68 @@ public class ConvertTests
 		Assert.Empty(Directory.GetFiles(output, "*", SearchOption.AllDirectories));
 	}
 
+	/// <summary>
+	/// Quit chosen for after the conversion, with the completion message on: when the batch ends, the
+	/// countdown names its task, and its OK ends the main window's Application.Run, as Main runs it.
+	/// </summary>
+	[Fact]
+	public void QuitAfterConversionEndsTheProgramAtTheCountdownsOk()
+	{
+		string clip = Clips.Item(Clips.NewFolder()).FileInfo.FullName;
+		FormMain form = FormMain.Instance;
+		Thread worker = null;
+		string title = null;
+		var watch = Stopwatch.StartNew();
+		var timer = new System.Windows.Forms.Timer { Interval = 200 };
+		timer.Tick += (s, e) =>
+		{
+			FormScheduleTaskCountDown countDown = Application.OpenForms.OfType<FormScheduleTaskCountDown>().FirstOrDefault();
+			if (watch.Elapsed.TotalSeconds > 30)
+			{
+				// Gives up: the dialog that is open first, then the main window from its own loop.
+				Form dialog = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Modal);
+				if (dialog != null)
+					dialog.Close();
+				else
+					Application.ExitThread();
+			}
+			else if (countDown != null)
+			{
+				title = countDown.Text;
+				((IButtonControl)countDown.btnOK).PerformClick();
+			}
+			else if (worker == null && form.Visible && !Application.OpenForms.OfType<FormTrialReminder>().Any())
+			{
+				ConverterPage page = form.pnlContent.Controls.OfType<ConverterPage>().Single();
+				page.ConvertPage.AddItem(clip);
+				ConverterConfig.OutputDir = Clips.NewFolder();
+				var converter = new ConverterManager(page);
+				worker = new Thread(() => converter.StartConvert(false));
+				worker.Start();
+			}
+		};
+		AppSettings.ConvertFinishTask = 4;
+		ConverterConfig.PromptOnComplete = true;
+		TestApp.ContinueTrialWhenReminded();
+		timer.Start();
+		try
+		{
+			StartupModule.RunMainForm(form);
+		}
+		finally
+		{
+			timer.Dispose();
+			AppSettings.ConvertFinishTask = 0;
+			// The next test gets a new main window, as a new start of the program would.
+			typeof(FormMain).GetField("m_instance", BindingFlags.Static | BindingFlags.NonPublic).SetValue(null, null);
+		}
+
+		Assert.True(watch.Elapsed.TotalSeconds < 30, "the program did not end");
+		Assert.True(form.IsDisposed);
+		Assert.EndsWith("任务完成提醒窗口", title);
+		worker.Join();
+	}
+
 	/// <summary>The convert page in a shown window; the completion message and folder opening are turned off, as in the settings.</summary>
 	private static ConverterPage Show(Form form)
 	{

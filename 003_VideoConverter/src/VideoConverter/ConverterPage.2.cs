@@ -104,8 +104,8 @@ namespace VideoConverter
 				FormMain.ConvertFinishTask();
 
 			// The completion prompt and output folder are only for the stopped state; a press that
-			// leaves conversion running returns here.
-			if(ConverterManager.IsConverting)
+			// leaves conversion running, or a finish task that closed the program, returns here.
+			if(ConverterManager.IsConverting || IsDisposed)
 				return;
 
 			if(ConverterConfig.PromptOnComplete)

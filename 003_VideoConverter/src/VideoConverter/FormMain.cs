@@ -1328,7 +1328,14 @@ namespace VideoConverter
 
             // The countdown dialog is modal and has no owner form.
             if (finishTask != AppSettings.FinishTask.None)
+            {
                 new FormScheduleTaskCountDown(finishTask).ShowDialog();
+                // Under Mono, ShowDialog keeps this window disabled until the countdown has closed, and
+                // a disabled window ignores Close, so the ExitApp of the countdown's OnClosed did not
+                // close it. Closing it here, back in Application.Run's own loop, ends that loop too.
+                if (Instance.DirectExiting)
+                    Instance.DirectExit();
+            }
         }
         #endregion
 

@@ -54,15 +54,15 @@ namespace VideoConverter
 		{
 			string Caption = "";
 
-			if (AppSettings.ConvertFinishTask == 1)
+			if (AppSettings.ConvertFinishTask == 4)
 			{
 				Caption = CommonUtility.LangHelper.GetLang("GlobalForm:FormScheduleTaskCountDown.Interface.I6", "任务完成提醒窗口");
 			}
-			else if (AppSettings.ConvertFinishTask == 3)
+			else if (AppSettings.ConvertFinishTask == 1)
 			{
 				Caption = CommonUtility.LangHelper.GetLang("GlobalForm:FormScheduleTaskCountDown.Interface.I7", "转换完成，提醒窗口( 计划任务:关机 )");
 			}
-			else if (AppSettings.ConvertFinishTask == 4)
+			else if (AppSettings.ConvertFinishTask == 3)
 			{
 				Caption = CommonUtility.LangHelper.GetLang("GlobalForm:FormScheduleTaskCountDown.Interface.I8", "转换完成，提醒窗口( 计划任务:睡眠 )");
 			}
