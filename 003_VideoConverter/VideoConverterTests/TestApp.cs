@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Diagnostics;
 using System.IO;
 using System.Linq;
 using System.Windows.Forms;
@@ -22,6 +23,23 @@ internal static class TestApp
 	/// <summary>This run's folder: the per-user settings and every test's files, gone when the run ends.</summary>
 	public static readonly string Root = Path.Combine(Path.GetTempPath(), "vc-tests-" + Guid.NewGuid().ToString("N"));
 
+	/// <summary>The host stand-ins' record ($VC_STUB_LOG), in this run's folder.</summary>
+	public static readonly string StubLog = Path.Combine(Root, "stubs.log");
+
+	/// <summary>The tree's stubs/ folder, above the tests' build folder.</summary>
+	public static string Stubs
+	{
+		get
+		{
+			string root = AppDomain.CurrentDomain.BaseDirectory;
+			while (!Directory.Exists(Path.Combine(root, "stubs")))
+			{
+				root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar));
+			}
+			return Path.Combine(root, "stubs");
+		}
+	}
+
 	public static void Start()
 	{
 		lock (gate)
@@ -30,6 +48,12 @@ internal static class TestApp
 			{
 				// The per-user configuration folder (Mono's ApplicationData) is this run's, not the user's.
 				Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Root, "config"));
+				// As in the README's start command, the host stand-ins of stubs/bin come first on PATH and
+				// the browser stand-in is the registry's browser (in Mono's machine registry, this run's).
+				Environment.SetEnvironmentVariable("PATH", Path.Combine(Stubs, "bin") + Path.PathSeparator + Environment.GetEnvironmentVariable("PATH"));
+				Environment.SetEnvironmentVariable("VC_STUB_LOG", StubLog);
+				Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(Root, "registry"));
+				Process.Start(new ProcessStartInfo(Path.Combine(Stubs, "bin", "register-browser")) { UseShellExecute = false }).WaitForExit();
 				AppDomain.CurrentDomain.DomainUnload += (s, e) => Directory.Delete(Root, true);
 				StartupModule.Start();
 				started = true;

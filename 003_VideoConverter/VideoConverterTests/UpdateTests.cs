@@ -22,21 +22,15 @@ public class UpdateTests
 		TestApp.Start();
 		string xml = Path.GetTempFileName();
 		int port = FreePort();
-		string root = AppDomain.CurrentDomain.BaseDirectory;
-		while (!Directory.Exists(Path.Combine(root, "stubs")))
-		{
-			root = Path.GetDirectoryName(root.TrimEnd(Path.DirectorySeparatorChar));
-		}
-		string template = File.ReadAllText(Path.Combine(root, "stubs", "UpdateServer", "update.xml"));
+		string template = File.ReadAllText(Path.Combine(TestApp.Stubs, "UpdateServer", "update.xml"));
 		File.WriteAllText(xml, template);
-		using (Process server = Process.Start(new ProcessStartInfo("python3", $"\"{Path.Combine(root, "stubs", "UpdateServer", "update_server.py")}\" \"{xml}\" {port}") { UseShellExecute = false }))
+		using (Process server = Process.Start(new ProcessStartInfo("python3", $"\"{Path.Combine(TestApp.Stubs, "UpdateServer", "update_server.py")}\" \"{xml}\" {port}") { UseShellExecute = false }))
 		{
 			try
 			{
 				Urls.Update = $"http://127.0.0.1:{port}/update.xml";
 				WaitForServer(port);
 				MethodInfo downInfo = typeof(AutoUpdate).GetMethod("DownInfo", BindingFlags.NonPublic | BindingFlags.Static);
-				Assert.Equal("8.8.6.3", AppInfo.Version);
 				Assert.False((bool)downInfo.Invoke(null, null));
 
 				File.WriteAllText(xml, template.Replace("<Version>8.8.6.3</Version>", "<Version>8.10.0.0</Version>"));

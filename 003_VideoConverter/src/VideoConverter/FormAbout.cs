@@ -22,7 +22,7 @@ namespace VideoConverter
 				AutoSize = false,
 				TextAlign = ContentAlignment.MiddleCenter,
 				Bounds = new Rectangle(10, 50, 340, 60),
-				Text = AppInfo.ProductName + " " + Application.ProductVersion
+				Text = AppInfo.ProductName + " " + AppInfo.Version
 			};
 			btnOK = new RoundButton
 			{

@@ -113,6 +113,7 @@ namespace VideoConverter
         {
             try
             {
+                FileManager.OpenWebUrl(CommonUtility.ProjectInfoManger.Urls.Support);
             }
             catch (Exception ex)
             {
