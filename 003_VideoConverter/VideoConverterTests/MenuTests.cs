@@ -7,7 +7,7 @@ using Xunit;
 
 namespace VideoConverterTests;
 
-/// <summary>The main menu's jobs: register, share and support.</summary>
+/// <summary>The main menu's jobs: register, share, support, feedback and about.</summary>
 public class MenuTests
 {
 	/// <summary>A wrong key is refused by FormRegister's OK with a readable message; the copy stays unregistered.</summary>
@@ -42,12 +42,32 @@ public class MenuTests
 		Clips.Pump(() => TestApp.StubRecord.Contains("facebook.com/sharer.php?u=" + Urls.Product));
 	}
 
-	/// <summary>Support opens the support page in the browser.</summary>
+	/// <summary>Support, and Feedback after it, each ask the browser to open the support page.</summary>
 	[Fact]
-	public void SupportOpensTheSupportPage()
+	public void SupportAndFeedbackOpenTheSupportPage()
 	{
 		FormMain main = TestApp.ShownMainForm();
+		Func<int> opened = () => TestApp.StubRecord.Split('\n').Count(line => line == "xdg-open " + Urls.Support);
+		int before = opened();
 		TestApp.Raise(main, "miSupport_Click", null, EventArgs.Empty);
-		Clips.Pump(() => TestApp.StubRecord.Contains(Urls.Support));
+		Clips.Pump(() => opened() == before + 1);
+		main.miFeedback.PerformClick();
+		Clips.Pump(() => opened() == before + 2);
+	}
+
+	/// <summary>About shows the program's version, the one the update check compares.</summary>
+	[Fact]
+	public void AboutShowsTheProgramsVersion()
+	{
+		FormMain main = TestApp.ShownMainForm();
+		string version = null;
+		Func<bool> about = TestApp.WhenShown<FormAbout>(form =>
+		{
+			version = TestApp.Find<Label>(form).Text;
+			form.Close();
+		});
+		TestApp.Raise(main, "miAbout_Click", null, EventArgs.Empty);
+		Assert.True(about());
+		Assert.Equal("Video Converter Ultimate 8.8.6.3", version);
 	}
 }

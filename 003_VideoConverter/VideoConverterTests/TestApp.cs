@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Diagnostics;
 using System.IO;
 using System.Linq;
 using System.Reflection;
@@ -23,10 +24,13 @@ internal static class TestApp
 	/// <summary>This run's folder: the per-user settings and every test's files, gone when the run ends.</summary>
 	public static readonly string Root = Path.Combine(Path.GetTempPath(), "vc-tests-" + Guid.NewGuid().ToString("N"));
 
-	/// <summary>What the host stand-ins (file manager, browser, system) were asked to do in this run.</summary>
-	public static string StubRecord => File.Exists(Path.Combine(Root, "stubs.log")) ? File.ReadAllText(Path.Combine(Root, "stubs.log")) : "";
+	/// <summary>The host stand-ins' record ($VC_STUB_LOG), in this run's folder.</summary>
+	public static readonly string StubLog = Path.Combine(Root, "stubs.log");
 
-	/// <summary>The repository's stubs folder.</summary>
+	/// <summary>What the host stand-ins (file manager, browser, system) were asked to do in this run.</summary>
+	public static string StubRecord => File.Exists(StubLog) ? File.ReadAllText(StubLog) : "";
+
+	/// <summary>The tree's stubs/ folder, above the tests' build folder.</summary>
 	public static string Stubs
 	{
 		get
@@ -46,10 +50,13 @@ internal static class TestApp
 			{
 				// The per-user configuration folder (Mono's ApplicationData) is this run's, not the user's.
 				Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Root, "config"));
-				AppDomain.CurrentDomain.DomainUnload += (s, e) => Directory.Delete(Root, true);
-				// The host stand-ins first on PATH, recording into this run's folder, as the start command has them.
+				// As in the README's start command, the host stand-ins of stubs/bin come first on PATH and
+				// the browser stand-in is the registry's browser (in Mono's machine registry, this run's).
 				Environment.SetEnvironmentVariable("PATH", Path.Combine(Stubs, "bin") + Path.PathSeparator + Environment.GetEnvironmentVariable("PATH"));
-				Environment.SetEnvironmentVariable("VC_STUB_LOG", Path.Combine(Root, "stubs.log"));
+				Environment.SetEnvironmentVariable("VC_STUB_LOG", StubLog);
+				Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(Root, "registry"));
+				Process.Start(new ProcessStartInfo(Path.Combine(Stubs, "bin", "register-browser")) { UseShellExecute = false }).WaitForExit();
+				AppDomain.CurrentDomain.DomainUnload += (s, e) => Directory.Delete(Root, true);
 				StartupModule.Start();
 				// The test host is the process, so Application.StartupPath is its folder: the language files
 				// copied beside the program are loaded from here, as Initialization.Initialize loads them.
@@ -93,13 +100,19 @@ internal static class TestApp
 	/// <summary>Whether the trial reminder came up at the main window's first showing.</summary>
 	public static Func<bool> Reminded;
 
-	/// <summary>The main window, shown as Main runs it; the first time, past the trial reminder.</summary>
+	private static FormMain shown;
+
+	/// <summary>The main window, shown as Main runs it; at its first showing, past the trial reminder.</summary>
 	public static FormMain ShownMainForm()
 	{
 		Start();
-		Reminded ??= ContinueTrialWhenReminded();
-		FormMain.Instance.Show();
-		return FormMain.Instance;
+		if (shown != FormMain.Instance)
+		{
+			shown = FormMain.Instance;
+			Reminded = ContinueTrialWhenReminded();
+		}
+		shown.Show();
+		return shown;
 	}
 
 	/// <summary>Calls an object's own non-public method (a handler, or the control's On... that a real event calls).</summary>
