@@ -228,7 +228,7 @@ public class ConvertTests
 	public void QuitAfterConversionEndsTheProgramAtTheCountdownsOk()
 	{
 		string clip = Clips.Item(Clips.NewFolder()).FileInfo.FullName;
-		FormMain form = FormMain.Instance;
+		FormMain form = TestApp.ShownMainForm();
 		Thread worker = null;
 		string title = null;
 		var watch = Stopwatch.StartNew();
@@ -262,7 +262,6 @@ public class ConvertTests
 		};
 		AppSettings.ConvertFinishTask = 4;
 		ConverterConfig.PromptOnComplete = true;
-		TestApp.ContinueTrialWhenReminded();
 		timer.Start();
 		try
 		{
@@ -280,6 +279,31 @@ public class ConvertTests
 		Assert.True(form.IsDisposed);
 		Assert.EndsWith("任务完成提醒窗口", title);
 		worker.Join();
+	}
+
+	/// <summary>Lock chosen for after the conversion: the countdown names it, and its OK asks the system to lock.</summary>
+	[Fact]
+	public void LockAfterConversionReachesTheSystemAtTheCountdownsOk()
+	{
+		TestApp.Start();
+		string title = null;
+		Func<bool> counted = TestApp.WhenShown<FormScheduleTaskCountDown>(countDown =>
+		{
+			title = countDown.Text;
+			((IButtonControl)countDown.btnOK).PerformClick();
+		});
+		AppSettings.ConvertFinishTask = 2;
+		try
+		{
+			FormMain.ConvertFinishTask();
+		}
+		finally
+		{
+			AppSettings.ConvertFinishTask = 0;
+		}
+		Assert.True(counted());
+		Assert.Contains("锁定", title);
+		Assert.Contains("SystemOperation Lock", TestApp.StubRecord);
 	}
 
 	/// <summary>The convert page in a shown window; the completion message and folder opening are turned off, as in the settings.</summary>
