@@ -38,7 +38,7 @@ public class EditTests
 			form.udCropX.Value = 60;
 			form.udCropY.Value = 70;
 			form.chkCrop.Checked = false;
-			Clips.Call(form, "InitCropTab");
+			TestApp.Raise(form, "InitCropTab");
 			form.cmbAspectRatio.ComboBox.SelectedItem = S.Crop_Original;
 
 			Invoke(form, "BtnRotateLeft_Click");
@@ -47,7 +47,7 @@ public class EditTests
 			form.tbVolume.Value = 150;
 			Invoke(form, "Volume_ValueChanged");
 
-			Clips.Call(form, "InitSubtitleTab");
+			TestApp.Raise(form, "InitSubtitleTab");
 			form.txtSubtitle.Text = srt;
 
 			// Two text watermarks; the one left without text is not drawn and spoils nothing.
@@ -55,7 +55,7 @@ public class EditTests
 			Invoke(form, "BtnAddText_Click");
 			item.WatermarksSource.OfType<Watermark>().First().Text = "Watermark";
 
-			Clips.Call(form, "SaveToTask");
+			TestApp.Raise(form, "SaveToTask");
 		}
 
 		ConvertTask task = item.Task;
@@ -82,7 +82,7 @@ public class EditTests
 		TaskItem item = Clips.Item(dir);
 		using (var form = new FormEdit(item))
 		{
-			Clips.Call(form, "InitCropTab");
+			TestApp.Raise(form, "InitCropTab");
 			form.tbSpeed.Value = 2000;
 			Invoke(form, "Speed_ValueChanged");
 			form.udTimeDelaySynchronize.Value = 500;
@@ -90,7 +90,7 @@ public class EditTests
 			// Leaving the box reads back the "0.5s" it shows.
 			typeof(UpDownBox<long>).GetMethod("TextBoxContent_Validated", BindingFlags.Instance | BindingFlags.NonPublic)
 				.Invoke(form.udTimeDelaySynchronize, new object[] { new TextBox { Text = form.udTimeDelaySynchronize.Text }, EventArgs.Empty });
-			Clips.Call(form, "SaveToTask");
+			TestApp.Raise(form, "SaveToTask");
 		}
 
 		Assert.Equal(1.0, item.Task.pts_rate);
@@ -107,14 +107,14 @@ public class EditTests
 		TaskItem item = Clips.Item(Clips.NewFolder());
 		using (var form = new FormEdit(item))
 		{
-			Clips.Call(form, "InitWatermarkTab");
+			TestApp.Raise(form, "InitWatermarkTab");
 			Invoke(form, "BtnAddText_Click");
 			Watermark hello = item.WatermarksSource.OfType<Watermark>().Single();
 			hello.Text = "HELLO";
 			Invoke(form, "BtnAddText_Click");
 			Invoke(form, "BtnWaterMarkRemove_Click");
 			Assert.Equal(new[] { hello }, TestApp.All(form).OfType<ucWatermarkItem>().Select(i => i.Watermark));
-			Clips.Call(form, "SaveToTask");
+			TestApp.Raise(form, "SaveToTask");
 			Assert.Equal(new[] { hello }, item.WatermarksSource.OfType<Watermark>());
 		}
 	}

@@ -114,7 +114,7 @@ public class TrimTests
 		using (var form = new FormTrim(item))
 		{
 			AddRanges(form);
-			Clips.Call(form, "TrimRangesToClips");
+			TestApp.Raise(form, "TrimRangesToClips");
 		}
 		Assert.Equal(TimeSpan.FromSeconds(3), item.OutDuration);
 
@@ -133,7 +133,7 @@ public class TrimTests
 		{
 			typeof(FormTrim).GetField("QC1ksNUdvP", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(form, false);
 			AddRanges(form);
-			Clips.Call(form, "TrimRangesToClips");
+			TestApp.Raise(form, "TrimRangesToClips");
 		}
 
 		Assert.False(item.IsTrimKeep);
@@ -211,10 +211,5 @@ internal static class Clips
 			while (pending.TryDequeue(out Action work))
 				work();
 		}
-	}
-
-	public static void Call(object target, string method)
-	{
-		target.GetType().GetMethod(method, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(target, null);
 	}
 }

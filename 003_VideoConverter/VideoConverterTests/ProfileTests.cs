@@ -18,6 +18,11 @@ public class ProfileTests
 {
 	private static readonly string Dir = Path.Combine(TestApp.Root, "profile");
 
+	static ProfileTests()
+	{
+		TestApp.Start();
+	}
+
 	/// <summary>A 2 s, 320x240 H.264/AAC clip.</summary>
 	private static readonly Lazy<string> Input = new Lazy<string>(() =>
 	{
@@ -42,9 +47,6 @@ public class ProfileTests
 	private static string Probe(string file) =>
 		Run("ffprobe", "-v error -show_entries stream=codec_name,width,height -of csv=p=0 \"" + file + "\"");
 
-	private static void Raise(Control control, string method) =>
-		typeof(Control).GetMethod(method, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(control, new object[] { EventArgs.Empty });
-
 	/// <summary>Converts the input through the profile as a queued item does; returns the output file.</summary>
 	private static string Convert(Profile profile, int quality)
 	{
@@ -63,10 +65,10 @@ public class ProfileTests
 	{
 		var box = new ProfileBox { CurProfile = ConverterManager.Instance.CurProfile };
 		box.CreateControl();
-		Raise(tab(box), "OnClick");
+		TestApp.Raise(tab(box), "OnClick", EventArgs.Empty);
 		box.listProfile.SelectedItem = box.listProfile.Items.Single(p => p.Name == name);
 		box.listPreset.SelectedItem = box.listPreset.Items.Single(p => p.Name == preset);
-		Raise(box.listPreset, "OnClick");
+		TestApp.Raise(box.listPreset, "OnClick", EventArgs.Empty);
 		return box.CurProfile;
 	}
 
@@ -103,10 +105,10 @@ public class ProfileTests
 		var form = new FormSettingPreset { CurProfile = Choose(box => box.btnVideo, "MP4", "HD 720p") };
 		form.Show();
 		form.cmbResolution.Text = "abc";
-		Raise(form.cmbResolution, "OnValidated");
+		TestApp.Raise(form.cmbResolution, "OnValidated", EventArgs.Empty);
 		Assert.Equal("1280x720", form.cmbResolution.SelectedItem);
 		form.cmbResolution.Text = "9000x9000";
-		Raise(form.cmbResolution, "OnValidated");
+		TestApp.Raise(form.cmbResolution, "OnValidated", EventArgs.Empty);
 		Assert.Equal("3840x2160", form.cmbResolution.SelectedItem);
 		form.Close();
 	}
