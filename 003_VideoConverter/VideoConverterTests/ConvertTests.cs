@@ -326,8 +326,8 @@ public class ConvertTests
 		Panel content = TestApp.Find<Panel>(page, "pnlContent");
 		var data = new DataObject(DataFormats.FileDrop, files);
 		var over = new DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None);
-		typeof(Control).GetMethod("OnDragOver", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(content, new object[] { over });
-		typeof(Control).GetMethod("OnDragDrop", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(content, new object[] { new DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, over.Effect) });
+		TestApp.Raise(content, "OnDragOver", over);
+		TestApp.Raise(content, "OnDragDrop", new DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, over.Effect));
 		return over.Effect & over.AllowedEffect;
 	}
 

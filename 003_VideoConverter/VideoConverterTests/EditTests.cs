@@ -41,18 +41,18 @@ public class EditTests
 			TestApp.Raise(form, "InitCropTab");
 			form.cmbAspectRatio.ComboBox.SelectedItem = S.Crop_Original;
 
-			Invoke(form, "BtnRotateLeft_Click");
+			TestApp.Raise(form, "BtnRotateLeft_Click", null, EventArgs.Empty);
 			form.tbBrightness.Value = 40;
-			Invoke(form, "Brightness_ValueChanged");
+			TestApp.Raise(form, "Brightness_ValueChanged", null, EventArgs.Empty);
 			form.tbVolume.Value = 150;
-			Invoke(form, "Volume_ValueChanged");
+			TestApp.Raise(form, "Volume_ValueChanged", null, EventArgs.Empty);
 
 			TestApp.Raise(form, "InitSubtitleTab");
 			form.txtSubtitle.Text = srt;
 
 			// Two text watermarks; the one left without text is not drawn and spoils nothing.
-			Invoke(form, "BtnAddText_Click");
-			Invoke(form, "BtnAddText_Click");
+			TestApp.Raise(form, "BtnAddText_Click", null, EventArgs.Empty);
+			TestApp.Raise(form, "BtnAddText_Click", null, EventArgs.Empty);
 			item.WatermarksSource.OfType<Watermark>().First().Text = "Watermark";
 
 			TestApp.Raise(form, "SaveToTask");
@@ -84,7 +84,7 @@ public class EditTests
 		{
 			TestApp.Raise(form, "InitCropTab");
 			form.tbSpeed.Value = 2000;
-			Invoke(form, "Speed_ValueChanged");
+			TestApp.Raise(form, "Speed_ValueChanged", null, EventArgs.Empty);
 			form.udTimeDelaySynchronize.Value = 500;
 			Assert.Equal(0, form.tbSpeed.Value);
 			// Leaving the box reads back the "0.5s" it shows.
@@ -108,11 +108,11 @@ public class EditTests
 		using (var form = new FormEdit(item))
 		{
 			TestApp.Raise(form, "InitWatermarkTab");
-			Invoke(form, "BtnAddText_Click");
+			TestApp.Raise(form, "BtnAddText_Click", null, EventArgs.Empty);
 			Watermark hello = item.WatermarksSource.OfType<Watermark>().Single();
 			hello.Text = "HELLO";
-			Invoke(form, "BtnAddText_Click");
-			Invoke(form, "BtnWaterMarkRemove_Click");
+			TestApp.Raise(form, "BtnAddText_Click", null, EventArgs.Empty);
+			TestApp.Raise(form, "BtnWaterMarkRemove_Click", null, EventArgs.Empty);
 			Assert.Equal(new[] { hello }, TestApp.All(form).OfType<ucWatermarkItem>().Select(i => i.Watermark));
 			TestApp.Raise(form, "SaveToTask");
 			Assert.Equal(new[] { hello }, item.WatermarksSource.OfType<Watermark>());
@@ -139,10 +139,5 @@ public class EditTests
 			ffmpeg.WaitForExit();
 			return start.Success ? double.Parse(start.Groups[1].Value, CultureInfo.InvariantCulture) : 0;
 		}
-	}
-
-	private static void Invoke(Form form, string handler)
-	{
-		typeof(FormEdit).GetMethod(handler, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(form, new object[] { null, EventArgs.Empty });
 	}
 }

@@ -56,11 +56,11 @@ public class PreviewTests
 			model.Playing = false;
 			Application.DoEvents();
 			double before = model.Progress.TotalSeconds;
-			Click(TestApp.Find<Control>(form, "btnNext"));
+			TestApp.Raise(TestApp.Find<Control>(form, "btnNext"), "OnClick", EventArgs.Empty);
 			Assert.InRange(model.Progress.TotalSeconds, before + 4.9, before + 5.6);
 
 			before = model.Progress.TotalSeconds;
-			Click(TestApp.Find<Control>(form, "btnPre"));
+			TestApp.Raise(TestApp.Find<Control>(form, "btnPre"), "OnClick", EventArgs.Empty);
 			Assert.InRange(model.Progress.TotalSeconds, before - 5, before - 4.4);
 
 			TestApp.Find<ImageVolumeButton>(form).Volume = 30;
@@ -93,12 +93,6 @@ public class PreviewTests
 		model = BindingHelpers.GetViewModel(player);
 		Assert.True(model.Playing);
 		return form;
-	}
-
-	// A click on a picture button, as the mouse gives it.
-	private static void Click(Control button)
-	{
-		typeof(Control).GetMethod("OnClick", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(button, new object[] { EventArgs.Empty });
 	}
 }
 
