@@ -59,9 +59,8 @@ Public Class AutoRunProcessor
             ' Created where it is missing, as in a fresh Mono registry; Windows always has it.
             Dim rk5 As RegistryKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run")
 
-            ' An existing entry with the same name is overwritten with this executable path and
-            ' its arguments.
-            rk5.SetValue(RegRunName, Application.ExecutablePath & "<arguments>")
+            ' An existing entry with the same name is overwritten with this executable path.
+            rk5.SetValue(RegRunName, Application.ExecutablePath)
 
             isSuccess = True
 

@@ -67,7 +67,7 @@ public class SettingsTests
 		try
 		{
 			SaveRunAtStartup(true);
-			Assert.NotNull(Registry.GetValue(@"HKEY_CURRENT_USER\" + run, name, null));
+			Assert.Equal(System.Windows.Forms.Application.ExecutablePath, Registry.GetValue(@"HKEY_CURRENT_USER\" + run, name, null));
 			SaveRunAtStartup(false);
 			Assert.Null(Registry.GetValue(@"HKEY_CURRENT_USER\" + run, name, null));
 		}

@@ -101,10 +101,10 @@ namespace VideoConverter
                     {
                         filterFunc = (ConvertItem.ac.hs = new Func<string, string, string>(ConvertItem.ac.hf.ih));
                     }
-                    // The filter has the form "label(*.list)|*.list", so the display text and the
-                    // pattern share the same joined extension string; the third format argument is
-                    // not referenced by the format.
-                    ofdExtAudio.Filter = string.Format("{0}(*.{1})|*.{1}", LangHelper.GetLang("SelectAudio", "*Select audio stream file"), audio2_exts2, audio1_exts.Aggregate(string.Empty, filterFunc).Trim(";".ToCharArray()));
+                    // The filter has the form "label(*.list)|patterns": the label shows the joined
+                    // extension string, and the third format argument, "*.AAC;*.MP3;...", is the
+                    // pattern list.
+                    ofdExtAudio.Filter = string.Format("{0}(*.{1})|{2}", LangHelper.GetLang("SelectAudio", "*Select audio stream file"), audio2_exts2, audio1_exts.Aggregate(string.Empty, filterFunc).Trim(";".ToCharArray()));
                     // Without automatic upgrade the dialog keeps the older look.
                     ofdExtAudio.AutoUpgradeEnabled = false;
                     try

@@ -392,6 +392,7 @@ namespace VideoConverter
 			lbVolumeV.Bounds = new System.Drawing.Rectangle(245, 34, 60, 20);
 			lbSynchronize.Bounds = new System.Drawing.Rectangle(10, 70, 200, 20);
 			udTimeDelaySynchronize.Bounds = new System.Drawing.Rectangle(10, 92, 150, 24);
+			udTimeDelaySynchronize.Increment = 100;
 			ImageLine6.Bounds = new System.Drawing.Rectangle(10, 130, 290, 2);
 			btnAudioReset.Bounds = new System.Drawing.Rectangle(10, 140, 100, 28);
 			tbAudio.Controls.AddRange(new System.Windows.Forms.Control[] { lbVolume, tbVolume, lbVolumeV, lbSynchronize, udTimeDelaySynchronize, ImageLine6, btnAudioReset });
