@@ -77,7 +77,7 @@ namespace FontCacheSupport
 
             if (File.Exists(StringResources.Strings.b3NQqpJBCh(42258)))
             {
-                var text3 = Path.Combine(new[] { string.Concat(Application.StartupPath, StringResources.Strings.b3NQqpJBCh(42214)) });
+                var text3 = Path.Combine(new[] { Application.StartupPath, StringResources.Strings.b3NQqpJBCh(42214) });
                 if (File.Exists(text3))
                 {
                     var directoryInfo = new DirectoryInfo(CommonClass.GetFontCachePath(text3));
@@ -128,10 +128,16 @@ namespace FontCacheSupport
             CompleteEvent.Reset();
             Task.Factory.StartNew(() =>
                     {
-                        CommonClass.InitFonts();
-                        // Cleared before the continuation runs, so a callback that retries can
-                        // start a new build.
-                        RunningEvent.Reset();
+                        try
+                        {
+                            CommonClass.InitFonts();
+                        }
+                        finally
+                        {
+                            // Cleared before the continuation runs, even when the build throws, so
+                            // a callback that retries can start a new build.
+                            RunningEvent.Reset();
+                        }
                     }, CancellationToken.None, TaskCreationOptions.None,
                     PriorityScheduler.BelowNormal)
                 .ContinueWith(delegate
