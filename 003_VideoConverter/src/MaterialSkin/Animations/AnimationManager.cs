@@ -25,7 +25,7 @@ namespace MaterialSkin.Animations
                 // The uint and int are compared after both widen to long, so no sign wraparound
                 // occurs.
                 int num2 = (int)this.Interval;
-                if (num > 0u && num > num2)
+                if (num / 60u > 0u && num > num2)
                 {
                     base.Enabled = false;
                     // The interval is a sixtieth of the largest iteration count: 600 iterations
