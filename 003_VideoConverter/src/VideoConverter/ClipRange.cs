@@ -67,6 +67,7 @@ namespace VideoConverter
                     OnPropertyChanged(() => Location);
                     OnPropertyChanged(() => Left);
                     OnPropertyChanged(() => Right);
+                    OnValueChanged();
                 }
             }
         }
@@ -154,6 +155,7 @@ namespace VideoConverter
                     _right = Left + value;
                     OnPropertyChanged(() => Size);
                     OnPropertyChanged(() => Right);
+                    OnValueChanged();
                 }
             }
         }
@@ -177,7 +179,7 @@ namespace VideoConverter
             long value = this.Left != other.Left
                     ? this.Left - other.Left
                     : this.Right - other.Right;
-            return (int)value;
+            return Math.Sign(value);
         }
 
         public bool Equals(ClipRange other)
