@@ -515,36 +515,34 @@ namespace VideoConverter.Controls.Custom
             checked
             {
                 this.repeatCount += 1L;
-                // repeatStep is the signed step stored by the last Step call, so the direction and
-                // size stay fixed for the whole hold. Changing Increment mid-hold takes effect
-                // only on the next press.
+                // repeatStep and repeatPositive are the step and direction stored by the last Step
+                // call, so the direction and size stay fixed for the whole hold. Changing Increment
+                // mid-hold takes effect only on the next press.
                 dynamic step = this.repeatStep;
-                dynamic value = this.Value;
                 if (this.repeatCount > 64L)
                 {
-                    // The sum must fit TValue before the Value setter clamps it, because
-                    // ChangeType throws OverflowException for out-of-range results. For a byte
-                    // value of 200, a step of 100 gives 300, which fails the conversion before any
-                    // clamping happens.
-                    this.Value = this.Truncate((TValue)Convert.ChangeType(value + step * 100, typeof(TValue), CultureInfo.InvariantCulture));
+                    // A sum outside TValue's range makes ChangeType throw OverflowException, which
+                    // Offset turns into MaxValue or MinValue. For a byte value of 200, a step of
+                    // 100 gives 300, which becomes 255 before the Value setter clamps it.
+                    this.Value = this.Truncate(this.Offset(() => step * 100));
                 }
                 else if (this.repeatCount > 44L)
                 {
-                    this.Value = this.Truncate((TValue)Convert.ChangeType(value + step * 20, typeof(TValue), CultureInfo.InvariantCulture));
+                    this.Value = this.Truncate(this.Offset(() => step * 20));
                 }
                 else if (this.repeatCount > 24L)
                 {
-                    this.Value = this.Truncate((TValue)Convert.ChangeType(value + step * 5, typeof(TValue), CultureInfo.InvariantCulture));
+                    this.Value = this.Truncate(this.Offset(() => step * 5));
                 }
                 else if (this.repeatCount > 4L)
                 {
-                    this.Value = this.Truncate((TValue)Convert.ChangeType(value + step, typeof(TValue), CultureInfo.InvariantCulture));
+                    this.Value = this.Truncate(this.Offset(() => step));
                 }
             }
         }
 
         /// <summary>
-        /// Moves Value by one Increment in the given direction and records the signed step for the
+        /// Moves Value by one Increment in the given direction and records step and direction for the
         /// repeat timer. dynamic is used because generic TValue has no arithmetic operators.
         /// Example: Increment 0.5 on a double, Value 2.0: up gives 2.5 and down gives 1.5, each
         /// then clamped.
@@ -554,11 +552,31 @@ namespace VideoConverter.Controls.Custom
         {
             checked
             {
-                dynamic increment = this.Increment;
-                this.repeatStep = (positive ? 1 : -1) * increment;
+                this.repeatPositive = positive;
+                this.repeatStep = this.Increment;
                 dynamic step = this.repeatStep;
-                dynamic value = this.Value;
-                this.Value = this.Truncate((TValue)Convert.ChangeType(value + step, typeof(TValue), CultureInfo.InvariantCulture));
+                this.Value = this.Truncate(this.Offset(() => step));
+            }
+        }
+
+        /// <summary>
+        /// Adds or subtracts the given step from Value in the recorded direction. A result outside
+        /// TValue's range gives MaxValue or MinValue.
+        /// </summary>
+        private TValue Offset(Func<object> delta)
+        {
+            try
+            {
+                checked
+                {
+                    dynamic value = this.Value;
+                    dynamic step = delta();
+                    return (TValue)Convert.ChangeType(this.repeatPositive ? value + step : value - step, typeof(TValue), CultureInfo.InvariantCulture);
+                }
+            }
+            catch (OverflowException)
+            {
+                return this.repeatPositive ? this.MaxValue : this.MinValue;
             }
         }
 
@@ -768,6 +786,7 @@ namespace VideoConverter.Controls.Custom
             this.TextBoxContent.MouseWheel += delegate (object sender, MouseEventArgs args)
             {
                 step(args.Delta > 0);
+                this.Text = this.Format(this.Value);
             };
             this.ResumeLayout();
             base.OnCreateControl();
@@ -894,6 +913,8 @@ namespace VideoConverter.Controls.Custom
         private long repeatCount;
 
         private TValue repeatStep;
+
+        private bool repeatPositive;
 
         private readonly PointF scaleFactor;
 
