@@ -17,8 +17,8 @@ namespace VideoConverter.Controls.Custom
         {
             // Precision is clamped to 0..10 before building the "n" format, so any DecimalPlaces
             // value yields a valid pattern; with 2, the value 1234.5 shows as 1,234.50 with
-            // current-culture separators.
-            return string.Format("{0:n" + DecimalPlaces.Clamp(0, 10) + "}", value);
+            // invariant-culture separators.
+            return string.Format(CultureInfo.InvariantCulture, "{0:n" + DecimalPlaces.Clamp(0, 10) + "}", value);
         }
 
         protected override bool KeyPressCanUse(char keyChar)
