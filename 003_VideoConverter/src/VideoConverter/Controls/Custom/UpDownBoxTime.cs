@@ -83,9 +83,9 @@ namespace VideoConverter.Controls.Custom
                                     hours = 0;
                                 if (!long.TryParse(s[1].Eval() as string, NumberStyles.Any, CultureInfo.InvariantCulture, out long minutes))
                                     minutes = 0;
-                                if (!long.TryParse(s[2].Eval() as string, NumberStyles.Any, CultureInfo.InvariantCulture, out long seconds))
+                                if (!decimal.TryParse(s[2].Eval() as string, NumberStyles.Any, CultureInfo.InvariantCulture, out decimal seconds))
                                     seconds = 0;
-                                r = checked((hours * 3600 + minutes * 60 + seconds) * 1000);
+                                r = checked((hours * 3600 + minutes * 60) * 1000 + (long)(seconds * 1000));
                                 break;
                             }
                         default:
