@@ -33,6 +33,8 @@ namespace VideoConverter.Controls.Custom
                 if (_maxValue != value)
                 {
                     _maxValue = value;
+                    Value = _value;
+                    queryPosition();
                     Invalidate();
                 }
             }
@@ -47,6 +49,8 @@ namespace VideoConverter.Controls.Custom
                     return;
 
                 _minValue = value;
+                Value = _value;
+                queryPosition();
                 Invalidate();
             }
         }
