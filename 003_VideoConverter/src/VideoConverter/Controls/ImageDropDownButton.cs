@@ -147,7 +147,7 @@ namespace VideoConverter.Controls {
 				// Keeps the image's aspect ratio at height h. Example: a 10x5 image with h 6
 				// becomes 12x6.
 				var size = new SizeF(h * image.Width / image.Height, h);
-				g.DrawImageUnscaled(image, Rectangle.Round(new RectangleF(new PointF(rect1.Left + (rect1.Width - size.Width) / 2, rect1.Top + (rect1.Height - size.Height) / 2), size)));
+				g.DrawImage(image, Rectangle.Round(new RectangleF(new PointF(rect1.Left + (rect1.Width - size.Width) / 2, rect1.Top + (rect1.Height - size.Height) / 2), size)));
 				return;
 			}
 			// Disabled arrows are drawn at half alpha, 128 out of 255.
