@@ -246,12 +246,12 @@ namespace VideoConverter.Controls
         [MethodImpl(MethodImplOptions.NoInlining)]
         protected override void RefreshImages()
         {
-            // Nothing returns after the base call, so when the volume is above zero the
-            // assignments below still run. GetBackgroundImage and GetImage then hand back the base
-            // images for that case.
+            // When the volume is above zero the base call sets the images and the muted
+            // assignments below are skipped.
             if (Volume > 0)
             {
                 base.RefreshImages();
+                return;
             }
             if (Disabled || !Enabled)
             {
