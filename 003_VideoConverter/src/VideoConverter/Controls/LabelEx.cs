@@ -136,8 +136,8 @@ namespace VideoConverter.Controls {
 		/// but after the base class static constructor.
 		/// </summary>
 		static LabelEx() {
-			OnPaintBackgroundMethod = typeof(Label).GetMethod("OnPaintBackground", BindingFlags.NonPublic | BindingFlags.Instance, null, new Type[0], new ParameterModifier[0]);
-			GetPreferredSizeMethod = typeof(Label).GetMethod("GetPreferredSize", BindingFlags.NonPublic | BindingFlags.Instance);
+			OnPaintBackgroundMethod = typeof(Label).GetMethod("OnPaintBackground", BindingFlags.NonPublic | BindingFlags.Instance, null, new Type[] { typeof(PaintEventArgs) }, null);
+			GetPreferredSizeMethod = typeof(Label).GetMethod("CreateStringFormat", BindingFlags.NonPublic | BindingFlags.Instance, null, Type.EmptyTypes, null);
 			noAutoSizeField = typeof(Label).GetField("noAutoSize", BindingFlags.NonPublic | BindingFlags.Instance);
 		}
 
@@ -154,9 +154,9 @@ namespace VideoConverter.Controls {
 			base.BackColor = cornerRadius.IsEmpty ? this.BackColor : Color.Empty;
 
 			var clientRect = this.ClientRectangle;
-			// Label's parameterless background painter is invoked through reflection before the
+			// Label's background painter is invoked through reflection before the
 			// image and text, so they draw on top of it.
-			OnPaintBackgroundMethod.Invoke(this, new object[0]);
+			OnPaintBackgroundMethod.Invoke(this, new object[] { e });
 			ImageAnimator.UpdateFrames(this.Image);
 
 			Rectangle paintingRect = DeflateRect(clientRect, this.Padding);
