@@ -103,6 +103,12 @@ namespace VideoConverter
 					lbstate.Visible = true;
 					btnConvert.Text = "开始转码";
 					btnConvert.Tag = 0;
+					btnConvert.Enabled = true;
+					btnCrop.Enabled = true;
+					btnEffect.Enabled = true;
+					btnTrim.Enabled = true;
+					btnPlay.Enabled = true;
+					btnRemove.Enabled = true;
 					lbstate.Text = "转码失败";
 					imgSuccess.Visible = true;
 					imgSuccess.Image = Properties.Resources.Regicon_fail;
