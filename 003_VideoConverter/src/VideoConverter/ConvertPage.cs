@@ -283,9 +283,14 @@ namespace VideoConverter
             while (SelectedItem == null)
             {
                 // After removal, idx can equal Count, which would be out of range, so it is pulled
-                // back to the last row.
+                // back to the last row and the search turns backwards.
                 if (idx == ItemsList.Count)
+                {
                     idx = idx - 1;
+                    offsetdirection = -1;
+                }
+                if (idx < 0)
+                    break;
                 if (ItemsList[idx].Visible)
                     SelectedItem = ItemsList[idx];
                 idx = idx + offsetdirection;
