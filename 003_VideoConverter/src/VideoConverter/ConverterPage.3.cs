@@ -14,13 +14,13 @@ namespace VideoConverter
 			popupMenu.Items.AddRange(ConverterManager.Instance.ProfileBoxList);
             popupMenu.ItemClicked += (o, eventArgs) =>
             {
-                var profileBox = o as ProfileBox;
+                var profileBox = (eventArgs.ClickedItem as ToolStripControlHost)?.Control as ProfileBox;
                 if (profileBox != null)
                     ConverterManager.Instance.CurProfile = profileBox.CurProfile;
 
                 popupMenu.Close();
 
-                // Runs even when the sender is not a ProfileBox and no profile changed.
+                // Runs even when the clicked item is not a ProfileBox and no profile changed.
                 LastConvertOptionChanged();
             };
 		}
