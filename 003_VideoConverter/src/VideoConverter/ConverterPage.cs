@@ -115,7 +115,7 @@ namespace VideoConverter
 			// The popup content is at least 520 pixels tall, and otherwise grows to the vertical
 			// gap between the page origin and the profile button, so a taller window gives a
 			// taller list.
-			popupPanel.Content.Height = MathExt.Clamp<int>(checked(point.Y - pagePoint.Y), 520, int.MaxValue);
+			popupPanel.Content.Height = MathExt.Clamp<int>(checked(pagePoint.Y - point.Y), 520, int.MaxValue);
 			// A positive delta means the content shrank. Shifting the location down by the same
 			// amount keeps the popup's bottom edge where it was, since the popup slides up from
 			// below the button.
