@@ -72,10 +72,16 @@ namespace VideoConverter
                 Task task;
                 task = Task.Factory.StartNew(action: delegate()
                 {
-                    // Initializing is cleared only after the work returns, so calls made during it
+                    // Initializing is cleared only after the work returns or throws, so calls made during it
                     // join the queue rather than starting another build.
-                    CommonClass.InitFonts();
-                    ((ManualResetEventSlim)FontCacheBuilder.InitializingSignal).Reset();
+                    try
+                    {
+                        CommonClass.InitFonts();
+                    }
+                    finally
+                    {
+                        ((ManualResetEventSlim)FontCacheBuilder.InitializingSignal).Reset();
+                    }
                 }, cancellationToken: CancellationToken.None, creationOptions: TaskCreationOptions.None, scheduler: PriorityScheduler.BelowNormal).ContinueWith(continuationAction: delegate(Task p_1)
                 {
                     Boolean @bool;
