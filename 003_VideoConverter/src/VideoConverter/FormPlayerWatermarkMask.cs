@@ -624,10 +624,10 @@ namespace VideoConverter
                 RectangleF rcOld = current.Rectangle;
 
                 current.Rectangle = RectangleF.FromLTRB(
-                        left / rcInner.Width,
-                        top / rcInner.Height,
-                        right / rcInner.Width,
-                        bottom / rcInner.Height
+                        (left - rcInner.X) / rcInner.Width,
+                        (top - rcInner.Y) / rcInner.Height,
+                        (right - rcInner.X) / rcInner.Width,
+                        (bottom - rcInner.Y) / rcInner.Height
                     );
 
                 RePaint();
