@@ -386,9 +386,9 @@ namespace VideoConverter
 		{
 			this.SuspendLayout();
 			// The page area runs from the menu's right edge down to the bottom panel's top. Its
-			// right edge sits 5 pixels inside this.Right. checked throws OverflowException rather
-			// than wrapping.
-			this.pnlPages.Bounds = Rectangle.FromLTRB(this.pnlLeft.Right, 32, checked(this.Right - 5), this.pnlBottom.Top);
+			// right edge sits 5 pixels inside the client area's right edge. checked throws
+			// OverflowException rather than wrapping.
+			this.pnlPages.Bounds = Rectangle.FromLTRB(this.pnlLeft.Right, 32, checked(this.ClientSize.Width - 5), this.pnlBottom.Top);
 			this.ResumeLayout();
 		}
 
