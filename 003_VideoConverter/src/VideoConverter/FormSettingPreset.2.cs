@@ -13,6 +13,8 @@ namespace VideoConverter
         #region "  Event Handling "
         protected override void OnLoad(System.EventArgs e)
         {
+            base.OnLoad(e);
+
             // Only the first preset is read to fill the dialog. The resolution, frame rate and
             // bitrate are filled only when a video codec is set.
             string VideoCodec = CurProfile.Presets[0].Video != null ? CurProfile.Presets[0].Video.Codec : null;
