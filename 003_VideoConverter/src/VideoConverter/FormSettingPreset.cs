@@ -16,6 +16,7 @@ namespace VideoConverter
         /// </summary>
         protected override void OnHandleCreated(System.EventArgs e)
         {
+            base.OnHandleCreated(e);
             if (CurProfile == null || CurProfile.Presets == null || CurProfile.Presets.Length == 0)
                 throw new System.NullReferenceException("必须传入基础配置参数");
             var baseProfile = GetProfiles().FirstOrDefault(IsBaseProfile);
@@ -117,6 +118,7 @@ namespace VideoConverter
             };
 
             CurProfile = p;
+            base.OnFormClosed(e);
         }
     }
 }
