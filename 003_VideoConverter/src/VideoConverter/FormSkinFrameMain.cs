@@ -662,13 +662,13 @@ namespace VideoConverter
 		}
 
 		/// <summary>
-		/// Message and Store apply the same 38-pixel offset from Apps, so their rectangles
-		/// coincide. Click and press precedence therefore decides between them.
+		/// Message sits 38 pixels (20 plus one button width) left of Store, the same offset
+		/// Store takes from Apps.
 		/// </summary>
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		protected Rectangle GetMessageButtonRect()
 		{
-			Rectangle result = GetAppsButtonRect();
+			Rectangle result = GetStoreButtonRect();
 			result.X = checked(result.X - (20 + buttonSize.Width));
 			return result;
 		}
