@@ -64,7 +64,7 @@ namespace VideoConverter
             this.ResumeLayout(false);
         }
 
-        [global::System.ComponentModel.DefaultValue(typeof(global::System.Drawing.Color), "White")]
+        [global::System.ComponentModel.DefaultValue(typeof(global::System.Drawing.Color), "")]
         public global::System.Drawing.Color HeaderColor
         {
             get
