@@ -250,7 +250,7 @@ public partial class GImageRadioButton : RadioButton
 					graphics4.FillRectangle(new SolidBrush(DisableBackColor), rectangle);
 				}
 				gImageRadioButton.BackgroundDisableImage = image4.Clone() as Image;
-				if (gImageRadioButton.Disabled && Checked)
+				if (gImageRadioButton.Disabled && !gImageRadioButton.Checked)
 				{
 					gImageRadioButton.Image = gImageRadioButton.BackgroundDisableImage;
 				}
@@ -280,7 +280,7 @@ public partial class GImageRadioButton : RadioButton
 					graphics6.FillRectangle(new SolidBrush(DisableCheckedBackColor), rectangle);
 				}
 				gImageRadioButton.BackgroundDisableCheckedImage = image6.Clone() as Image;
-				if (gImageRadioButton.Disabled && !Checked)
+				if (gImageRadioButton.Disabled && gImageRadioButton.Checked)
 				{
 					gImageRadioButton.Image = gImageRadioButton.BackgroundDisableCheckedImage;
 				}
