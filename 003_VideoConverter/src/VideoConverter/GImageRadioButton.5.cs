@@ -19,10 +19,10 @@ public partial class GImageRadioButton : RadioButton
     [MethodImpl(MethodImplOptions.NoInlining)]
     private void GImageRadioButton_Paint(object sender, PaintEventArgs args)
     {
-        // Both factors stay 0 here. So every offset, pen width and inflate derived from them below
-        // comes out as 0.
-        float scaleX = 0f;
-        float scaleY = 0f;
+        // Both factors are 1, the ratio DefaultRadioButtonWidth sizes the 13-pixel marker with.
+        // Every offset, pen width and inflate below is derived from them.
+        float scaleX = 1f;
+        float scaleY = 1f;
         cRHujU7G4ocCHSkt52N(this, args);
         Rectangle clientRect = GetClientRectangle(this);
         Graphics graphics = (Graphics)jFejBt70Ugfi92NWNCh(args);
