@@ -113,6 +113,7 @@ namespace VideoConverter
 				{
 					isChecked = value;
 					Invalidate();
+					IsCheckedChanged?.Invoke(this, EventArgs.Empty);
 				}
 			}
 		}
