@@ -52,7 +52,7 @@ namespace VideoConverter.ProFileControls {
         }
 
         /// <summary>
-        /// Icon cache shared by every instance and keyed by lowercase file name. The synchronized
+        /// Icon cache shared by every instance and keyed by lowercase resource name. The synchronized
         /// wrapper makes concurrent writes to it safe.
         /// </summary>
         static readonly Hashtable ResLogo = Hashtable.Synchronized(new Hashtable());
@@ -74,8 +74,9 @@ namespace VideoConverter.ProFileControls {
                   }
               }
 
-              // For example, a name of "MP4" gives the key "mp4.png".
-              string z = string.Format("{0}.png", name, y).ToLowerInvariant();
+              // The preset's image name wins over the profile's. For example, the "Same as source"
+              // preset gives "profile_mp4_same_as_source" and the other MP4 presets "profile_mp4".
+              string z = (string.IsNullOrEmpty(y) ? name : y).ToLowerInvariant();
               Image res = ResLogo[z] as Image;
               if (res != null)
               {
