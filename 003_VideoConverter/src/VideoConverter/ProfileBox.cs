@@ -262,7 +262,7 @@ namespace VideoConverter
     {
       if (this.listPreset.CanFocus && !this.listPreset.ContainsFocus)
       {
-        Rectangle bounds = this.listPreset.Bounds;
+        Rectangle bounds = this.RectangleToClient(this.listPreset.Parent.RectangleToScreen(this.listPreset.Bounds));
         Point point = this.PointToClient(((Control)sender).PointToScreen(e.Location));
         if (bounds.Contains(point))
         {
