@@ -1,4 +1,5 @@
 using System;
+using System.Collections;
 using System.Xml.Serialization;
 using CommonUtility;
 using Framework.Extension;
@@ -51,9 +52,9 @@ namespace VideoConverter.ProfileManager
                 SampleRate = other.SampleRate;
                 BitRate = other.BitRate;
                 IsNew = other.IsNew;
-                // A new ExternalAudioInfo is built from the source's AudioInfo even when that
-                // value is null.
-                AudioInfo = new ExternalAudioInfo(other.AudioInfo);
+                // A new ExternalAudioInfo is built from the source's AudioInfo only when that
+                // value is not null.
+                AudioInfo = other.AudioInfo != null ? new ExternalAudioInfo(other.AudioInfo) : null;
 
                 StreamInfos = other.StreamInfos.CloneArray();
             }
@@ -121,7 +122,7 @@ namespace VideoConverter.ProfileManager
                     result = ReferenceEquals(this, other)
                              || IsNew // optimization: may skip the rest of the comparison once thing is new
                              || string.Equals(Codec, other.Codec, StringComparison.OrdinalIgnoreCase)
-                             && Equals(StreamInfos, other.StreamInfos)
+                             && StructuralComparisons.StructuralEqualityComparer.Equals(StreamInfos, other.StreamInfos)
                              && Equals(AudioInfo, other.AudioInfo);
 
             return result;
@@ -155,7 +156,7 @@ namespace VideoConverter.ProfileManager
                 // Codec is hashed case-insensitively to match the OrdinalIgnoreCase comparison in
                 // Equals.
                 hashCode = (hashCode * 397) ^ (Codec != null ? StringComparer.OrdinalIgnoreCase.GetHashCode(Codec) : 0);
-                hashCode = (hashCode * 397) ^ (StreamInfos != null ? StreamInfos.GetHashCode() : 0);
+                hashCode = (hashCode * 397) ^ (StreamInfos != null ? StructuralComparisons.StructuralEqualityComparer.GetHashCode(StreamInfos) : 0);
                 result = (hashCode * 397) ^ (AudioInfo != null ? AudioInfo.GetHashCode() : 0);
             }
 
