@@ -1,4 +1,5 @@
 using System;
+using System.Linq;
 using VideoConverter;
 using CommonUtility;
 using Framework.Helper;
@@ -89,9 +90,9 @@ namespace VideoConverter.ProfileManager
             // Any two New instances are equal regardless of their streams or SubInfo, and
             // GetHashCode returns one fixed value for all of them to match.
             if (IsNew) return true;
-            // The StreamInfos arrays are compared with object.Equals, so two separate arrays, such
-            // as one copy and its deep clone, are unequal even with the same contents.
-            return Equals(StreamInfos, other.StreamInfos) && Equals(SubInfo, other.SubInfo);
+            // The StreamInfos arrays are compared element by element, so two separate arrays, such
+            // as one copy and its deep clone, are equal when their contents are equal.
+            return (StreamInfos == null ? other.StreamInfos == null : other.StreamInfos != null && StreamInfos.SequenceEqual(other.StreamInfos)) && Equals(SubInfo, other.SubInfo);
         }
 
         public override bool Equals(object obj)
@@ -107,7 +108,7 @@ namespace VideoConverter.ProfileManager
             if (IsNew) return IsNew.GetHashCode();
             unchecked
             {
-                return (((IsNew.GetHashCode() * 397) ^ (StreamInfos != null ? StreamInfos.GetHashCode() : 0)) * 397) ^ (SubInfo != null ? SubInfo.GetHashCode() : 0);
+                return (((IsNew.GetHashCode() * 397) ^ (StreamInfos != null ? StreamInfos.Length : 0)) * 397) ^ (SubInfo != null ? SubInfo.GetHashCode() : 0);
             }
         }
 
