@@ -800,10 +800,9 @@ public class RoundButton : RoundControl, IButtonControl
 		{
 			using (Graphics graphics = CreateGraphics())
 			{
-				// Text is measured with Font even when FontCustom is false and DrawText paints
-				// with Fonts.Font14. The 10000 limit keeps the measured text on one line for any
-				// realistic caption.
-				SizeF size = graphics.MeasureString(TextStr, Font, 10000, TextFormat);
+				// Text is measured with the same font DrawText paints with. The 10000 limit keeps
+				// the measured text on one line for any realistic caption.
+				SizeF size = graphics.MeasureString(TextStr, FontCustom ? Font : CommonUtility.Fonts.Font14, 10000, TextFormat);
 				num = checked(num + size.ToSize().Width);
 			}
 		}
