@@ -238,7 +238,12 @@ namespace VideoConverter
                     autoDeleteFile ? FileOptions.DeleteOnClose : FileOptions.None))
                 {
                     if (!scaleToFitMainForm)
-                        return Image.FromStream(stream);
+                    {
+                        using (var source = Image.FromStream(stream))
+                        {
+                            return new Bitmap(source);
+                        }
+                    }
 
                     using (var image = Image.FromStream(stream))
                     {
