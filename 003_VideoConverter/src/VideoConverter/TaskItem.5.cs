@@ -140,7 +140,7 @@ namespace VideoConverter
                                 // The height follows the source proportions and is rounded up. A
                                 // 640-wide output of a 1920x1080 source gives ceil(640 * 1080 /
                                 // 1920) = 360.
-                                Task.out_reso_h = checked((int)Math.Round(Math.Ceiling((double)(Task.out_reso_w * Task.in_reso_h) / Task.in_reso_w)));
+                                Task.out_reso_h = Task.in_reso_w > 0 ? checked((int)Math.Round(Math.Ceiling((double)(Task.out_reso_w * Task.in_reso_h) / Task.in_reso_w))) : Task.in_reso_h;
                             }
                             else
                             {
