@@ -17,6 +17,9 @@ namespace VideoConverter
 
 		private bool exStyleTransparent;
 
+		[DllImport("user32.dll")]
+		private static extern int ReleaseDC(IntPtr hWnd, IntPtr hDC);
+
 		[Bindable(true)]
 		[DefaultValue(typeof(Color), "")]
 		[Category("Appearance")]
@@ -180,6 +183,7 @@ namespace VideoConverter
 					{
 						((IDisposable)graphics).Dispose();
 					}
+					ReleaseDC(m.HWnd, windowDC);
 				}
 				m.Result = IntPtr.Zero;
 			}
