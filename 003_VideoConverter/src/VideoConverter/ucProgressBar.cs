@@ -25,8 +25,9 @@ namespace VideoConverter
 
             InitializeComponent();
             Load += new EventHandler(InitControl);
-            // Each resize moves the handle so it keeps matching the value. The margins themselves
-            // are only recalculated on Load and when the handle image changes.
+            // Each resize recalculates the margins and then moves the handle so it keeps matching
+            // the value.
+            SizeChanged += new EventHandler(InitControl);
             SizeChanged += new EventHandler(BtnRectangleChanged);
             BackColor = Color.Blue;
             ForeColor = Color.Yellow;
