@@ -22,6 +22,8 @@ namespace VideoConverter
         {
             try
             {
+                if (disposing)
+                    LangHelper.LanguageChanged -= UpdateLanguage;
                 if (disposing && components is object)
                 {
                     components.Dispose();
