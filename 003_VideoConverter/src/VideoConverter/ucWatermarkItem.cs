@@ -260,6 +260,7 @@ namespace VideoConverter
             this.ForeColor = Color.FromArgb(0x30, 0x38, 0x42);
             this.Height = this.DefaultSize.Height;
             this.MouseDown += new MouseEventHandler(OnItemMouseDown);
+            this.ResumeLayout(false);
         }
 
         /// <summary>
