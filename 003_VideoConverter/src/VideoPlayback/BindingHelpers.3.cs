@@ -286,7 +286,7 @@ namespace VideoPlayback
                 }
                 set
                 {
-                    progressText=value;
+                    this.SetProperty<object>(ref progressText,value,() => ProgressString,null);
                 }
             }
 
