@@ -128,10 +128,10 @@ namespace VideoPlayback
                         return;
                     }
                     TimeSpan progress = this.Player.Progress;
-                    // Hours are rounded from TotalHours, not taken from Hours, so positions past a
+                    // Hours are the whole part of TotalHours, not taken from Hours, so positions past a
                     // day stay in the name. A checked cast throws OverflowException if the value
-                    // exceeds int. Rounding means 1h40m gives 2 in the hour field.
-                    string fileName = string.Format(ResourceProvider.StringDecoder.TqwyvsZFJs(46648), Path.GetFileNameWithoutExtension(task.in_file), checked((int)Math.Round(progress.TotalHours)), progress.Minutes, progress.Seconds, progress.Milliseconds);
+                    // exceeds int. Truncation means 1h40m gives 1 in the hour field.
+                    string fileName = string.Format(ResourceProvider.StringDecoder.TqwyvsZFJs(46648), Path.GetFileNameWithoutExtension(task.in_file), checked((int)Math.Floor(progress.TotalHours)), progress.Minutes, progress.Seconds, progress.Milliseconds);
                     string picturePath = PathExt.GetValidPath(this.DirectoryPath, fileName, ResourceProvider.StringDecoder.TqwyvsZFJs(10716), null);
                     try
                     {
