@@ -106,10 +106,9 @@ namespace VideoConverter
                                 // Output height keeps the source aspect ratio for this one format
                                 // and ignores the preset height. Example: width 640 from a
                                 // 1920x1080 source gives floor(640*1080/1920) = 360. The product
-                                // is computed in int before the cast, and a source width of zero
-                                // makes the division yield a non-finite value that the checked
-                                // cast rejects.
-                                Task.out_reso_h = checked((int)Math.Round(Math.Floor((double)(Task.out_reso_w * Task.in_reso_h) / (double)Task.in_reso_w)));
+                                // is computed in int before the cast. A source width of zero keeps
+                                // the source height.
+                                Task.out_reso_h = Task.in_reso_w > 0 ? checked((int)Math.Round(Math.Floor((double)(Task.out_reso_w * Task.in_reso_h) / (double)Task.in_reso_w))) : Task.in_reso_h;
                             }
                             else if (int.TryParse(profileVideo.Height, NumberStyles.Any, CultureInfo.InvariantCulture, out nVal))
                             {
