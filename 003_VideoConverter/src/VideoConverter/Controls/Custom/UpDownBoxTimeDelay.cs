@@ -15,7 +15,7 @@ namespace VideoConverter.Controls.Custom
         {
             TimeSpan t = TimeSpan.FromMilliseconds(value);
             // Shows total seconds with a trailing "s", so 1500 ms becomes "1.5s".
-            return string.Format("{0}s", t.TotalSeconds);
+            return string.Format(CultureInfo.InvariantCulture, "{0}s", t.TotalSeconds);
         }
 
         protected override bool KeyPressCanUse(char keyChar)
