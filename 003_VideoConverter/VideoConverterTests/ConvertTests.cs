@@ -221,6 +221,65 @@ public class ConvertTests
 	}
 
 	/// <summary>
+	/// Deleting a row while every row after it is hidden returns, and the row is gone; deleting the
+	/// last row while every row is hidden raises nothing.
+	/// </summary>
+	[Fact]
+	public void DeletingARowWhileTheRowsAfterItAreHiddenReturns()
+	{
+		string dir = Clips.NewFolder();
+		string a = Make(dir, "a.mp4", Short), b = Make(dir, "b.mp4", Short), c = Make(dir, "c.mp4", Short);
+		ConverterConfig.ConfirmOnDelete = false;
+		using (var form = new Form())
+		{
+			ConverterPage page = Show(form);
+			foreach (string clip in new[] { a, b, c })
+				page.ConvertPage.AddItem(clip);
+			List<ConvertItem> rows = page.ConvertPage.ItemsList.ToList();
+			rows[1].Visible = rows[2].Visible = false;
+			var delete = new Thread(() => TestApp.Raise(rows[0], "OnDeleteClick", null, EventArgs.Empty)) { IsBackground = true };
+			delete.Start();
+			Assert.True(delete.Join(TimeSpan.FromSeconds(10)), "deleting the row did not return");
+			Assert.Equal(new[] { b, c }, page.ConvertPage.ItemsList.Select(i => i.TaskItem_.FileInfo.FullName));
+
+			TestApp.Raise(rows[2], "OnDeleteClick", null, EventArgs.Empty);
+			Assert.Equal(new[] { b }, page.ConvertPage.ItemsList.Select(i => i.TaskItem_.FileInfo.FullName));
+		}
+	}
+
+	/// <summary>
+	/// A batch whose first file fails (it was media when added) and that is stopped during the
+	/// second: the first row says it failed, and its buttons can be used again.
+	/// </summary>
+	[Fact]
+	public void AFailedRowsButtonsCanBeUsedAgain()
+	{
+		string dir = Clips.NewFolder();
+		string broken = Make(dir, "broken.mp4", Short), clip = Make(dir, "long.mp4", "-f lavfi -i testsrc=size=640x480:rate=25:duration=60 -c:v mpeg4");
+		using (var form = new Form())
+		{
+			ConverterPage page = Show(form);
+			page.ConvertPage.AddItem(broken);
+			page.ConvertPage.AddItem(clip);
+			File.WriteAllText(broken, "not media");
+			ConvertItem failed = page.ConvertPage.ItemsList[0];
+			TaskItem item = page.ConvertPage.ItemsList[1].TaskItem_;
+			item.Task.clip_time_list = new List<ClipTime> { new ClipTime { start_time = 0, clip_duration = item.Task.duration } };
+			ConverterConfig.OutputDir = Clips.NewFolder();
+			var converter = new ConverterManager(page);
+			var worker = new Thread(() => converter.StartConvert(false));
+			worker.Start();
+			Clips.Pump(() => item.Progress > 0);
+			ConverterManager.Instance.StopConvertAll();
+			Clips.Pump(() => !worker.IsAlive);
+
+			Assert.Equal(TaskItem.TaskState.ConvertFailed, failed.TaskItem_.ConvertState);
+			Assert.All(new Control[] { failed.btnRemove, failed.btnTrim, failed.btnCrop, failed.btnEffect, failed.btnPlay, failed.btnConvert },
+				button => Assert.True(button.Enabled, button.Name));
+		}
+	}
+
+	/// <summary>
 	/// Quit chosen for after the conversion, with the completion message on: when the batch ends, the
 	/// countdown names its task, and its OK ends the main window's Application.Run, as Main runs it.
 	/// </summary>

@@ -80,17 +80,27 @@ public class EditTests
 		Clips.UseLoopContext();
 		string dir = Clips.NewFolder(), output = Clips.NewFolder();
 		TaskItem item = Clips.Item(dir);
-		using (var form = new FormEdit(item))
+		CultureInfo culture = CultureInfo.CurrentCulture;
+		// A culture that writes decimals with a comma: the box still reads back the delay it shows.
+		CultureInfo.CurrentCulture = new CultureInfo("de-DE");
+		try
 		{
-			TestApp.Raise(form, "InitCropTab");
-			form.tbSpeed.Value = 2000;
-			TestApp.Raise(form, "Speed_ValueChanged", null, EventArgs.Empty);
-			form.udTimeDelaySynchronize.Value = 500;
-			Assert.Equal(0, form.tbSpeed.Value);
-			// Leaving the box reads back the "0.5s" it shows.
-			typeof(UpDownBox<long>).GetMethod("TextBoxContent_Validated", BindingFlags.Instance | BindingFlags.NonPublic)
-				.Invoke(form.udTimeDelaySynchronize, new object[] { new TextBox { Text = form.udTimeDelaySynchronize.Text }, EventArgs.Empty });
-			TestApp.Raise(form, "SaveToTask");
+			using (var form = new FormEdit(item))
+			{
+				TestApp.Raise(form, "InitCropTab");
+				form.tbSpeed.Value = 2000;
+				TestApp.Raise(form, "Speed_ValueChanged", null, EventArgs.Empty);
+				form.udTimeDelaySynchronize.Value = 500;
+				Assert.Equal(0, form.tbSpeed.Value);
+				// Leaving the box reads back the "0.5s" it shows.
+				typeof(UpDownBox<long>).GetMethod("TextBoxContent_Validated", BindingFlags.Instance | BindingFlags.NonPublic)
+					.Invoke(form.udTimeDelaySynchronize, new object[] { new TextBox { Text = form.udTimeDelaySynchronize.Text }, EventArgs.Empty });
+				TestApp.Raise(form, "SaveToTask");
+			}
+		}
+		finally
+		{
+			CultureInfo.CurrentCulture = culture;
 		}
 
 		Assert.Equal(1.0, item.Task.pts_rate);
@@ -98,6 +108,29 @@ public class EditTests
 		ConverterConfig.OutputDir = output;
 		item.StartConvert(dir);
 		Assert.InRange(SoundStart(Directory.GetFiles(output).Single()), 0.45, 0.55);
+	}
+
+	/// <summary>A wheel step over the focused crop width box, then leaving the box: the width stays the wheeled one.</summary>
+	[Fact]
+	public void AWheelStepOnACropBoxStaysWhenTheBoxIsLeft()
+	{
+		Clips.UseLoopContext();
+		TaskItem item = Clips.Item(Clips.NewFolder());
+		using (var form = new FormEdit(item))
+		{
+			form.Show();
+			// The preview starts before the dialog is closed (closing it sooner throws in the player's view model).
+			var player = TestApp.Find<PicturePlayer>(form);
+			Clips.Pump(() => player.VPCls != null && player.VPCls.sdl_init_done);
+			form.chkCrop.Checked = true;
+			form.udCropW.Value = 200;
+			TextBox text = TestApp.Find<TextBox>(form.udCropW);
+			TestApp.Raise(text, "OnEnter", EventArgs.Empty);
+			TestApp.Raise(text, "OnMouseWheel", new MouseEventArgs(MouseButtons.None, 0, 0, 0, 120));
+			TestApp.Raise(text, "OnLeave", EventArgs.Empty);
+			TestApp.Raise(text, "OnValidated", EventArgs.Empty);
+			Assert.Equal(201, form.udCropW.Value);
+		}
 	}
 
 	[Fact]

@@ -135,6 +135,25 @@ public class TrimTests
 			item.Task.clip_time_list.Select(c => (c.start_time, c.clip_duration)).ToArray());
 	}
 
+	/// <summary>Leaving the start box reads back the time it shows: a range from 2.5 s keeps its 2500 ms.</summary>
+	[Fact]
+	public void LeavingTheStartBoxKeepsTheRangesStart()
+	{
+		Clips.UseLoopContext();
+		TaskItem item = Clips.Item(Clips.NewFolder());
+		using (var form = new FormTrim(item))
+		{
+			var bar = (CustTrackBar)typeof(FormTrim).GetField("tbProgressBar", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(form);
+			var start = (UpDownBoxTime)typeof(FormTrim).GetField("UpDownTrimStart", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(form);
+			bar.ClipRanges.Add(new ClipRange { Left = 2500, Right = 4000 });
+			Assert.Equal(2500, start.Value);
+			typeof(UpDownBox<long>).GetMethod("TextBoxContent_Validated", BindingFlags.Instance | BindingFlags.NonPublic)
+				.Invoke(start, new object[] { new TextBox { Text = start.Text }, EventArgs.Empty });
+			Assert.Equal(2500, start.Value);
+			Assert.Equal(2500, bar.ClipRanges.Single().Left);
+		}
+	}
+
 	// 2-4 s and 6-7 s, in the track bar's milliseconds.
 	private static void AddRanges(FormTrim form)
 	{

@@ -51,6 +51,29 @@ public class StartupTests
 		}
 	}
 
+	/// <summary>
+	/// A window holding the convert page, with its merge switch, shown and then disposed: a later
+	/// change of language raises nothing.
+	/// </summary>
+	[Fact]
+	public void ALanguageChangeAfterADisposedSwitchRaisesNothing()
+	{
+		TestApp.Start();
+		using (var form = new Form())
+		{
+			form.Controls.Add(new ConverterPage { Dock = DockStyle.Fill });
+			form.Show();
+		}
+		try
+		{
+			LangHelper.ChangedLanguage(Languages.LangInfo.Find(l => l.LanguageName == "zh-CN"));
+		}
+		finally
+		{
+			LangHelper.ChangedLanguage(Languages.LangInfo.Find(l => l.LanguageName == "en"));
+		}
+	}
+
 	private static string[] ReminderCaptions()
 	{
 		using (var reminder = new FormTrialReminder())
