@@ -519,7 +519,7 @@ namespace VideoConverter
 
         private void ConvertItem_MouseLeave(object sender, EventArgs e)
         {
-            // The hover state is reset in OnMouseLeave (ConvertItem.2.Designer.cs), which raises this.
+            // The hover state is reset in OnMouseLeave (ConvertItem.ConvertState.Designer.cs), which raises this.
         }
 
         /// <summary>True while the row's source is usable media that is still on disk.</summary>
