@@ -68,24 +68,24 @@ namespace VideoConverter
                     string audio2_exts = ";";
                     string seed = string.Empty;
                     Func<string, string, string> func;
-                    if ((func = ConvertItem.ac.hp) == null)
+                    if ((func = ConvertItem.TrackChooserLambdas.joinWithSemicolon) == null)
                     {
-                        func = (ConvertItem.ac.hp = new Func<string, string, string>(ConvertItem.ac.hf.id));
+                        func = (ConvertItem.TrackChooserLambdas.joinWithSemicolon = new Func<string, string, string>(ConvertItem.TrackChooserLambdas.Instance.JoinWithSemicolon));
                     }
                     // The names are aggregated into one string, trimmed of outer ';', split again
                     // dropping empty pieces, and de-duplicated, so a repeated or empty entry
                     // appears once or not at all.
                     IEnumerable<string> distinctExts = audio1_exts.Aggregate(seed, func).Trim(";".ToCharArray()).Split(audio2_exts.ToCharArray(), StringSplitOptions.RemoveEmptyEntries).Distinct<string>();
                     Func<string, bool> func2;
-                    if ((func2 = ConvertItem.ac.hq) == null)
+                    if ((func2 = ConvertItem.TrackChooserLambdas.isNotBlank) == null)
                     {
-                        func2 = (ConvertItem.ac.hq = new Func<string, bool>(ConvertItem.ac.hf.ie));
+                        func2 = (ConvertItem.TrackChooserLambdas.isNotBlank = new Func<string, bool>(ConvertItem.TrackChooserLambdas.Instance.IsNotBlank));
                     }
                     IEnumerable<string> filteredExts = distinctExts.Where(func2);
                     Func<string, string> keySelector;
-                    if ((keySelector = ConvertItem.ac.hr) == null)
+                    if ((keySelector = ConvertItem.TrackChooserLambdas.sameText) == null)
                     {
-                        keySelector = (ConvertItem.ac.hr = new Func<string, string>(ConvertItem.ac.hf.ig));
+                        keySelector = (ConvertItem.TrackChooserLambdas.sameText = new Func<string, string>(ConvertItem.TrackChooserLambdas.Instance.SameText));
                     }
                     // Sorted without regard to case, then joined with ';' into the extension list
                     // for the filter.
@@ -97,9 +97,9 @@ namespace VideoConverter
                         SupportMultiDottedExtensions = true
                     };
                     Func<string, string, string> filterFunc;
-                    if ((filterFunc = ConvertItem.ac.hs) == null)
+                    if ((filterFunc = ConvertItem.TrackChooserLambdas.joinAsPatterns) == null)
                     {
-                        filterFunc = (ConvertItem.ac.hs = new Func<string, string, string>(ConvertItem.ac.hf.ih));
+                        filterFunc = (ConvertItem.TrackChooserLambdas.joinAsPatterns = new Func<string, string, string>(ConvertItem.TrackChooserLambdas.Instance.JoinAsPatterns));
                     }
                     // The filter has the form "label(*.list)|patterns": the label shows the joined
                     // extension string, and the third format argument, "*.AAC;*.MP3;...", is the
@@ -117,15 +117,15 @@ namespace VideoConverter
                         }
                         else
                         {
-                            ConvertItem.ah closure = new ConvertItem.ah();
+                            ConvertItem.AudioFileClosure closure = new ConvertItem.AudioFileClosure();
                             string fileName = ofdExtAudio.FileName;
                             global::VideoConverter.ProfileManager.ExternalAudioInfo audioInfo = new global::VideoConverter.ProfileManager.ExternalAudioInfo();
                             audioInfo.AudioPath = fileName;
                             // A negative duration marks a file that could not be read as media; it
                             // is rejected below and the previous choice is restored.
                             audioInfo.Duration = CommonClass.GetMediaDuration(fileName, true);
-                            closure.it = audioInfo;
-                            if (closure.it.Duration < 0L)
+                            closure.audioInfo = audioInfo;
+                            if (closure.audioInfo.Duration < 0L)
                             {
                                 this.cmbAudio.SelectedItem = RuntimeHelpers.GetObjectValue(e.OldValue);
                             }
@@ -133,11 +133,11 @@ namespace VideoConverter
                             {
                                 // Existing entries matching the new file are removed before it is
                                 // added, so loading the same file again leaves one entry.
-                                this.cmbAudio.Items.OfType<global::VideoConverter.ProfileManager.ProfileAudio>().Where(new Func<global::VideoConverter.ProfileManager.ProfileAudio, bool>(closure.iu)).ToArray<global::VideoConverter.ProfileManager.ProfileAudio>().ForEach(new Action<global::VideoConverter.ProfileManager.ProfileAudio>(this.RemoveAudioItem));
+                                this.cmbAudio.Items.OfType<global::VideoConverter.ProfileManager.ProfileAudio>().Where(new Func<global::VideoConverter.ProfileManager.ProfileAudio, bool>(closure.IsSameAudio)).ToArray<global::VideoConverter.ProfileManager.ProfileAudio>().ForEach(new Action<global::VideoConverter.ProfileManager.ProfileAudio>(this.RemoveAudioItem));
                                 // The new track goes in at index 0 and is selected there. That
                                 // selection raises this handler again, now with a non-new
                                 // ProfileAudio, which writes the track into the task.
-                                this.cmbAudio.Items.Insert(0, new global::VideoConverter.ProfileManager.ProfileAudio(closure.it));
+                                this.cmbAudio.Items.Insert(0, new global::VideoConverter.ProfileManager.ProfileAudio(closure.audioInfo));
                                 this.cmbAudio.SelectedIndex = 0;
                             }
                         }
@@ -188,9 +188,9 @@ namespace VideoConverter
                         SupportMultiDottedExtensions = true
                     };
                     Func<string, string, string> func;
-                    if ((func = ConvertItem.ac.ht) == null)
+                    if ((func = ConvertItem.TrackChooserLambdas.translationOrFallback) == null)
                     {
-                        func = (ConvertItem.ac.ht = new Func<string, string, string>(ConvertItem.ac.hf.ii));
+                        func = (ConvertItem.TrackChooserLambdas.translationOrFallback = new Func<string, string, string>(ConvertItem.TrackChooserLambdas.Instance.TranslationOrFallback));
                     }
                     // The translated filter and the fallback pattern are aggregated and trimmed of
                     // ';' at the ends.
@@ -210,7 +210,7 @@ namespace VideoConverter
                         {
                             // The default font size is computed only after a file is accepted, so
                             // cancelling costs no measurement.
-                            ConvertItem.ai closure = new ConvertItem.ai();
+                            ConvertItem.SubtitleFileClosure closure = new ConvertItem.SubtitleFileClosure();
                             Graphics g = base.CreateGraphics();
                             float size;
                             try
@@ -238,12 +238,12 @@ namespace VideoConverter
                             // "24.5" and never becomes "24,5" under a comma-decimal locale.
                             fontParam.pFontSize = size.ToString(CultureInfo.InvariantCulture);
                             subtitleInfo.SubtitleParams = fontParam;
-                            closure.iv = subtitleInfo;
+                            closure.subtitleInfo = subtitleInfo;
                             // As with audio, earlier entries for the same file are removed first,
                             // and the new entry at index 0 re-enters this handler as a non-new
                             // item.
-                            this.cmbSubtitle.Items.OfType<global::VideoConverter.ProfileManager.ProfileSubtitle>().Where(new Func<global::VideoConverter.ProfileManager.ProfileSubtitle, bool>(closure.iw)).ToArray<global::VideoConverter.ProfileManager.ProfileSubtitle>().ForEach(new Action<global::VideoConverter.ProfileManager.ProfileSubtitle>(this.RemoveSubtitleItem));
-                            this.cmbSubtitle.Items.Insert(0, new global::VideoConverter.ProfileManager.ProfileSubtitle(closure.iv));
+                            this.cmbSubtitle.Items.OfType<global::VideoConverter.ProfileManager.ProfileSubtitle>().Where(new Func<global::VideoConverter.ProfileManager.ProfileSubtitle, bool>(closure.IsSameSubtitle)).ToArray<global::VideoConverter.ProfileManager.ProfileSubtitle>().ForEach(new Action<global::VideoConverter.ProfileManager.ProfileSubtitle>(this.RemoveSubtitleItem));
+                            this.cmbSubtitle.Items.Insert(0, new global::VideoConverter.ProfileManager.ProfileSubtitle(closure.subtitleInfo));
                             this.cmbSubtitle.SelectedIndex = 0;
                         }
                     }
@@ -294,23 +294,23 @@ namespace VideoConverter
             {
                 return;
             }
-            ConvertItem.aj closure = new ConvertItem.aj
+            ConvertItem.EditFormClosure closure = new ConvertItem.EditFormClosure
             {
-                iy = this,
-                ix = base.FindForm()
+                item = this,
+                owner = base.FindForm()
             };
             // Without a parent form there is no owner for the modal dialog, so nothing opens.
-            if (closure.ix == null)
+            if (closure.owner == null)
             {
                 return;
             }
             FormEdit formEdit = new FormEdit(task);
-            formEdit.FormClosed += new FormClosedEventHandler(closure.iz);
+            formEdit.FormClosed += new FormClosedEventHandler(closure.OnEditFormClosed);
             // Key events on the owner form are suspended while the dialog is open; the FormClosed
             // handler runs when it closes.
-            XConsole.SuspendKeyEvent(closure.ix, false);
+            XConsole.SuspendKeyEvent(closure.owner, false);
             formEdit.TabPageSelected = tabPage;
-            formEdit.ShowDialog(closure.ix);
+            formEdit.ShowDialog(closure.owner);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -321,17 +321,17 @@ namespace VideoConverter
             {
                 return;
             }
-            ConvertItem.ak closure = new ConvertItem.ak
+            ConvertItem.PlayerFormClosure closure = new ConvertItem.PlayerFormClosure
             {
-                ja = base.FindForm()
+                owner = base.FindForm()
             };
             FormPlayer formPlayer = new FormPlayer
             {
                 PlayTask = task
             };
-            formPlayer.FormClosed += new FormClosedEventHandler(closure.jb);
-            XConsole.SuspendKeyEvent(closure.ja, false);
-            formPlayer.ShowDialog(closure.ja);
+            formPlayer.FormClosed += new FormClosedEventHandler(closure.OnPlayerFormClosed);
+            XConsole.SuspendKeyEvent(closure.owner, false);
+            formPlayer.ShowDialog(closure.owner);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -341,18 +341,18 @@ namespace VideoConverter
             {
                 return;
             }
-            ConvertItem.al closure = new ConvertItem.al
+            ConvertItem.TrimFormClosure closure = new ConvertItem.TrimFormClosure
             {
-                jc = base.FindForm()
+                owner = base.FindForm()
             };
-            if (closure.jc == null)
+            if (closure.owner == null)
             {
                 return;
             }
             FormTrim formTrim = new FormTrim(task);
-            formTrim.FormClosed += new FormClosedEventHandler(closure.jd);
-            XConsole.SuspendKeyEvent(closure.jc, false);
-            formTrim.ShowDialog(closure.jc);
+            formTrim.FormClosed += new FormClosedEventHandler(closure.OnTrimFormClosed);
+            XConsole.SuspendKeyEvent(closure.owner, false);
+            formTrim.ShowDialog(closure.owner);
         }
 
         [MethodImpl(MethodImplOptions.NoInlining)]
@@ -560,63 +560,63 @@ namespace VideoConverter
         }
 
         /// <summary>The lambdas of the track choosers (the decompiler's closure classes).</summary>
-        private sealed class ac
+        private sealed class TrackChooserLambdas
         {
-            internal static readonly ac hf = new ac();
-            internal static Func<string, string, string> hp, hs, ht;
-            internal static Func<string, bool> hq;
-            internal static Func<string, string> hr;
+            internal static readonly TrackChooserLambdas Instance = new TrackChooserLambdas();
+            internal static Func<string, string, string> joinWithSemicolon, joinAsPatterns, translationOrFallback;
+            internal static Func<string, bool> isNotBlank;
+            internal static Func<string, string> sameText;
 
-            internal string id(string list, string ext) => list + ";" + ext;
+            internal string JoinWithSemicolon(string list, string ext) => list + ";" + ext;
 
-            internal bool ie(string ext) => !string.IsNullOrWhiteSpace(ext);
+            internal bool IsNotBlank(string ext) => !string.IsNullOrWhiteSpace(ext);
 
-            internal string ig(string ext) => ext;
+            internal string SameText(string ext) => ext;
 
-            internal string ih(string list, string ext) => list + ";*." + ext;
+            internal string JoinAsPatterns(string list, string ext) => list + ";*." + ext;
 
             // The translated filter wins; the built-in pattern is used when there is no translation.
-            internal string ii(string filter, string fallback) => string.IsNullOrEmpty(filter) ? fallback : filter;
+            internal string TranslationOrFallback(string filter, string fallback) => string.IsNullOrEmpty(filter) ? fallback : filter;
         }
 
-        private sealed class ah
+        private sealed class AudioFileClosure
         {
-            internal global::VideoConverter.ProfileManager.ExternalAudioInfo it;
+            internal global::VideoConverter.ProfileManager.ExternalAudioInfo audioInfo;
 
-            internal bool iu(global::VideoConverter.ProfileManager.ProfileAudio x) => x.AudioInfo == it;
+            internal bool IsSameAudio(global::VideoConverter.ProfileManager.ProfileAudio x) => x.AudioInfo == audioInfo;
         }
 
-        private sealed class ai
+        private sealed class SubtitleFileClosure
         {
-            internal global::VideoConverter.ProfileManager.SubtitleInfo iv;
+            internal global::VideoConverter.ProfileManager.SubtitleInfo subtitleInfo;
 
-            internal bool iw(global::VideoConverter.ProfileManager.ProfileSubtitle x) => x.SubInfo == iv;
+            internal bool IsSameSubtitle(global::VideoConverter.ProfileManager.ProfileSubtitle x) => x.SubInfo == subtitleInfo;
         }
 
-        private sealed class aj
+        private sealed class EditFormClosure
         {
-            internal ConvertItem iy;
-            internal Form ix;
+            internal ConvertItem item;
+            internal Form owner;
 
-            internal void iz(object sender, FormClosedEventArgs e)
+            internal void OnEditFormClosed(object sender, FormClosedEventArgs e)
             {
-                XConsole.SuspendKeyEvent(ix, true);
-                iy.Updates();
+                XConsole.SuspendKeyEvent(owner, true);
+                item.Updates();
             }
         }
 
-        private sealed class ak
+        private sealed class PlayerFormClosure
         {
-            internal Form ja;
+            internal Form owner;
 
-            internal void jb(object sender, FormClosedEventArgs e) => XConsole.SuspendKeyEvent(ja, true);
+            internal void OnPlayerFormClosed(object sender, FormClosedEventArgs e) => XConsole.SuspendKeyEvent(owner, true);
         }
 
-        private sealed class al
+        private sealed class TrimFormClosure
         {
-            internal Form jc;
+            internal Form owner;
 
-            internal void jd(object sender, FormClosedEventArgs e) => XConsole.SuspendKeyEvent(jc, true);
+            internal void OnTrimFormClosed(object sender, FormClosedEventArgs e) => XConsole.SuspendKeyEvent(owner, true);
         }
     }
 }
