@@ -80,7 +80,7 @@ namespace VideoConverter
         {
             // Original values are copied field by field. Crop, rotation, flips, aspect and output
             // size go back to the source state.
-            Ho5omafW0u();
+            ResetCropMode();
             var t = ConvertTask.OriginalConvertTask;
             FFMpegConvertTask.crop_rect = t.crop_rect;
             FFMpegConvertTask.transpose = t.transpose;
@@ -263,8 +263,8 @@ namespace VideoConverter
             // The text starts empty, which lets the panel for this item show its modal input.
             wm.Text = string.Empty;
             // Inserting at index 0 and moving first selects the new watermark.
-            H6VFngNOx8.Insert(0, wm);
-            H6VFngNOx8.MoveFirst();
+            bsWatermark.Insert(0, wm);
+            bsWatermark.MoveFirst();
         }
 
         /// <summary>
@@ -274,7 +274,7 @@ namespace VideoConverter
         /// <param name="e"></param>
         private void BtnWaterMarkRemove_Click(object sender, EventArgs e)
         {
-            H6VFngNOx8.RemoveCurrent();
+            bsWatermark.RemoveCurrent();
         }
 
         /// <summary>
@@ -307,15 +307,15 @@ namespace VideoConverter
             if (s == null) return;
             // While the panel's Tag holds a watermark, the selection is pinned to it and other
             // changes are undone.
-            if (FSUFHC1f60.Tag is Watermark)
+            if (flpWatermarkItems.Tag is Watermark)
             {
-                s.Position = s.IndexOf(FSUFHC1f60.Tag);
+                s.Position = s.IndexOf(flpWatermarkItems.Tag);
                 return;
             }
             if (!Framework.Extension.MathExt.IsClampNeq(s.Position, -1, s.Count)) return;
             var f = s.Current as Watermark;
             if (f == null) return;
-            var i = FSUFHC1f60.Controls.OfType<IModalPanelBase>()
+            var i = flpWatermarkItems.Controls.OfType<IModalPanelBase>()
                 .FirstOrDefault(p => p.LayoutData == (object)f);
             // The modal is shown only for a watermark whose text is still empty.
             i?.SetModalVisible(i.LayoutData != null && string.IsNullOrEmpty(((Watermark)i.LayoutData).Text));

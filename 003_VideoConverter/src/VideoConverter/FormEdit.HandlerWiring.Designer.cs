@@ -43,12 +43,12 @@ namespace VideoConverter
 			tbBrightness.CustomScrollChange += Brightness_ValueChanged;
 			tbSaturation.CustomScrollChange += Saturation_ValueChanged;
 			tbVolume.CustomScrollChange += Volume_ValueChanged;
-			H6VFngNOx8.DataSource = ConvertTask.WatermarksSource;
+			bsWatermark.DataSource = ConvertTask.WatermarksSource;
 			ConvertTask.WatermarksSource.CurrentChanged += OnWatermarkPositionChanged;
-			H6VFngNOx8.CurrentItemChanged += WaterMarkEnabled;
-			H6VFngNOx8.PositionChanged += OnSourcePositionChanged;
-			H6VFngNOx8.ListChanged += OnWatermarksListChanged;
-			H6VFngNOx8.CurrentChanged += bsWatermark_CurrentChanged;
+			bsWatermark.CurrentItemChanged += WaterMarkEnabled;
+			bsWatermark.PositionChanged += OnSourcePositionChanged;
+			bsWatermark.ListChanged += OnWatermarksListChanged;
+			bsWatermark.CurrentChanged += bsWatermark_CurrentChanged;
 			tbWaterMarkT.CustomScrollChange += OnTransparencyChanged;
 			tbSubtitleT.CustomScrollChange += cmbSubtitleStyle_SelectItemChanged;
 		}

@@ -192,12 +192,12 @@ namespace VideoConverter
 		{
 			// OfType skips null entries and any entry that is not a Watermark, so PrepareWatermark
 			// only ever receives watermarks.
-			IEnumerable<Watermark> enumerable = Enumerable.OfType<Watermark>((IEnumerable)this.H6VFngNOx8);
+			IEnumerable<Watermark> enumerable = Enumerable.OfType<Watermark>(this.bsWatermark);
 			IEnumerableExt.ForEach<Watermark>(enumerable, PrepareWatermark);
 			// The crop flags are set on the task before SetTask so they are in place when the
 			// built task is applied.
-			this.ConvertTask.IsCrop = this.RikFsDAVX6;
-			this.ConvertTask.IsCropOriginal = this.Lj4FL9aSEJ;
+			this.ConvertTask.IsCrop = this.isCrop;
+			this.ConvertTask.IsCropOriginal = this.isCropOriginal;
 			// BuildTask gathers the current dialog state, so the watermarks must already be
 			// prepared.
 			this.ConvertTask.SetTask(this.BuildTask());

@@ -71,7 +71,7 @@ namespace VideoConverter
                     pItalic = fontInfo == null ? null : (fontInfo.Italic ? "1" : "0"),
                     pUnderline = fontInfo == null ? null : (fontInfo.Underline ? "1" : "0"),
                     pStrikeOut = fontInfo == null ? null : (fontInfo.Strikeout ? "1" : "0"),
-                    pAlignment = (2 + (TPCFxuj9xv ? 4 : 0) + (WKeFdgmEVy ? 8 : 0)).ToString("d", CultureInfoEx.EnUS),
+                    pAlignment = (2 + (subtitleAtTop ? 4 : 0) + (subtitleAtMiddle ? 8 : 0)).ToString("d", CultureInfoEx.EnUS),
                     pMarginV = tbSubtitleP.Value != 0 ? tbSubtitleP.Value.ToString("d", CultureInfoEx.EnUS) : "0",
                 },
             };
@@ -96,9 +96,9 @@ namespace VideoConverter
 
                     btnSubtitleBottom.NormalBackColor = Color.FromArgb(61, 57, 58);
 
-                    TPCFxuj9xv = true;
-                    WKeFdgmEVy = false;
-                    d1GFb2GPom = false;
+                    subtitleAtTop = true;
+                    subtitleAtMiddle = false;
+                    subtitleAtBottom = false;
                     break;
                 }
                 case nameof(btnSubtitleMiddle):
@@ -109,9 +109,9 @@ namespace VideoConverter
 
                     btnSubtitleBottom.NormalBackColor = Color.FromArgb(61, 57, 58);
 
-                    TPCFxuj9xv = false;
-                    WKeFdgmEVy = true;
-                    d1GFb2GPom = false;
+                    subtitleAtTop = false;
+                    subtitleAtMiddle = true;
+                    subtitleAtBottom = false;
                     break;
                 }
                 case nameof(btnSubtitleBottom):
@@ -122,9 +122,9 @@ namespace VideoConverter
 
                     btnSubtitleTop.NormalBackColor = Color.FromArgb(61, 57, 58);
 
-                    TPCFxuj9xv = false;
-                    WKeFdgmEVy = false;
-                    d1GFb2GPom = true;
+                    subtitleAtTop = false;
+                    subtitleAtMiddle = false;
+                    subtitleAtBottom = true;
                     break;
                 }
                 default:
@@ -286,17 +286,17 @@ namespace VideoConverter
             };
 
             // New watermarks go to the front of the list.
-            this.H6VFngNOx8.Insert(0, watermark);
-            this.H6VFngNOx8.ResetBindings(false);
+            this.bsWatermark.Insert(0, watermark);
+            this.bsWatermark.ResetBindings(false);
         }
         private void FilterItemEventUC_RemoveItem(ucWatermarkItem uc)
         {
-            this.FSUFHC1f60.Controls.Remove(uc);
+            this.flpWatermarkItems.Controls.Remove(uc);
         }
 
         private void FilterItemEventUC_Parameterchanged(ucWatermarkItem uc)
         {
-            this.FSUFHC1f60.Controls.Remove(uc);
+            this.flpWatermarkItems.Controls.Remove(uc);
         }
         /// <summary>
         /// 字幕文件

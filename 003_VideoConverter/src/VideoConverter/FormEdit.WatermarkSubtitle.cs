@@ -33,13 +33,13 @@ namespace VideoConverter
 
     private void OnTransparencyChanged(object sender, EventArgs e)
     {
-      if (!this.H6VFngNOx8.Position.IsClampNeq(-1, this.H6VFngNOx8.Count))
+      if (!this.bsWatermark.Position.IsClampNeq(-1, this.bsWatermark.Count))
         return;
 
-      if (!(this.H6VFngNOx8.Current is Watermark))
+      if (!(this.bsWatermark.Current is Watermark))
         return;
 
-      ((Watermark) this.H6VFngNOx8.Current).Transparency = ((CustTrackBar) sender).Value;
+      ((Watermark) this.bsWatermark.Current).Transparency = ((CustTrackBar) sender).Value;
     }
 
     private void OnBrowseSubtitleClick(object sender, EventArgs e)
@@ -56,7 +56,7 @@ namespace VideoConverter
       if (source == null)
         return;
 
-      this.H6VFngNOx8.Position = source.Position;
+      this.bsWatermark.Position = source.Position;
     }
 
     private void OnSourcePositionChanged(object sender, EventArgs e)
@@ -78,7 +78,7 @@ namespace VideoConverter
 
     private void RestoreWatermarks()
     {
-        Watermark[] watermarks = TVLFPky03J.DeepClone();
+        Watermark[] watermarks = originalWatermarks.DeepClone();
         ((IEnumerable<Watermark>) watermarks).ForEach<Watermark>((Action<Watermark>) (i => i.Transparency = i.Transparency.Clamp(0, 100)));
         BindingSource source = ConvertTask.WatermarksSource;
         // Bound controls are held while the list is emptied and refilled.
@@ -104,19 +104,19 @@ namespace VideoConverter
         tbWaterMarkT.Enabled = false;
 
       // Layout is suspended so several control changes are laid out once.
-      FSUFHC1f60.SuspendLayout();
+      flpWatermarkItems.SuspendLayout();
       switch (e.ListChangedType)
       {
         case ListChangedType.Reset:
           if (source.Count <= 0)
           {
-            FSUFHC1f60.Controls.Clear();
+            flpWatermarkItems.Controls.Clear();
           }
           else
           {
             Watermark[] remaining = source.OfType<Watermark>().ToArray();
             // A reset only removes previews whose watermark has left the list. It adds none.
-            FSUFHC1f60.Controls.OfType<ucWatermarkItem>().Where(c => !remaining.Contains(c.Tag as Watermark)).ToArray().ForEach(FilterItemEventUC_RemoveItem);
+            flpWatermarkItems.Controls.OfType<ucWatermarkItem>().Where(c => !remaining.Contains(c.Tag as Watermark)).ToArray().ForEach(FilterItemEventUC_RemoveItem);
           }
           break;
         case ListChangedType.ItemAdded:
@@ -129,22 +129,22 @@ namespace VideoConverter
             item.ReferenceSize = watermark.ReferenceSize;
             // Clicking a preview selects its watermark, found through the control's Tag.
             item.Click += (s, args) => source.Position = source.IndexOf(((Control) s).Tag);
-            FSUFHC1f60.Controls.Add(item);
+            flpWatermarkItems.Controls.Add(item);
             // Keeps the preview order the same as the list order.
-            FSUFHC1f60.Controls.SetChildIndex(item, e.NewIndex);
-            if (FSUFHC1f60.Tag == null)
+            flpWatermarkItems.Controls.SetChildIndex(item, e.NewIndex);
+            if (flpWatermarkItems.Tag == null)
               item.SetModalVisible(item.Tag != null && string.IsNullOrEmpty(((Watermark) item.Tag).Text));
           }
           break;
         case ListChangedType.ItemDeleted:
           {
             Watermark[] remaining = source.OfType<Watermark>().ToArray();
-            FSUFHC1f60.Controls.OfType<ucWatermarkItem>().Where(c => !remaining.Contains(c.Tag as Watermark)).ToArray().ForEach(FilterItemEventUC_Parameterchanged);
+            flpWatermarkItems.Controls.OfType<ucWatermarkItem>().Where(c => !remaining.Contains(c.Tag as Watermark)).ToArray().ForEach(FilterItemEventUC_Parameterchanged);
           }
           break;
       }
-      FSUFHC1f60.ResumeLayout(true);
-      FSUFHC1f60.Refresh();
+      flpWatermarkItems.ResumeLayout(true);
+      flpWatermarkItems.Refresh();
     }
 
     private void LoadSubtitleSettings()
@@ -180,7 +180,7 @@ namespace VideoConverter
       }
 
       var subtitleParams = task.sub_info.subtitle_params;
-      Color primaryColour = HaPIpJ2CHXQ1lb8pAZKP(subtitleParams.pPrimaryColour, aksnoU29cxKuygDFt7Aq(25670));
+      Color primaryColour = ParseAssColor(subtitleParams.pPrimaryColour, aksnoU29cxKuygDFt7Aq(25670));
 
       Font font;
       if (string.IsNullOrEmpty(subtitleParams.pFontname))
@@ -196,7 +196,7 @@ namespace VideoConverter
           | (int.Parse(subtitleParams.pUnderline) >= 0 ? FontStyle.Regular : FontStyle.Underline)
           | (int.Parse(subtitleParams.pStrikeOut) >= 0 ? FontStyle.Regular : FontStyle.Strikeout);
         // Invariant culture makes "12.5" parse the same on every locale. The size is in pixels.
-        font = new Font(subtitleParams.pFontname, float.Parse(subtitleParams.pFontSize, CultureInfo.InvariantCulture), style, GraphicsUnit.Pixel, UQeeQ02Cyq8A6qGURRnD(task.sub_info.codec_page));
+        font = new Font(subtitleParams.pFontname, float.Parse(subtitleParams.pFontSize, CultureInfo.InvariantCulture), style, GraphicsUnit.Pixel, CharSetOfCodePage(task.sub_info.codec_page));
       }
 
       Tuple<Font, Color> fontAndColor = Tuple.Create(font, primaryColour != Color.Empty ? primaryColour : SubtitleStyleParams.DefaultSubtitleFontColor);
@@ -206,9 +206,9 @@ namespace VideoConverter
       cmbSubtitleStyle.SampleTextColor = fontAndColor.Item2 != Color.Empty ? Color.FromArgb(255, fontAndColor.Item2) : SubtitleStyleParams.DefaultSubtitleFontColor;
 
       SubtitleStyleColors styleColors = new SubtitleStyleColors();
-      styleColors.TextBackColor = string.Compare(subtitleParams.pBorderStyle, aksnoU29cxKuygDFt7Aq(25678), false) == 0 ? HaPIpJ2CHXQ1lb8pAZKP(subtitleParams.pOutlineColour, aksnoU29cxKuygDFt7Aq(25670)) : Color.Empty;
-      styleColors.TextBorderColor = string.Compare(subtitleParams.pBorderStyle, aksnoU29cxKuygDFt7Aq(2472), false) == 0 ? HaPIpJ2CHXQ1lb8pAZKP(subtitleParams.pOutlineColour, aksnoU29cxKuygDFt7Aq(25670)) : Color.Empty;
-      styleColors.TextShadowColor = HaPIpJ2CHXQ1lb8pAZKP(subtitleParams.pShadow, aksnoU29cxKuygDFt7Aq(25670));
+      styleColors.TextBackColor = string.Compare(subtitleParams.pBorderStyle, aksnoU29cxKuygDFt7Aq(25678), false) == 0 ? ParseAssColor(subtitleParams.pOutlineColour, aksnoU29cxKuygDFt7Aq(25670)) : Color.Empty;
+      styleColors.TextBorderColor = string.Compare(subtitleParams.pBorderStyle, aksnoU29cxKuygDFt7Aq(2472), false) == 0 ? ParseAssColor(subtitleParams.pOutlineColour, aksnoU29cxKuygDFt7Aq(25670)) : Color.Empty;
+      styleColors.TextShadowColor = ParseAssColor(subtitleParams.pShadow, aksnoU29cxKuygDFt7Aq(25670));
 
       // Preview colours are drawn fully opaque. Only the primary colour's alpha reaches a control,
       // the transparency trackbar.

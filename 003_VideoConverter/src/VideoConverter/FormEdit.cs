@@ -56,19 +56,19 @@ namespace VideoConverter
 
 		private bool _flagShowWatermarkImageTip;
 		/// <summary>The row's watermarks as the dialog lists and edits them (bound to ConvertTask.WatermarksSource).</summary>
-		private readonly BindingSource H6VFngNOx8 = new BindingSource();
+		private readonly BindingSource bsWatermark = new BindingSource();
 
 		// The aspect list's crop mode: "Crop" (TaskItem.IsCrop) and "Keep" (TaskItem.IsCropOriginal).
-		private bool RikFsDAVX6;
-		private bool Lj4FL9aSEJ;
+		private bool isCrop;
+		private bool isCropOriginal;
 
 		// The subtitle position: top, middle or bottom (UpdateMarginV_ModeButtonStatus).
-		private bool TPCFxuj9xv;
-		private bool WKeFdgmEVy;
-		private bool d1GFb2GPom;
+		private bool subtitleAtTop;
+		private bool subtitleAtMiddle;
+		private bool subtitleAtBottom;
 
 		/// <summary>The row's watermarks as they were when the dialog opened (RestoreWatermarks).</summary>
-		private Watermark[] TVLFPky03J;
+		private Watermark[] originalWatermarks;
 
 		/// <summary>The pages whose controls are loaded from the task; each is loaded once, when first shown.</summary>
 		private readonly System.Collections.Generic.HashSet<TabPage> loadedPages = new System.Collections.Generic.HashSet<TabPage>();
@@ -81,9 +81,9 @@ namespace VideoConverter
 			ConvertTask = task;
 			// The dialog edits a copy of the row's task; OK hands it to the row (SaveToTask).
 			FFMpegConvertTask = Framework.Helper.CloneHelper.DeepClone(task.Task);
-			RikFsDAVX6 = task.IsCrop;
-			Lj4FL9aSEJ = task.IsCropOriginal;
-			TVLFPky03J = Framework.Helper.CloneHelper.DeepClone(System.Linq.Enumerable.ToArray(System.Linq.Enumerable.OfType<Watermark>(task.WatermarksSource)));
+			isCrop = task.IsCrop;
+			isCropOriginal = task.IsCropOriginal;
+			originalWatermarks = Framework.Helper.CloneHelper.DeepClone(System.Linq.Enumerable.ToArray(System.Linq.Enumerable.OfType<Watermark>(task.WatermarksSource)));
 			InitializeComponent();
 			InitTheme();
 			ApplyLanguage();
@@ -174,22 +174,22 @@ namespace VideoConverter
 		{
 			if (!loadedPages.Add(tbWaterMark))
 				return;
-			OnWatermarksListChanged(H6VFngNOx8, new System.ComponentModel.ListChangedEventArgs(System.ComponentModel.ListChangedType.Reset, -1));
-			for (int i = 0; i < H6VFngNOx8.Count; i++)
-				OnWatermarksListChanged(H6VFngNOx8, new System.ComponentModel.ListChangedEventArgs(System.ComponentModel.ListChangedType.ItemAdded, i));
+			OnWatermarksListChanged(bsWatermark, new System.ComponentModel.ListChangedEventArgs(System.ComponentModel.ListChangedType.Reset, -1));
+			for (int i = 0; i < bsWatermark.Count; i++)
+				OnWatermarksListChanged(bsWatermark, new System.ComponentModel.ListChangedEventArgs(System.ComponentModel.ListChangedType.ItemAdded, i));
 			watermarkMask = new FormPlayerWatermarkMask(picPlayer, this);
-			watermarkMask.WatermarksSource.DataSource = H6VFngNOx8;
+			watermarkMask.WatermarksSource.DataSource = bsWatermark;
 			// The window follows the list's selection, as the player's does; else its own stale
 			// position, copied back to the list, would undo a selection made here.
-			H6VFngNOx8.CurrentChanged += (s, e) => watermarkMask.WatermarksSource.Position = H6VFngNOx8.Position;
+			bsWatermark.CurrentChanged += (s, e) => watermarkMask.WatermarksSource.Position = bsWatermark.Position;
 			watermarkMask.Show();
 		}
 
 		/// <summary>Crop mode back to the source state: keep the original frame.</summary>
-		private void Ho5omafW0u()
+		private void ResetCropMode()
 		{
-			Lj4FL9aSEJ = true;
-			RikFsDAVX6 = false;
+			isCropOriginal = true;
+			isCrop = false;
 		}
 
 		/// <summary>Shows the crop rectangle in the boxes without the boxes writing it back.</summary>
@@ -256,7 +256,7 @@ namespace VideoConverter
 		}
 
 		/// <summary>An ASS colour "&amp;HAABBGGRR" (after the given prefix) as a colour; empty when it does not parse.</summary>
-		private static Color HaPIpJ2CHXQ1lb8pAZKP(string bgr, string prefix)
+		private static Color ParseAssColor(string bgr, string prefix)
 		{
 			string hex = (bgr ?? string.Empty).Replace(prefix, string.Empty).Trim().TrimStart('&', 'H', 'h').TrimEnd('&');
 			if (!uint.TryParse(hex, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, out uint v))
@@ -265,7 +265,7 @@ namespace VideoConverter
 		}
 
 		/// <summary>The GDI character set of a Windows code page (1, the default set, for the others).</summary>
-		private static byte UQeeQ02Cyq8A6qGURRnD(int codePage)
+		private static byte CharSetOfCodePage(int codePage)
 		{
 			switch (codePage)
 			{

@@ -110,7 +110,7 @@ namespace VideoConverter
 		private ImageButton _btnWatermarkAddText;
 		private System.Windows.Forms.Panel _pnlWaterMark;
 		private System.Windows.Forms.ToolTip _ToolTip1;
-		private System.Windows.Forms.FlowLayoutPanel FSUFHC1f60;
+		private System.Windows.Forms.FlowLayoutPanel flpWatermarkItems;
 
 		//Form 重写 Dispose，以清理组件列表。
 
@@ -202,7 +202,7 @@ namespace VideoConverter
 			btnWatermarkAddText = new ImageButton();
 			btnWatermarkRemove = new ImageButton();
 			pnlWaterMark = new System.Windows.Forms.Panel();
-			FSUFHC1f60 = new System.Windows.Forms.FlowLayoutPanel();
+			flpWatermarkItems = new System.Windows.Forms.FlowLayoutPanel();
 			lbWaterMarkT = new CustLabel();
 			lbWaterMarkTV0 = new System.Windows.Forms.Label();
 			tbWaterMarkT = new CustTrackBar();
@@ -334,12 +334,12 @@ namespace VideoConverter
 			btnWatermarkAddText.Bounds = new System.Drawing.Rectangle(46, 10, 32, 32);
 			btnWatermarkRemove.Bounds = new System.Drawing.Rectangle(82, 10, 32, 32);
 			btnWatermarkRemove.Enabled = false;
-			FSUFHC1f60.Dock = System.Windows.Forms.DockStyle.Fill;
-			FSUFHC1f60.FlowDirection = System.Windows.Forms.FlowDirection.TopDown;
-			FSUFHC1f60.WrapContents = false;
-			FSUFHC1f60.AutoScroll = true;
+			flpWatermarkItems.Dock = System.Windows.Forms.DockStyle.Fill;
+			flpWatermarkItems.FlowDirection = System.Windows.Forms.FlowDirection.TopDown;
+			flpWatermarkItems.WrapContents = false;
+			flpWatermarkItems.AutoScroll = true;
 			pnlWaterMark.Bounds = new System.Drawing.Rectangle(10, 50, 290, 160);
-			pnlWaterMark.Controls.Add(FSUFHC1f60);
+			pnlWaterMark.Controls.Add(flpWatermarkItems);
 			lbWaterMarkT.Bounds = new System.Drawing.Rectangle(10, 220, 200, 20);
 			lbWaterMarkTV0.Bounds = new System.Drawing.Rectangle(10, 244, 30, 20);
 			lbWaterMarkTV0.Text = "0";

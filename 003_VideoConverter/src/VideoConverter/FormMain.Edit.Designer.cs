@@ -54,12 +54,12 @@ namespace VideoConverter
 			}
 			
 			task.aspect_ratio = null;
-			Lj4FL9aSEJ = false;
-			RikFsDAVX6 = false;
+			isCropOriginal = false;
+			isCrop = false;
 			
 			string text = selectedItem.Trim();
 			if(string.Equals("Keep", text, StringComparison.OrdinalIgnoreCase)) {
-				Lj4FL9aSEJ = true;
+				isCropOriginal = true;
 				Rectangle cr = task.crop_rect;
 				if(cr.Width > 0 && cr.Height > 0 &&
 				   cr.Width < task.in_reso_w && cr.Height < task.in_reso_h) {
@@ -74,7 +74,7 @@ namespace VideoConverter
 					task.aspect_ratio = null;
 			}
 			else if(string.Equals("Crop", text, StringComparison.OrdinalIgnoreCase)) {
-				RikFsDAVX6 = true;
+				isCrop = true;
 				Rectangle cr = task.crop_rect;
 				if(cr.Width > 0 && cr.Height > 0) {
 					Rectangle outRect = default(Rectangle);
