@@ -125,7 +125,7 @@ public class TrimTests
 		TaskItem item = Clips.Item(Clips.NewFolder());
 		using (var form = new FormTrim(item))
 		{
-			typeof(FormTrim).GetField("QC1ksNUdvP", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(form, false);
+			typeof(FormTrim).GetField("isTrimKeep", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(form, false);
 			AddRanges(form);
 			TestApp.Raise(form, "TrimRangesToClips");
 		}

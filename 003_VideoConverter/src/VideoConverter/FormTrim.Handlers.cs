@@ -22,7 +22,7 @@ namespace VideoConverter
             // The flag stays set while the ranges are rebuilt, so the value-changed handlers below
             // do not write back into ClipRangeLow or ClipRangeHigh. The finally block clears it,
             // including on the early return.
-            HwMkGIw3vU = true;
+            suppressWriteBack = true;
             try
             {
                 cmbTrimPreferences.ComboBox.SelectedIndex = ConvertTask.IsTrimKeep ? 0 : 1;
@@ -60,7 +60,7 @@ namespace VideoConverter
             }
             finally
             {
-                HwMkGIw3vU = false;
+                suppressWriteBack = false;
             }
         }
 
@@ -114,13 +114,13 @@ namespace VideoConverter
 
         private void tbProgressBar_ValueMinChanged(object sender, DataEventArgs<long> args)
         {
-            if (!HwMkGIw3vU)
+            if (!suppressWriteBack)
                 tbProgressBar.ClipRangeLow = args.Data.LoDWord();
         }
 
         private void tbProgressBar_NowValueChanged(object sender, DataEventArgs<long> args)
         {
-            if (!HwMkGIw3vU)
+            if (!suppressWriteBack)
                 tbProgressBar.ClipRangeHigh = args.Data.LoDWord();
         }
 
@@ -132,12 +132,12 @@ namespace VideoConverter
             var selected = comboBox.SelectedIndex.ToString();
             if (Conversion.Val(selected) == 0d)
             {
-                QC1ksNUdvP = true;
+                isTrimKeep = true;
                 tbProgressBar.IsKeepSections = true;
             }
             else if (Conversion.Val(selected) == 1d)
             {
-                QC1ksNUdvP = false;
+                isTrimKeep = false;
                 tbProgressBar.IsKeepSections = false;
             }
         }

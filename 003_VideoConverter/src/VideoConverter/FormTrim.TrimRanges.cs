@@ -72,7 +72,7 @@ namespace VideoConverter
             {
                 this.GetCurVideoFileInfo().clip_time_list = null;
             }
-            else if (this.QC1ksNUdvP)
+            else if (this.isTrimKeep)
             {
                 if (this.ClipRT == null)
                 {
@@ -111,7 +111,7 @@ namespace VideoConverter
             }
             // The mode flag is stored with the task, so the clip list and IsTrimKeep must be set
             // together before SetTask.
-            this.ConvertTask.IsTrimKeep = this.QC1ksNUdvP;
+            this.ConvertTask.IsTrimKeep = this.isTrimKeep;
             this.ConvertTask.SetTask(this.GetCurVideoFileInfo());
         }
 

@@ -11,9 +11,9 @@ namespace VideoConverter
         {
             ConvertTask = task;
             MediaConvertTask = task.Task.DeepClone<AssemConverter.Media.FFMpeg.ConvertTask>();
-            QC1ksNUdvP = task.IsTrimKeep;
+            isTrimKeep = task.IsTrimKeep;
             InitializeComponent();
-            tbProgressBar.IsKeepSections = QC1ksNUdvP;
+            tbProgressBar.IsKeepSections = isTrimKeep;
             InitForm();
         }
 
@@ -21,10 +21,10 @@ namespace VideoConverter
         private const string HtmlGrayEnd = "";
 
         // True keeps the ranges, false cuts them out (the trim preference).
-        private bool QC1ksNUdvP;
+        private bool isTrimKeep;
 
         // Set while ShowTask rebuilds the ranges, so the spinners do not write back.
-        private bool HwMkGIw3vU;
+        private bool suppressWriteBack;
 
         private AssemConverter.Media.FFMpeg.ConvertTask GetCurVideoFileInfo()
         {
@@ -40,8 +40,8 @@ namespace VideoConverter
         // values are not written back.
         private void ShowSelectedRange(object sender, System.ComponentModel.PropertyChangedEventArgs e)
         {
-            bool showing = HwMkGIw3vU;
-            HwMkGIw3vU = true;
+            bool showing = suppressWriteBack;
+            suppressWriteBack = true;
             try
             {
                 UpDownTrimStart.MinValue = tbProgressBar.MinClipRangeLow;
@@ -53,7 +53,7 @@ namespace VideoConverter
             }
             finally
             {
-                HwMkGIw3vU = showing;
+                suppressWriteBack = showing;
             }
         }
     }
