@@ -10,70 +10,70 @@ namespace VideoConverter
 {
     public partial class TaskItem : BindableBase
     {
-        TimeSpan AjsCzMNwGm, ojEBTxYJUv;
-        long Pb4BZ1c1uf, NRMB0pBwvP, w8pBLdNbrA;
-        string PcCB2rgHBS, QUuBgQ5d8W, TQBBumM7Ti, HMXBNFuT1F;
-        bool DMhBqOeelJ, tPGBmEscWk;
-        ProfileManager.Profile X7ZBIgg99C, YxDBhhpkQq;
+        TimeSpan inDuration, outDuration;
+        long inFileSize, outFileSize, outputMediaFileSize;
+        string inFormat, inResolution, outFormat, outResolution;
+        bool isAudio, isToAudio;
+        ProfileManager.Profile inProfile, outProfile;
 
         public TimeSpan InDuration
         {
-            get { return AjsCzMNwGm; }
-            private set { SetProperty(ref AjsCzMNwGm, value, () => InDuration, null); }
+            get { return inDuration; }
+            private set { SetProperty(ref inDuration, value, () => InDuration, null); }
         }
 
         public long InFileSize
         {
-            get { return Pb4BZ1c1uf; }
-            private set { SetProperty(ref Pb4BZ1c1uf, value, () => InFileSize, null); }
+            get { return inFileSize; }
+            private set { SetProperty(ref inFileSize, value, () => InFileSize, null); }
         }
 
         public string InFormat
         {
-            get { return PcCB2rgHBS; }
-            private set { SetProperty(ref PcCB2rgHBS, value, () => InFormat, null); }
+            get { return inFormat; }
+            private set { SetProperty(ref inFormat, value, () => InFormat, null); }
         }
 
         public string InResolution
         {
-            get { return QUuBgQ5d8W; }
-            private set { SetProperty(ref QUuBgQ5d8W, value, () => InResolution, null); }
+            get { return inResolution; }
+            private set { SetProperty(ref inResolution, value, () => InResolution, null); }
         }
 
         public bool IsAudio
         {
-            get { return DMhBqOeelJ; }
-            private set { SetProperty(ref DMhBqOeelJ, value, () => IsAudio, null); }
+            get { return isAudio; }
+            private set { SetProperty(ref isAudio, value, () => IsAudio, null); }
         }
 
         public bool IsToAudio
         {
-            get { return tPGBmEscWk; }
-            private set { SetProperty(ref tPGBmEscWk, value, () => IsToAudio, null); }
+            get { return isToAudio; }
+            private set { SetProperty(ref isToAudio, value, () => IsToAudio, null); }
         }
 
         public TimeSpan OutDuration
         {
-            get { return ojEBTxYJUv; }
-            private set { SetProperty(ref ojEBTxYJUv, value, () => OutDuration, null); }
+            get { return outDuration; }
+            private set { SetProperty(ref outDuration, value, () => OutDuration, null); }
         }
 
         public long OutFileSize
         {
-            get { return NRMB0pBwvP; }
-            private set { SetProperty(ref NRMB0pBwvP, value, () => OutFileSize, null); }
+            get { return outFileSize; }
+            private set { SetProperty(ref outFileSize, value, () => OutFileSize, null); }
         }
 
         public string OutFormat
         {
-            get { return TQBBumM7Ti; }
-            private set { SetProperty(ref TQBBumM7Ti, value, () => OutFormat, null); }
+            get { return outFormat; }
+            private set { SetProperty(ref outFormat, value, () => OutFormat, null); }
         }
 
         public string OutResolution
         {
-            get { return HMXBNFuT1F; }
-            private set { SetProperty(ref HMXBNFuT1F, value, () => OutResolution, null); }
+            get { return outResolution; }
+            private set { SetProperty(ref outResolution, value, () => OutResolution, null); }
         }
 
         public double Progress
@@ -84,10 +84,10 @@ namespace VideoConverter
 
         public ProfileManager.Profile InProfile
         {
-            get { return X7ZBIgg99C; }
+            get { return inProfile; }
             private set
             {
-                if (SetProperty(ref X7ZBIgg99C, value, () => InProfile, null))
+                if (SetProperty(ref inProfile, value, () => InProfile, null))
                 {
                     // Changing the input profile always turns cropping off, since an old crop may
                     // not fit the new source.
@@ -98,10 +98,10 @@ namespace VideoConverter
 
         public ProfileManager.Profile OutProfile
         {
-            get { return YxDBhhpkQq; }
+            get { return outProfile; }
             set
             {
-                YxDBhhpkQq = value;
+                outProfile = value;
                 // Output settings are filled only when a profile is set and the job has reached
                 // Valid. In every case the profile is still stored, the job is marked unmodified
                 // and the display is refreshed.

@@ -12,8 +12,8 @@ namespace VideoConverter
     {
         public long OutputMediaFileSize
         {
-            get { return w8pBLdNbrA; }
-            set { w8pBLdNbrA = value; }
+            get { return outputMediaFileSize; }
+            set { outputMediaFileSize = value; }
         }
 
         void UpdateTask(bool b_Fake = false)
