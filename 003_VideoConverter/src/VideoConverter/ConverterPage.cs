@@ -81,8 +81,8 @@ namespace VideoConverter
 		[MethodImpl(MethodImplOptions.NoInlining)]
 		private void InitializeProfilePopup()
 		{
-			am state = new am();
-			state.jg = this;
+			ProfilePopupState state = new ProfilePopupState();
+			state.page = this;
 			ProfileBox profileBox = new ProfileBox();
 			profileBox.Dock = DockStyle.Fill;
 			profileBox.Padding = new Padding(1);
@@ -91,14 +91,14 @@ namespace VideoConverter
 			popup.SeamlessGlassRendering = false;
 			popup.ShowingAnimation = PopupEx.PopupAnimations.BottomToTop | PopupEx.PopupAnimations.Slide;
 			popup.HidingAnimation = PopupEx.PopupAnimations.TopToBottom | PopupEx.PopupAnimations.Slide;
-			state.jf = popup;
-			state.jf.Host.BackColor = Color.FromArgb(46, 43, 44);
+			state.popup = popup;
+			state.popup.Host.BackColor = Color.FromArgb(46, 43, 44);
 			// Each time the popup hides, ProfilePopup_Hiding recomputes its height and position.
-			state.jf.Hiding += new CancelEventHandler(ProfilePopup_Hiding);
-			// The profile box's Click_ goes to a handler on the am state object, which holds this
-			// page (jg) and the popup (jf).
-			profileBox.Click_ += new EventHandler(state.jh);
-			btnProfile.DropDownMenu = state.jf;
+			state.popup.Hiding += new CancelEventHandler(ProfilePopup_Hiding);
+			// The profile box's Click_ goes to a handler on the ProfilePopupState object, which holds
+			// this page and the popup.
+			profileBox.Click_ += new EventHandler(state.OnProfileChosen);
+			btnProfile.DropDownMenu = state.popup;
 		}
 
 		[MethodImpl(MethodImplOptions.NoInlining)]
@@ -291,18 +291,18 @@ namespace VideoConverter
 		}
 
 		/// <summary>The profile popup's state: picking a profile makes it current and hands it to every row.</summary>
-		private sealed class am
+		private sealed class ProfilePopupState
 		{
-			internal PopupEx jf;
-			internal ConverterPage jg;
+			internal PopupEx popup;
+			internal ConverterPage page;
 
-			internal void jh(object sender, EventArgs e)
+			internal void OnProfileChosen(object sender, EventArgs e)
 			{
 				var profileBox = sender as ProfileBox;
 				if (profileBox != null)
 					ConverterManager.Instance.CurProfile = profileBox.CurProfile;
-				jf.Close();
-				jg.LastConvertOptionChanged();
+				popup.Close();
+				page.LastConvertOptionChanged();
 			}
 		}
 	}
