@@ -30,7 +30,7 @@ namespace VideoPlayback
 
                 // The watermark is shown only once initialisation finishes while the panel is
                 // visible; hasStarted lets SetVisible show it again later.
-                if (isSeeking && a.taskstate == Taskstate.TASK_INIT_FINISH)
+                if (isPanelVisible && a.taskstate == Taskstate.TASK_INIT_FINISH)
                 {
                     hasStarted = true;
                     PictureBox panel = (PictureBox)hostControl;
@@ -75,37 +75,37 @@ namespace VideoPlayback
 
             /// <summary>
             /// Synchronized because messages can arrive from several threads, and this method
-            /// lazily creates frameSource.
+            /// lazily creates messageWindow.
             /// </summary>
             [MethodImpl(MethodImplOptions.Synchronized)]
             private void ShowMessage(string a, Color e = default(Color))
             {
                 if (string.IsNullOrEmpty(a))
                 {
-                    if (frameSource != null)
+                    if (messageWindow != null)
                     {
-                        // isLoaded records whether a message is pending, so SetVisible shows the
+                        // No message is pending any more, so SetVisible shows the
                         // window again only when there is text.
-                        isLoaded = false;
-                        ((Control)frameSource).Hide();
+                        hasPendingMessage = false;
+                        ((Control)messageWindow).Hide();
                     }
                     return;
                 }
 
-                if (frameSource == null)
+                if (messageWindow == null)
                 {
-                    frameSource = new VideoConverter.FormPlayerMessageMask((Control)hostControl);
+                    messageWindow = new VideoConverter.FormPlayerMessageMask((Control)hostControl);
                 }
-                ((Form)frameSource).Text = a;
-                ((Control)frameSource).ForeColor = e;
-                isLoaded = true;
+                ((Form)messageWindow).Text = a;
+                ((Control)messageWindow).ForeColor = e;
+                hasPendingMessage = true;
                 // The text is stored while the panel is hidden, but the window is shown only while
                 // it is visible.
-                if (isSeeking)
+                if (isPanelVisible)
                 {
-                    ((Control)frameSource).Show();
+                    ((Control)messageWindow).Show();
                 }
-                ((VideoConverter.ShadowWindow)frameSource).Refresh();
+                ((VideoConverter.ShadowWindow)messageWindow).Refresh();
             }
 
             /// <summary>
@@ -149,9 +149,9 @@ namespace VideoPlayback
                     ((IDisposable)components).Dispose();
                 }
                 ((ManualResetEventSlim)GetReadyEvent()).Dispose();
-                if (frameSource != null)
+                if (messageWindow != null)
                 {
-                    ((Form)frameSource).Close();
+                    ((Form)messageWindow).Close();
                 }
                 if (GetWatermarkForm() != null)
                 {
@@ -197,14 +197,14 @@ namespace VideoPlayback
 
             private void SetVisible(bool a)
             {
-                // isSeeking serves as the panel-visible flag that ShowMessage and
-                // OnProgressChanged check.
-                isSeeking = a;
+                // ShowMessage and OnProgressChanged show their windows only while this is
+                // set.
+                isPanelVisible = a;
                 if (a)
                 {
-                    if (frameSource != null && isLoaded)
+                    if (messageWindow != null && hasPendingMessage)
                     {
-                        ((Control)frameSource).Show();
+                        ((Control)messageWindow).Show();
                     }
                     if (hasStarted)
                     {
@@ -213,9 +213,9 @@ namespace VideoPlayback
                 }
                 else
                 {
-                    if (frameSource != null)
+                    if (messageWindow != null)
                     {
-                        ((Control)frameSource).Hide();
+                        ((Control)messageWindow).Hide();
                     }
                     ((Control)GetWatermarkForm()).Hide();
                 }

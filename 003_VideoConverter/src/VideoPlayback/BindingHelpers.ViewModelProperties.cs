@@ -28,7 +28,7 @@ namespace VideoPlayback
                 this.hostControl=a;
                 this.components=new Container();
                 this.cancelSource=new CancellationTokenSource();
-                this.isSeeking=RuntimeHelpers.Equals(this.hostControl,(object)null);
+                this.isPanelVisible=RuntimeHelpers.Equals(this.hostControl,(object)null);
                 this.colorMessages=new Subject<Tuple<string,Color>>();
                 this.taskSubject=new Subject<ConvertTask>();
                 this.messageSubject=new Subject<string>();
@@ -90,14 +90,14 @@ namespace VideoPlayback
             [SpecialName]
             public VideoConverter.TaskItem GetTaskItem()
             {
-                return (VideoConverter.TaskItem)positionValue;
+                return (VideoConverter.TaskItem)taskItem;
             }
 
             [MethodImpl(MethodImplOptions.NoInlining)]
             [SpecialName]
             public void SetTaskItem(VideoConverter.TaskItem a)
             {
-                positionValue=a;
+                taskItem=a;
                 // Duration follows the selected item only while no task is loaded, so a selection
                 // change during playback does not overwrite the length of the running task.
                 if (GetCurrentTask() is null && GetTaskItem() is object)
