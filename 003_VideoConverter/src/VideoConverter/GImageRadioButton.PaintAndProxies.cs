@@ -23,35 +23,35 @@ public partial class GImageRadioButton : RadioButton
         // comes out as 0.
         float scaleX = 0f;
         float scaleY = 0f;
-        cRHujU7G4ocCHSkt52N(this, args);
+        InvokePaintBackgroundOf(this, args);
         Rectangle clientRect = GetClientRectangle(this);
-        Graphics graphics = (Graphics)jFejBt70Ugfi92NWNCh(args);
-        I4RGRWaRqsMCCDq6Px2(graphics, SmoothingMode.AntiAlias);
-        TfS13Q7CyESGETFDFL0(graphics, TextRenderingHint.ClearTypeGridFit);
+        Graphics graphics = (Graphics)GraphicsOf(args);
+        SetSmoothingMode(graphics, SmoothingMode.AntiAlias);
+        SetTextRenderingHint(graphics, TextRenderingHint.ClearTypeGridFit);
         // Half pixel offset lines up anti-aliased ellipse edges with pixel centres.
-        i65frqaxegSaq6lCMuW(graphics, PixelOffsetMode.Half);
+        SetPixelOffsetMode(graphics, PixelOffsetMode.Half);
 
         // Button appearance returns early, so no round marker is ever drawn in that style.
         if (GetAppearance(this) == Appearance.Button)
         {
             // Text rectangle starts at the origin, sized from the measured text. The next call may
             // reposition it alongside the image bounds.
-            RectangleF textRect = new RectangleF(znIUjG7QjMSsvZM23Dw(Point.Empty), cUvylw7OSNfKKhoQFPm(graphics, QSbPuEaNlVsG0O5BoQe(this), fEAfeW7MamtKCw2bTLa(this)));
+            RectangleF textRect = new RectangleF(ToPointF(Point.Empty), MeasureText(graphics, TextOf(this), FontOf(this)));
             RectangleF imageBounds;
-            eUANsjGA2N(out imageBounds, ref textRect);
+            LayoutRectanglesF(out imageBounds, ref textRect);
             // No image means only text and borders are drawn.
             if (GetImage(this) != null)
             {
-                mqWlkV7fauITCFrH88r(graphics, GetImage(this), fqaIq37sk8vstUyJ6Qt(imageBounds.Location));
+                DrawImageAt(graphics, GetImage(this), SamePointF(imageBounds.Location));
             }
 
             // The enabled check picks between the two text colours, the same test used for the
             // marker text below.
-            Color buttonTextColor = BrVQmJ7nQRgDmYE2Fve(this) ? ihvrTA789CUrFXJa4F6(this) : ksrZi37dV1qN9XwIPEO();
+            Color buttonTextColor = IsEnabled(this) ? ForeColorOf(this) : GrayTextColor();
             using (SolidBrush buttonTextBrush = new SolidBrush(buttonTextColor))
-            using (StringFormat buttonFormat = P5fNnwc4iF(TextAlign, s3Y3DiacoFrsvGwrDrP(this) == RightToLeft.Yes))
+            using (StringFormat buttonFormat = NewStringFormat(TextAlign, RightToLeftOf(this) == RightToLeft.Yes))
             {
-                ojddkv7qScLvKyKeRTx(graphics, QSbPuEaNlVsG0O5BoQe(this), fEAfeW7MamtKCw2bTLa(this), buttonTextBrush, textRect, buttonFormat);
+                DrawText(graphics, TextOf(this), FontOf(this), buttonTextBrush, textRect, buttonFormat);
             }
 
             Color borderColor;
@@ -66,7 +66,7 @@ public partial class GImageRadioButton : RadioButton
                     // Right and Bottom of a Rectangle are exclusive. The last visible pixel row or
                     // column is Right - 1 or Bottom - 1. For a 100x24 client area the left edge
                     // runs from (0,0) to (0,23).
-                    agLG5B7J5UnniqfEkeI(graphics, new Pen(BorderColor), new Point(0, 0), new Point(0, checked(clientRect.Bottom - 1)));
+                    DrawLineAndDisposePen(graphics, new Pen(BorderColor), new Point(0, 0), new Point(0, checked(clientRect.Bottom - 1)));
                 }
             }
             if ((BorderSides & AnchorStyles.Right) == AnchorStyles.Right)
@@ -78,7 +78,7 @@ public partial class GImageRadioButton : RadioButton
                     // Bottom were int.MinValue.
                     checked
                     {
-                        agLG5B7J5UnniqfEkeI(graphics, new Pen(BorderColor), new Point(clientRect.Right - 1, 0), new Point(clientRect.Right - 1, clientRect.Bottom - 1));
+                        DrawLineAndDisposePen(graphics, new Pen(BorderColor), new Point(clientRect.Right - 1, 0), new Point(clientRect.Right - 1, clientRect.Bottom - 1));
                     }
                 }
             }
@@ -87,7 +87,7 @@ public partial class GImageRadioButton : RadioButton
                 borderColor = BorderColor;
                 if (!borderColor.IsEmpty)
                 {
-                    agLG5B7J5UnniqfEkeI(graphics, new Pen(BorderColor), new Point(0, 0), new Point(checked(clientRect.Right - 1), 0));
+                    DrawLineAndDisposePen(graphics, new Pen(BorderColor), new Point(0, 0), new Point(checked(clientRect.Right - 1), 0));
                 }
             }
             if ((BorderSides & AnchorStyles.Bottom) == AnchorStyles.Bottom)
@@ -97,7 +97,7 @@ public partial class GImageRadioButton : RadioButton
                 {
                     checked
                     {
-                        agLG5B7J5UnniqfEkeI(graphics, new Pen(BorderColor), new Point(0, clientRect.Bottom - 1), new Point(clientRect.Right - 1, clientRect.Bottom - 1));
+                        DrawLineAndDisposePen(graphics, new Pen(BorderColor), new Point(0, clientRect.Bottom - 1), new Point(clientRect.Right - 1, clientRect.Bottom - 1));
                     }
                 }
             }
@@ -108,7 +108,7 @@ public partial class GImageRadioButton : RadioButton
         Rectangle textBounds;
         // Splits the client area into the marker square and the text area. The offsets below shift
         // them right by multiples of scaleX.
-        LIiNLCmXnQ(out circleBounds, out textBounds);
+        LayoutRectangles(out circleBounds, out textBounds);
         // ToInt32 rounds to even. 0.5 gives 0 and 1.5 gives 2, so small scale values may round to
         // no shift.
         circleBounds.Offset(ToInt32(scaleX), 0);
@@ -121,7 +121,7 @@ public partial class GImageRadioButton : RadioButton
         Color checkColor;
         // Enabled state picks the colours from the hover or pressed state. Disabled state derives
         // all three from RadioButtonColor and CheckedColor.
-        if (BrVQmJ7nQRgDmYE2Fve(this))
+        if (IsEnabled(this))
         {
             ControlState state = this.ControlState;
             if (state == VideoConverter.ControlState.Hover)
@@ -130,14 +130,14 @@ public partial class GImageRadioButton : RadioButton
                 highlightColor = RadioButtonColor;
                 // Hover and pressed use opposite-sign adjustments of the same base colour, 35, 24,
                 // 9 against -35, -24, -9, so the two states differ visibly.
-                checkColor = CLSNHApkVo(RadioButtonColor, 0, 35, 24, 9);
+                checkColor = AdjustedColor(RadioButtonColor, 0, 35, 24, 9);
                 drawHighlight = true;
             }
             else if (state == VideoConverter.ControlState.Pressed)
             {
                 outlineColor = RadioButtonColor;
-                highlightColor = CLSNHApkVo(RadioButtonColor, 0, -13, -8, -3);
-                checkColor = CLSNHApkVo(RadioButtonColor, 0, -35, -24, -9);
+                highlightColor = AdjustedColor(RadioButtonColor, 0, -13, -8, -3);
+                checkColor = AdjustedColor(RadioButtonColor, 0, -35, -24, -9);
                 drawHighlight = true;
             }
             else
@@ -151,23 +151,23 @@ public partial class GImageRadioButton : RadioButton
         }
         else
         {
-            outlineColor = u2fhuL7F0rlJ5EZ7igs(100, RadioButtonColor);
-            highlightColor = u2fhuL7F0rlJ5EZ7igs(100, RadioButtonColor);
-            checkColor = u2fhuL7F0rlJ5EZ7igs(100, CheckedColor);
+            outlineColor = WithAlpha(100, RadioButtonColor);
+            highlightColor = WithAlpha(100, RadioButtonColor);
+            checkColor = WithAlpha(100, CheckedColor);
         }
 
         // Paint order matters. First the background fill, then the highlight, then the dot, then
         // the outline last so it stays on top of the fill and the dot.
         using (SolidBrush backBrush = new SolidBrush(RadioButtonBackColor))
         {
-            XJh17o7B0adw8dcNCs0(graphics, backBrush, circleBounds);
+            FillEllipse(graphics, backBrush, circleBounds);
         }
 
         if (drawHighlight)
         {
             using (Pen highlightPen = new Pen(highlightColor, 2f * scaleX))
             {
-                CwEAjB7b2tHH33fjirG(graphics, highlightPen, circleBounds);
+                DrawEllipse(graphics, highlightPen, circleBounds);
             }
         }
 
@@ -179,39 +179,39 @@ public partial class GImageRadioButton : RadioButton
             checkBounds.Inflate(ToInt32(-3f * scaleX), ToInt32(-3f * scaleY));
             using (GraphicsPath checkPath = new GraphicsPath())
             {
-                tSQ6WP7lHugM7yh3I68(checkPath, checkBounds);
+                AddEllipse(checkPath, checkBounds);
                 // The gradient brush is built from an ellipse path, so the fill fades from
                 // checkColor toward a half-alpha (127) copy of it at the rim.
                 PathGradientBrush checkBrush = new PathGradientBrush(checkPath);
-                e2FSTn71rHcWEjO35vF(checkBrush, checkColor);
-                HeLbGe7ptsC3CmUdiZl(checkBrush, new Color[] { u2fhuL7F0rlJ5EZ7igs(127, checkColor) });
+                SetCenterColor(checkBrush, checkColor);
+                SetSurroundColors(checkBrush, new Color[] { WithAlpha(127, checkColor) });
                 Blend blend = new Blend();
                 // Three blend points, 0, 0.4 and 1, paired with three factors, 0, 0.6 and 1. Both
                 // arrays must have the same length or GDI+ rejects the blend.
-                DeBmgF7SEP426wXG7eL(blend, new float[] { 0f, 0.4f, 1f });
-                cnKwht7cn41mAu5wIuP(blend, new float[] { 0f, 0.6f, 1f });
-                RbkLun7N28VSpHa4Lw8(checkBrush, blend);
+                SetBlendPositions(blend, new float[] { 0f, 0.4f, 1f });
+                SetBlendFactors(blend, new float[] { 0f, 0.6f, 1f });
+                SetBlend(checkBrush, blend);
                 // Disposes the brush once the dot is filled. The brush was created outside this
                 // block so the blend could be set first.
                 using (checkBrush)
                 {
-                    XJh17o7B0adw8dcNCs0(graphics, checkBrush, checkBounds);
+                    FillEllipse(graphics, checkBrush, checkBounds);
                 }
             }
         }
 
         using (Pen outlinePen = new Pen(outlineColor, scaleX))
         {
-            CwEAjB7b2tHH33fjirG(graphics, outlinePen, circleBounds);
+            DrawEllipse(graphics, outlinePen, circleBounds);
         }
 
         // Text is drawn after the marker inside textBounds, so it never overlaps the marker
         // square.
-        Color textColor = BrVQmJ7nQRgDmYE2Fve(this) ? ihvrTA789CUrFXJa4F6(this) : ksrZi37dV1qN9XwIPEO();
+        Color textColor = IsEnabled(this) ? ForeColorOf(this) : GrayTextColor();
         using (SolidBrush textBrush = new SolidBrush(textColor))
-        using (StringFormat format = P5fNnwc4iF(TextAlign, s3Y3DiacoFrsvGwrDrP(this) == RightToLeft.Yes))
+        using (StringFormat format = NewStringFormat(TextAlign, RightToLeftOf(this) == RightToLeft.Yes))
         {
-            ojddkv7qScLvKyKeRTx(graphics, QSbPuEaNlVsG0O5BoQe(this), fEAfeW7MamtKCw2bTLa(this), textBrush, ToRectangleF(textBounds), format);
+            DrawText(graphics, TextOf(this), FontOf(this), textBrush, ToRectangleF(textBounds), format);
         }
     }
 

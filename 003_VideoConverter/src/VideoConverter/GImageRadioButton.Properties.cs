@@ -16,10 +16,10 @@ namespace VideoConverter
 			// The radio colours start Empty and are then set through their properties below, so
 			// the constructor ends with Black on Transparent.
 			this._checkedColor = Color.FromArgb(51, 161, 224);
-			this.yD2Nerc99y = Color.Empty;
-			this.hJHNp20sfQ = Color.Empty;
+			this.radioButtonBackColor = Color.Empty;
+			this.radioButtonColor = Color.Empty;
 			this.AcceptReturn = true;
-			this.NJ7NJL7scc(Color.Transparent);
+			this.SetMouseOverBackColor(Color.Transparent);
 			this.MouseDownBackColor = Color.Transparent;
 			this.MouseDownForeColor = Color.Transparent;
 			this.RadioButtonColor = Color.Black;
@@ -40,22 +40,22 @@ namespace VideoConverter
 			this.TextImageRelation = TextImageRelation.ImageAboveText;
 			// One handler is shared by TextChanged and PaddingChanged, so text and padding edits
 			// go through the same recalculation.
-			EventHandler value = new EventHandler(this.ga);
-			base.SizeChanged += this.gb;
+			EventHandler value = new EventHandler(this.TextOrPaddingChangedHandler);
+			base.SizeChanged += this.SizeChangedHandler;
 			// The lambda wraps the local delegate rather than subscribing it directly; either way
 			// the same method runs.
 			base.PaddingChanged += delegate(object sender, EventArgs e)
 			{
 				value(sender, e);
 			};
-			base.CheckedChanged += this.gc;
-			base.FontChanged += this.gd;
-			base.MouseMove += this.ge;
-			base.MouseUp += this.gf;
-			base.MouseLeave += this.gg;
-			base.Leave += this.gh;
+			base.CheckedChanged += this.CheckedChangedHandler;
+			base.FontChanged += this.FontChangedHandler;
+			base.MouseMove += this.MouseMoveHandler;
+			base.MouseUp += this.MouseUpHandler;
+			base.MouseLeave += this.MouseLeaveHandler;
+			base.Leave += this.LeaveHandler;
 			base.TextChanged += value;
-			base.Paint += this.gi;
+			base.Paint += this.PaintHandler;
 			base.MouseEnter += this.HandleMouseEnter;
 			base.MouseDown += this.HandleMouseDown;
 			base.EnabledChanged += this.HandleEnabledChanged;
@@ -65,11 +65,11 @@ namespace VideoConverter
 		{
 			get
 			{
-				return jxO8h19FIw;
+				return downImage;
 			}
 			set
 			{
-				jxO8h19FIw = value;
+				downImage = value;
 			}
 		}
 
@@ -77,11 +77,11 @@ namespace VideoConverter
 		{
 			get
 			{
-				return Y5t8N18tb3;
+				return downImageChecked;
 			}
 			set
 			{
-				Y5t8N18tb3 = value;
+				downImageChecked = value;
 			}
 		}
 
@@ -89,11 +89,11 @@ namespace VideoConverter
 		{
 			get
 			{
-				return l9888Fpyss;
+				return hoverBackColor;
 			}
 			set
 			{
-				l9888Fpyss = value;
+				hoverBackColor = value;
 			}
 		}
 
@@ -101,11 +101,11 @@ namespace VideoConverter
 		{
 			get
 			{
-				return DQi8aist4A;
+				return hoverCheckedBackColor;
 			}
 			set
 			{
-				DQi8aist4A = value;
+				hoverCheckedBackColor = value;
 			}
 		}
 
@@ -113,11 +113,11 @@ namespace VideoConverter
 		{
 			get
 			{
-				return Ftb84l8UOW;
+				return hoverForeColor;
 			}
 			set
 			{
-				Ftb84l8UOW = value;
+				hoverForeColor = value;
 			}
 		}
 
@@ -125,11 +125,11 @@ namespace VideoConverter
 		{
 			get
 			{
-				return MlI8lmPOjB;
+				return hoverImage;
 			}
 			set
 			{
-				MlI8lmPOjB = value;
+				hoverImage = value;
 			}
 		}
 
@@ -137,11 +137,11 @@ namespace VideoConverter
 		{
 			get
 			{
-				return VYW8ChCJKs;
+				return hoverImageChecked;
 			}
 			set
 			{
-				VYW8ChCJKs = value;
+				hoverImageChecked = value;
 			}
 		}
 
@@ -149,11 +149,11 @@ namespace VideoConverter
 		{
 			get
 			{
-				return zhZ8BgZ46F;
+				return mouseDownBackColor;
 			}
 			set
 			{
-				zhZ8BgZ46F = value;
+				mouseDownBackColor = value;
 			}
 		}
 
@@ -161,11 +161,11 @@ namespace VideoConverter
 		{
 			get
 			{
-				return P5v8Xxe8J2;
+				return mouseDownForeColor;
 			}
 			set
 			{
-				P5v8Xxe8J2 = value;
+				mouseDownForeColor = value;
 			}
 		}
 
@@ -173,11 +173,11 @@ namespace VideoConverter
 		{
 			get
 			{
-				return LNf8DsebcZ;
+				return normalBackColor;
 			}
 			set
 			{
-				LNf8DsebcZ = value;
+				normalBackColor = value;
 			}
 		}
 
@@ -185,11 +185,11 @@ namespace VideoConverter
 		{
 			get
 			{
-				return ejE8UmdB1W;
+				return normalForeColor;
 			}
 			set
 			{
-				ejE8UmdB1W = value;
+				normalForeColor = value;
 			}
 		}
 
@@ -197,11 +197,11 @@ namespace VideoConverter
 		{
 			get
 			{
-				return pHr8ivJFJI;
+				return normalImage;
 			}
 			set
 			{
-				pHr8ivJFJI = value;
+				normalImage = value;
 			}
 		}
 
@@ -209,11 +209,11 @@ namespace VideoConverter
 		{
 			get
 			{
-				return uEB8VITkgN;
+				return normalImageChecked;
 			}
 			set
 			{
-				uEB8VITkgN = value;
+				normalImageChecked = value;
 			}
 		}
 
@@ -221,11 +221,11 @@ namespace VideoConverter
 		{
 			get
 			{
-				return xe88oKiejm;
+				return pressOffset;
 			}
 			set
 			{
-				xe88oKiejm = value;
+				pressOffset = value;
 			}
 		}
 
@@ -262,11 +262,11 @@ namespace VideoConverter
 		{ 
 			 get
 			{
-				return yD2Nerc99y;
+				return radioButtonBackColor;
 			}
 			set
 			{
-				yD2Nerc99y = value;
+				radioButtonBackColor = value;
 				this.Invalidate();
 			}
 		}
@@ -275,11 +275,11 @@ namespace VideoConverter
 		{
 			get
 			{
-				return hJHNp20sfQ;
+				return radioButtonColor;
 			}
 			set
 			{
-				hJHNp20sfQ = value;
+				radioButtonColor = value;
 				this.Invalidate();
 			}
 		}
@@ -288,15 +288,14 @@ namespace VideoConverter
 		{
 			get
 			{
-				return this.MnpNEteyLk;
+				return this.textImageSpace;
 			}
 			set
 			{
 				// Only a real change repaints, which avoids redundant redraws when the same value
 				// is assigned again.
-				if (this.MnpNEteyLk != value)
+				if (this.textImageSpace != value)
 				{
-					GImageRadioButton button = this;
 					int num;
 					// Negative spacing is clamped to zero; for example, -5 is stored as 0.
 					if (value >= 0)
@@ -307,7 +306,7 @@ namespace VideoConverter
 					{
 						num = 0;
 					}
-					button.MnpNEteyLk = num;
+					this.textImageSpace = num;
 					this.Invalidate();
 				}
 			}
