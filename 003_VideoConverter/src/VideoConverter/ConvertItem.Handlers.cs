@@ -50,7 +50,7 @@ namespace VideoConverter
                 }
                 else
                 {
-                    string[] audio1_exts = new string[]
+                    string[] audioExts = new string[]
                     {
                         "AAC",
                         "MP3",
@@ -65,7 +65,7 @@ namespace VideoConverter
                     };
                     // This one-character string is both the join separator and the split character
                     // set, so the list is built and cut on ';' alone.
-                    string audio2_exts = ";";
+                    string separator = ";";
                     string seed = string.Empty;
                     Func<string, string, string> func;
                     if ((func = ConvertItem.TrackChooserLambdas.joinWithSemicolon) == null)
@@ -75,7 +75,7 @@ namespace VideoConverter
                     // The names are aggregated into one string, trimmed of outer ';', split again
                     // dropping empty pieces, and de-duplicated, so a repeated or empty entry
                     // appears once or not at all.
-                    IEnumerable<string> distinctExts = audio1_exts.Aggregate(seed, func).Trim(";".ToCharArray()).Split(audio2_exts.ToCharArray(), StringSplitOptions.RemoveEmptyEntries).Distinct<string>();
+                    IEnumerable<string> distinctExts = audioExts.Aggregate(seed, func).Trim(";".ToCharArray()).Split(separator.ToCharArray(), StringSplitOptions.RemoveEmptyEntries).Distinct<string>();
                     Func<string, bool> func2;
                     if ((func2 = ConvertItem.TrackChooserLambdas.isNotBlank) == null)
                     {
@@ -89,7 +89,7 @@ namespace VideoConverter
                     }
                     // Sorted without regard to case, then joined with ';' into the extension list
                     // for the filter.
-                    string audio2_exts2 = string.Join(audio2_exts, filteredExts.OrderBy(keySelector, StringComparer.OrdinalIgnoreCase));
+                    string joinedExts = string.Join(separator, filteredExts.OrderBy(keySelector, StringComparer.OrdinalIgnoreCase));
                     OpenFileDialog ofdExtAudio = new OpenFileDialog
                     {
                         RestoreDirectory = true,
@@ -104,7 +104,7 @@ namespace VideoConverter
                     // The filter has the form "label(*.list)|patterns": the label shows the joined
                     // extension string, and the third format argument, "*.AAC;*.MP3;...", is the
                     // pattern list.
-                    ofdExtAudio.Filter = string.Format("{0}(*.{1})|{2}", LangHelper.GetLang("SelectAudio", "*Select audio stream file"), audio2_exts2, audio1_exts.Aggregate(string.Empty, filterFunc).Trim(";".ToCharArray()));
+                    ofdExtAudio.Filter = string.Format("{0}(*.{1})|{2}", LangHelper.GetLang("SelectAudio", "*Select audio stream file"), joinedExts, audioExts.Aggregate(string.Empty, filterFunc).Trim(";".ToCharArray()));
                     // Without automatic upgrade the dialog keeps the older look.
                     ofdExtAudio.AutoUpgradeEnabled = false;
                     try
@@ -181,7 +181,7 @@ namespace VideoConverter
                 }
                 else
                 {
-                    OpenFileDialog openFileDialog2 = new OpenFileDialog
+                    OpenFileDialog ofdSubtitle = new OpenFileDialog
                     {
                         RestoreDirectory = true,
                         Multiselect = false,
@@ -194,15 +194,15 @@ namespace VideoConverter
                     }
                     // The translated filter and the fallback pattern are aggregated and trimmed of
                     // ';' at the ends.
-                    openFileDialog2.Filter = new string[]
+                    ofdSubtitle.Filter = new string[]
                     {
                         LangHelper.GetLang("SelectSubtitlesFile", "Subtitles files(*.ass;*.ssa;*.srt;*.scc;*.stl;*.dfxp;*.ttml;*.xml;*.sami;*.smi;*.ttxt;*.powerdivx;*.vobsub)|*.ass;*.ssa;*.srt;*.scc;*.stl;*.dfxp;*.xml;*.sami;*.smi;*.ttxt;*.powerdivx;*.idx|*|*.*"),
                         "*.ass;*.ssa;*.srt;*.scc;*.stl;*.dfxp;*.xml;*.sami;*.smi;*.ttxt;*.powerdivx;*.idx|*.*"
                     }.Aggregate(string.Empty, func).Trim(";".ToCharArray());
-                    openFileDialog2.AutoUpgradeEnabled = false;
+                    ofdSubtitle.AutoUpgradeEnabled = false;
                     try
                     {
-                        if (openFileDialog2.ShowDialog(base.FindForm()) != DialogResult.OK)
+                        if (ofdSubtitle.ShowDialog(base.FindForm()) != DialogResult.OK)
                         {
                             this.cmbSubtitle.SelectedItem = RuntimeHelpers.GetObjectValue(e.OldValue);
                         }
@@ -229,7 +229,7 @@ namespace VideoConverter
                                 }
                             }
                             global::VideoConverter.ProfileManager.SubtitleInfo subtitleInfo = new global::VideoConverter.ProfileManager.SubtitleInfo();
-                            subtitleInfo.SubtitlesPath = openFileDialog2.FileName;
+                            subtitleInfo.SubtitlesPath = ofdSubtitle.FileName;
                             FontParam fontParam = default(FontParam);
                             // 1033 is the en-US language identifier, so the font name is stored in
                             // English whatever the UI language is.
@@ -249,9 +249,9 @@ namespace VideoConverter
                     }
                     finally
                     {
-                        if (openFileDialog2 != null)
+                        if (ofdSubtitle != null)
                         {
-                            openFileDialog2.Dispose();
+                            ofdSubtitle.Dispose();
                         }
                     }
                 }
