@@ -1,5 +1,5 @@
 using System;
-using System.Linq;
+using System.Collections;
 using VideoConverter;
 using CommonUtility;
 using Framework.Helper;
@@ -92,7 +92,7 @@ namespace VideoConverter.ProfileManager
             if (IsNew) return true;
             // The StreamInfos arrays are compared element by element, so two separate arrays, such
             // as one copy and its deep clone, are equal when their contents are equal.
-            return (StreamInfos == null ? other.StreamInfos == null : other.StreamInfos != null && StreamInfos.SequenceEqual(other.StreamInfos)) && Equals(SubInfo, other.SubInfo);
+            return StructuralComparisons.StructuralEqualityComparer.Equals(StreamInfos, other.StreamInfos) && Equals(SubInfo, other.SubInfo);
         }
 
         public override bool Equals(object obj)
@@ -108,7 +108,7 @@ namespace VideoConverter.ProfileManager
             if (IsNew) return IsNew.GetHashCode();
             unchecked
             {
-                return (((IsNew.GetHashCode() * 397) ^ (StreamInfos != null ? StreamInfos.Length : 0)) * 397) ^ (SubInfo != null ? SubInfo.GetHashCode() : 0);
+                return (((IsNew.GetHashCode() * 397) ^ (StreamInfos != null ? StructuralComparisons.StructuralEqualityComparer.GetHashCode(StreamInfos) : 0)) * 397) ^ (SubInfo != null ? SubInfo.GetHashCode() : 0);
             }
         }
 
