@@ -64,7 +64,7 @@ Public Module App
                     ' GetResponse, goes to the Catch and moves on to the next source.
                     Dim mssHttpRequest = DirectCast(HttpWebRequest.Create(New Uri(datesources(i))), HttpWebRequest)
 
-                    Dim mssHttpResponse As HttpWebResponse = mssHttpRequest.GetResponse()
+                    Using mssHttpResponse As HttpWebResponse = mssHttpRequest.GetResponse()
 
                     Dim mssHttpWebHeaderCollection As WebHeaderCollection = mssHttpResponse.Headers
 
@@ -87,6 +87,7 @@ Public Module App
 
                     End If
 
+                    End Using
 
                 Catch ex As Exception
 
