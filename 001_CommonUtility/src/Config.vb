@@ -137,7 +137,7 @@ Public Class Config
             Dim mBaseDir = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
 
             If String.IsNullOrEmpty(mBaseDir) Then
-                mBaseDir = Environment.GetEnvironmentVariable("c:\")
+                mBaseDir = "c:\"
             End If
 
             Dim mUserProgramDataPath = Path.Combine(Path.Combine(mBaseDir, CommonUtility.ProjectInfoManger.AppInfo.CompanyName), CommonUtility.ProjectInfoManger.AppInfo.ProductName)
@@ -191,7 +191,7 @@ Public Class Config
         Get
             Dim keys = New String() {"YOUR_YOUTUBE_API_KEY_1", "YOUR_YOUTUBE_API_KEY_2", "YOUR_YOUTUBE_API_KEY_3", "YOUR_YOUTUBE_API_KEY_4", "YOUR_YOUTUBE_API_KEY_5", "YOUR_YOUTUBE_API_KEY_6"}
 
-            Dim randomIndex = New Random().Next(0, keys.Length - 1)
+            Dim randomIndex = New Random().Next(0, keys.Length)
 
             Return keys(randomIndex)
         End Get
