@@ -83,7 +83,7 @@ Public Class DirectoryHelper
             Dim getfilepath As String
             Dim getattributes As FileAttributes
             Dim ishext As Boolean
-            For x = 0 To files.Length
+            For x = 0 To files.Length - 1
                 getfilepath = files(x)
                 If File.Exists(getfilepath) Then
                     Dim finfo As New FileInfo(getfilepath)
@@ -102,6 +102,7 @@ Public Class DirectoryHelper
                 End If
             Next
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub
@@ -132,6 +133,7 @@ Public Class DirectoryHelper
             End If
         Catch ex As Exception
             Trace.WriteLine("拷贝文件夹失败：" + ex.Message)
+            Throw
         End Try
 
     End Sub
