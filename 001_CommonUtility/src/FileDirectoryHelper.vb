@@ -157,7 +157,7 @@ Public Module FileDirectoryHelper
                     If drive IsNot Nothing AndAlso drive.IsReady AndAlso (drive.DriveType = System.IO.DriveType.Fixed OrElse drive.DriveType = System.IO.DriveType.Removable) Then
                         driveName = drive.RootDirectory.FullName
                         ' Only the first character is compared, so "C:\x" matches the root "C:\".
-                        If Not String.IsNullOrEmpty(driveName) AndAlso driveName(0) = path(0) Then
+                        If Not String.IsNullOrEmpty(driveName) AndAlso Char.ToUpperInvariant(driveName(0)) = Char.ToUpperInvariant(path(0)) Then
                             b = True
                             Return b
                         End If
