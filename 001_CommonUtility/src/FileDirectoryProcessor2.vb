@@ -45,7 +45,7 @@ Public Module FileDirectoryProcessor2
                 If Not drive Is Nothing AndAlso drive.IsReady AndAlso (drive.DriveType = DriveType.Fixed OrElse drive.DriveType = DriveType.Removable) Then
                     driveName = drive.RootDirectory.FullName
 
-                    If Not String.IsNullOrEmpty(driveName) AndAlso (driveName(0) = path(0)) Then
+                    If Not String.IsNullOrEmpty(driveName) AndAlso (Char.ToUpperInvariant(driveName(0)) = Char.ToUpperInvariant(path(0))) Then
                         Return True
                     End If
                 End If
