@@ -98,11 +98,12 @@ Public Class ImageHelper
                 Dim formatter As ImageCodecInfo()
                 formatter = ImageCodecInfo.GetImageEncoders()
                 Dim ImgCodecInfo As ImageCodecInfo = Nothing
-                ' The loop does not stop at the first hit, so the encoder used is the last
+                ' The loop stops at the first hit, so the encoder used is the first
                 ' matching one in the order GetImageEncoders returns them.
                 For Each codec As ImageCodecInfo In formatter
                     If codec.MimeType = "image/jpeg" OrElse codec.MimeType = "image/pjpeg" OrElse codec.MimeType = "image/gif" OrElse codec.MimeType = "image/png" Then
                         ImgCodecInfo = codec
+                        Exit For
                     End If
                 Next
 
@@ -130,6 +131,8 @@ Public Class ImageHelper
                 g.DrawImage(originalImage, New Rectangle(0, 0, maxWidth, maxHeight), New Rectangle(0, 0, originalImage.Width, originalImage.Height), GraphicsUnit.Pixel)
 
                 canvas.Save(fileSaveUrl, System.Drawing.Imaging.ImageFormat.Jpeg)
+                g.Dispose()
+                canvas.Dispose()
 
             End If
 
@@ -166,6 +169,7 @@ Public Class ImageHelper
         ' and can be smaller than side×side.
         If srcImage.Width <= side AndAlso srcImage.Height <= side Then
             srcImage.Save(fileSaveUrl, System.Drawing.Imaging.ImageFormat.Jpeg)
+            srcImage.Dispose()
         Else
             '源图宽度及高度
             Dim bmpWidth As Integer = srcImage.Width
@@ -207,6 +211,7 @@ Public Class ImageHelper
 
                 ' The clone is taken before destImage is disposed, so srcImage stays usable while
                 ' the square replaces the upload from here on.
+                srcImage.Dispose()
                 srcImage = CType(destImage.Clone(), System.Drawing.Image)
                 graphic.Dispose()
                 destImage.Dispose()
@@ -229,6 +234,7 @@ Public Class ImageHelper
             For Each codec As ImageCodecInfo In formatter
                 If codec.MimeType = "image/jpeg" OrElse codec.MimeType = "image/pjpeg" OrElse codec.MimeType = "image/gif" OrElse codec.MimeType = "image/png" Then
                     ImgCodecInfo = codec
+                    Exit For
                 End If
             Next
 
@@ -262,6 +268,7 @@ Public Class ImageHelper
 
         If srcImage.Width <= side AndAlso srcImage.Height <= side Then
             srcImage.Save(fileSaveUrl, System.Drawing.Imaging.ImageFormat.Jpeg)
+            srcImage.Dispose()
         Else
             '源图宽度及高度
             Dim bmpWidth As Integer = srcImage.Width
@@ -296,6 +303,7 @@ Public Class ImageHelper
                     bmpWidth = bmpHeight
                 End If
 
+                srcImage.Dispose()
                 srcImage = CType(destImage.Clone(), System.Drawing.Image)
                 graphic.Dispose()
                 destImage.Dispose()
@@ -315,6 +323,7 @@ Public Class ImageHelper
             For Each codec As ImageCodecInfo In formatter
                 If codec.MimeType = "image/jpeg" OrElse codec.MimeType = "image/pjpeg" OrElse codec.MimeType = "image/gif" OrElse codec.MimeType = "image/png" Then
                     ImgCodecInfo = codec
+                    Exit For
                 End If
             Next
 
@@ -384,6 +393,8 @@ Public Class ImageHelper
                     Dim bt_Font As Font = New Font("宋体", 10)
                     Dim myBrush As Brush = New SolidBrush(Color.White)
                     Graphics1.DrawString(watermarkText, bt_Font, myBrush, 10, 10)
+                    myBrush.Dispose()
+                    bt_Font.Dispose()
                     Graphics1.Dispose()
                 End Using
             End If
@@ -423,6 +434,7 @@ Public Class ImageHelper
             End If
 
             originalImage.Save(savePath, System.Drawing.Imaging.ImageFormat.Jpeg)
+            originalImage.Dispose()
 
         Else
 
@@ -460,6 +472,8 @@ Public Class ImageHelper
                     Dim bt_Font As Font = New Font("宋体", 10)
                     Dim myBrush As Brush = New SolidBrush(Color.White)
                     Graphics1.DrawString(watermarkText, bt_Font, myBrush, 10, 10)
+                    myBrush.Dispose()
+                    bt_Font.Dispose()
                     Graphics1.Dispose()
                 End Using
             End If
