@@ -58,18 +58,24 @@ Public Class ImagesCut
         End If
 
         Try
-            ' The cut keeps the source pixel format.
-            ImageResult = New Bitmap(w, h, CType(Temp, Image).PixelFormat)
-            Dim g As Graphics
-            g = Graphics.FromImage(ImageResult)
-            g.CompositingQuality = Drawing2D.CompositingQuality.HighQuality
-            g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
-            g.DrawImage(CType(Temp, Image), _
-                    New Rectangle(0, 0, w, h), _
-                    New Rectangle(x, y, w, h), _
-                    System.Drawing.GraphicsUnit.Pixel)
-            g.Dispose()
+            ' The cut keeps the source pixel format, except that indexed formats use the default format.
+            If (CType(Temp, Image).PixelFormat And System.Drawing.Imaging.PixelFormat.Indexed) <> 0 Then
+                ImageResult = New Bitmap(w, h)
+            Else
+                ImageResult = New Bitmap(w, h, CType(Temp, Image).PixelFormat)
+            End If
+            Using g As Graphics = Graphics.FromImage(ImageResult)
+                g.CompositingQuality = Drawing2D.CompositingQuality.HighQuality
+                g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
+                g.DrawImage(CType(Temp, Image), _
+                        New Rectangle(0, 0, w, h), _
+                        New Rectangle(x, y, w, h), _
+                        System.Drawing.GraphicsUnit.Pixel)
+            End Using
         Catch
+            If ImageResult IsNot Nothing Then
+                ImageResult.Dispose()
+            End If
             ImageResult = Nothing
         End Try
     End Sub
