@@ -40,6 +40,8 @@ Public Class LangInfo
         ' String order here follows the Option Compare setting in effect for this file.
         Dim isLess As Boolean = x.DisplayName < y.DisplayName
         If isLess Then
+            result = -1
+        ElseIf x.DisplayName > y.DisplayName Then
             result = 1
         Else
             result = 0
