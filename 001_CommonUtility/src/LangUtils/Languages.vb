@@ -155,6 +155,8 @@ Public Module Languages
             Return "sv"
         ElseIf langName = "Ukrainian" Then
             Return "uk"
+        ElseIf langName = "Czech" Then
+            Return "cs"
         End If
 
         ' Any name not matched above falls back to "zh-TW". For example, "Chinese Traditional"
