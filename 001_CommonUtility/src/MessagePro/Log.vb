@@ -151,9 +151,12 @@ Public Class Log
             ' The file is opened, appended and closed for each entry, so every line reaches disk
             ' at once. Any I/O error is swallowed, so logging never throws to the caller.
             writer = File.AppendText(LogFile)
-            writer.Write(content)
-            writer.Flush()
-            writer.Close()
+            Try
+                writer.Write(content)
+                writer.Flush()
+            Finally
+                writer.Close()
+            End Try
         Catch ex As Exception
         End Try
     End Sub
