@@ -7,6 +7,8 @@ Namespace MessagePro
 
         Private Shared m_bTimeStepWasSet As Boolean = False
 
+        Private Shared m_listener As TextWriterTraceListener
+
         Public Shared Property IsDebug As Boolean
 
         Public Shared ReadOnly Property LogFileName As String
@@ -32,14 +34,21 @@ Namespace MessagePro
         Public Shared Sub SetLogFile(ByVal fileName As String)
             m_strLogFileName = fileName
 
+            If m_listener IsNot Nothing Then
+                Trace.Listeners.Remove(m_listener)
+                m_listener.Close()
+                m_listener = Nothing
+            End If
+
             ' Runs before the listener opens the file, so the old contents are deleted rather than
             ' appended to.
             ClearLog()
 
             Dim textWriterTraceListener = New TextWriterTraceListener(fileName)
 
-            ' Earlier listeners stay registered, so every SetLogFile call adds another target.
+            ' The listener from an earlier SetLogFile call was closed and removed above.
             Trace.Listeners.Add(textWriterTraceListener)
+            m_listener = textWriterTraceListener
 
             ' Each line is flushed at once and reaches the file without Flush or Close.
             Debug.AutoFlush = True
