@@ -31,4 +31,10 @@ Public Class RulesTests
     Public Sub CheckRegKeyRefusesAKey()
         Assert.False(LicenseMgr.ActivateKeys.RegisterMgr.CheckRegKey("UC3K7-Q2M8H-B5T1X-W4N6P9").Valid)
     End Sub
+
+    <Fact>
+    Public Sub AWarningIsWrittenToTheLibrarysLog()
+        MessagePro.Logger.w("a warning")
+        Assert.True(File.Exists(Config.CommUtilitiesLogFile))
+    End Sub
 End Class

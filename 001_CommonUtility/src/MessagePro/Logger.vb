@@ -12,6 +12,7 @@ Public Class Logger
     Friend Shared ReadOnly Property CurrentLog As Log
         Get
             If m_Log Is Nothing Then
+                m_Log = New Log(Config.CommUtilitiesLogFile, ProjectInfoManger.AppInfo.Version)
                 m_Log.Check()
             End If
             Return m_Log
