@@ -20,11 +20,11 @@ Friend Class NativeMethods
     Public Delegate Function EnumWindowsProc(ByVal hWnd As IntPtr, ByVal lparam As IntPtr) As Boolean
 
     <DllImport("user32.dll", CharSet:=CharSet.Ansi, EntryPoint:="FindWindowA", ExactSpelling:=True, SetLastError:=True)>
-    Public Shared Function FindWindow(ByRef lpClassName As String, ByRef lpWindowName As String) As IntPtr
+    Public Shared Function FindWindow(ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
     End Function
 
     <DllImport("user32.dll", CharSet:=CharSet.Ansi, EntryPoint:="FindWindowExA", ExactSpelling:=True, SetLastError:=True)>
-    Public Shared Function FindWindowEx(ByVal hwndParent As IntPtr, ByVal hwndChildAfter As Integer, ByRef lpszClass As String, ByRef lpszWindow As String) As IntPtr
+    Public Shared Function FindWindowEx(ByVal hwndParent As IntPtr, ByVal hwndChildAfter As Integer, ByVal lpszClass As String, ByVal lpszWindow As String) As IntPtr
     End Function
 
     <DllImport("user32.dll", CharSet:=CharSet.Auto, EntryPoint:="GetClassName", SetLastError:=True)>
