@@ -39,7 +39,7 @@ public class MenuTests
 		FormMain main = TestApp.ShownMainForm();
 		TestApp.WhenShown<FormShare>(share => TestApp.Raise(share.Controls.OfType<UCShareItem>().First(), "OnClick", EventArgs.Empty));
 		TestApp.Raise(main, "miShare_Click", null, EventArgs.Empty);
-		Clips.Pump(() => TestApp.StubRecord.Contains("facebook.com/sharer.php?u=" + Urls.Product));
+		Clips.Pump(() => TestApp.StubRecord.Contains("facebook.com/sharer.php?u=" + Uri.EscapeDataString(Urls.Product)));
 	}
 
 	/// <summary>Support, and Feedback after it, each ask the browser to open the support page.</summary>

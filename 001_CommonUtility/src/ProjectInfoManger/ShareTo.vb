@@ -51,11 +51,13 @@ Namespace ProjectInfoManger
 
         ''' <summary>
         ''' None gives an empty string. Members with no case here, such as Cloud and Email, give
-        ''' Nothing. String.Format inserts link and title as given, with no URL encoding.
+        ''' Nothing. String.Format inserts link and title after they are URL encoded.
         ''' </summary>
         Private Shared Function GetUrl(dest As ShareDest, title As Object, link As Object) As String
 
             Dim url As String
+            title = Uri.EscapeDataString(Convert.ToString(title))
+            link = Uri.EscapeDataString(Convert.ToString(link))
             Select Case dest
                 Case ShareDest.Bebo
                     ' The placeholder indices choose the slots, not the argument order. Here the
