@@ -63,7 +63,9 @@ Public Class RegistryKeys
     Public Function DelRegKeyVal(keypath As String, keyname As String) As Boolean
         Try
             ' A missing key or missing value throws, and the method returns False.
-            RegistryKey.OpenSubKey(keypath, True).DeleteValue(keyname)
+            Using SubKey As RegistryKey = RegistryKey.OpenSubKey(keypath, True)
+                SubKey.DeleteValue(keyname)
+            End Using
             Return True
         Catch
             Return False
@@ -104,7 +106,9 @@ Public Class RegistryKeys
     Public Function GetRegVal(keypath As String, keyname As String, def As String) As String
         Try
             ' A missing key or value yields def. Non-string values come back through ToString.
-            Return RegistryKey.OpenSubKey(keypath).GetValue(keyname, def).ToString
+            Using SubKey As RegistryKey = RegistryKey.OpenSubKey(keypath)
+                Return SubKey.GetValue(keyname, def).ToString
+            End Using
         Catch
             Return def
         End Try
@@ -119,7 +123,9 @@ Public Class RegistryKeys
     Public Function SetRegVal(keypath As String, keyname As String, keyval As String) As Boolean
         Try
             ' The key must already exist, or this returns False. The value is stored as a string.
-            RegistryKey.OpenSubKey(keypath, True).SetValue(keyname, keyval)
+            Using SubKey As RegistryKey = RegistryKey.OpenSubKey(keypath, True)
+                SubKey.SetValue(keyname, keyval)
+            End Using
             Return True
         Catch
             Return False
