@@ -8,7 +8,7 @@ Public Class Images
 
     Protected Function GetSkinImage(name As String) As Image
         If Not cache.ContainsKey(name) Then
-            cache(name) = If(ResMgr.GetImage("\" & name), New Bitmap(16, 16))
+            cache(name) = If(ResMgr.GetImage(name), New Bitmap(16, 16))
         End If
         Return cache(name)
     End Function

@@ -2,7 +2,7 @@
 Public Class ImgManager
     Public Shared ReadOnly Property Taskbar As Image
         Get
-            Return If(SkinImages.ResMgr.GetImage("\Taskbar"), New Bitmap(64, 64))
+            Return If(SkinImages.ResMgr.GetImage("Taskbar"), New Bitmap(64, 64))
         End Get
     End Property
 End Class

@@ -10,7 +10,7 @@ Public Class ResMgr
         Dim path As String = System.Windows.Forms.Application.StartupPath
 		s_icon = Nothing
 
-		s_imageDir = path & "\skin\orange"
+		s_imageDir = path & "\skin\orange\"
 		g_Table = New ResImages()
 	End Sub
 
