@@ -2,7 +2,7 @@ Imports System.Text
 Imports System.Drawing
 
 Public Module StringHelper
-    Private Chars As Char()
+    Private Chars As Char() = System.IO.Path.GetInvalidPathChars()
 
     Public Function AppendTerminator(ByVal src As String, ByVal terminator As Char) As String
         Dim dst As String = src
@@ -41,7 +41,7 @@ Public Module StringHelper
                 While True
                     sizeDest = g.MeasureString(srcTmp & suffix, font)
                     sizeRet = sizeDest
-                    If sizeDest.Width <= width Then
+                    If sizeDest.Width <= width OrElse srcTmp.Length = 0 Then
                         srcTmp = srcTmp & suffix
                         Exit While
                     End If
