@@ -48,11 +48,11 @@ Partial Public Class Utils
                 Const sCpyString As String = ".{0}{1}"
                 Dim sNoExtName As String = filepath
                 Dim sExtName As String = String.Empty
-                ' The lazy group anchored at $ matches from the first dot onward.
+                ' The lazy group anchored at $ matches from the first dot of the file name onward.
                 ' "C:\a\report.tar.gz" gives base "C:\a\report" and extension ".tar.gz", so the
                 ' first candidate is "C:\a\report.1.tar.gz". A name with no dot, such as "a",
                 ' becomes "a.1".
-                Dim oMatch As Match = Regex.Match(filepath, "(\..+?)$")
+                Dim oMatch As Match = Regex.Match(filepath, "(\.[^\\/]+?)$")
                 If oMatch.Success Then
                     sExtName = oMatch.Groups(1).Value
                     sNoExtName = filepath.Substring(0, oMatch.Groups(1).Index)
@@ -161,7 +161,7 @@ Partial Public Class Utils
     Public Shared Function GetProcessOutput(ByVal fileName As String, ByVal args As String, Optional ByRef exception As Exception = Nothing) As String
         Dim result As String
         Try
-            Dim oInfo As New Process
+            Using oInfo As New Process
             With oInfo
                 .StartInfo.UseShellExecute = False         '是否使用操作系统shell启动此程序。CreateNoWindow 相应应用程序的设置，这里始终设置为 false，使用独立进程。
                 .StartInfo.RedirectStandardInput = True    '控制台应用程式的输入方式。
@@ -177,6 +177,7 @@ Partial Public Class Utils
                 result = .StandardOutput.ReadToEnd()
                 .WaitForExit()
             End With
+            End Using
         Catch ex As Exception
             ' On any failure the result is an empty string and the exception goes back through the
             ' ByRef argument. A successful run leaves that argument as it was.
@@ -196,11 +197,11 @@ Partial Public Class Utils
             Dim rKeyStr As String = String.Concat("Software\", AppName)
             ' Reads HKCU\Software\AppName. A missing key or value gives DefaultValue, and a
             ' non-string value comes back through ToString.
-            If My.Computer.Registry.CurrentUser.OpenSubKey(rKeyStr) Is Nothing Then
+            Using rKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(rKeyStr)
+            If rKey Is Nothing Then
                 result = DefaultValue
             Else
-                Dim obj As Object = My.Computer.Registry.CurrentUser.OpenSubKey(rKeyStr)
-                Dim val As Object = obj.GetValue(Key)
+                Dim val As Object = rKey.GetValue(Key)
                 Dim bo As Boolean = (val Is Nothing)
                 If Not bo Then
                     result = val.ToString
@@ -208,6 +209,7 @@ Partial Public Class Utils
                     result = DefaultValue
                 End If
             End If
+            End Using
         Catch ex As Exception
             Utils.Warn(ex)
             result = DefaultValue
