@@ -32,7 +32,7 @@ Partial Public Class Utils
 
         Code = ListNewData.text_LinkGetCodeEmail & "CommonUtility.sequence.txt"
 
-        Dim sq As Stream = Utils.GetResource("CommonUtility.sequence.txt", Nothing)
+        Using sq As Stream = Utils.GetResource("CommonUtility.sequence.txt", Nothing)
         count = 1
 
         While Not Utils.InArray(Code, sq)
@@ -47,6 +47,7 @@ Partial Public Class Utils
                 Return String.Empty
             End If
         End While
+        End Using
 
         Return Code
 
@@ -78,7 +79,7 @@ Partial Public Class Utils
             enumerator = array.GetEnumerator
             While enumerator.MoveNext
                 Dim current As Object = enumerator.Current
-                If Not ((current = obj) OrElse current.Equals(obj)) Then
+                If current Is Nothing OrElse Not ((current = obj) OrElse current.Equals(obj)) Then
                     Continue While
                 End If
                 flag = True
@@ -179,9 +180,13 @@ Partial Public Class Utils
         Dim entry As String = Nothing
         Dim autoConfigUrl As String = Nothing
 
-        proxyKey = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Internet Settings", True)
+        proxyKey = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Internet Settings", False)
+        If proxyKey Is Nothing Then
+            Return False
+        End If
         entry = CStr(proxyKey.GetValue("ProxySettingsPerUser"))
         autoConfigUrl = CStr(proxyKey.GetValue("AutoConfigURL"))
+        proxyKey.Close()
 
         ' Either condition alone is enough to report a proxy.
         If entry = 1.0 OrElse Not String.IsNullOrWhiteSpace(autoConfigUrl) Then
@@ -225,7 +230,7 @@ Partial Public Class Utils
         End If
 
         HasBadChar = System.Text.RegularExpressions.Regex.IsMatch(Value, "[""']")
-        If Not HasBadChar Then
+        If HasBadChar Then
             Return False
         End If
 
@@ -296,7 +301,11 @@ Partial Public Class Utils
             Dim Hash As Byte() = md5Hash.ComputeHash(SourceBytes)
             ' The 16 hash bytes become "AB-CD-..." from BitConverter, and removing dashes and
             ' lowering case gives 32 hex characters.
-            Return BitConverter.ToString(Hash).Replace("-", "").ToLower()
+            Dim hex As String = BitConverter.ToString(Hash).Replace("-", "").ToLower()
+            If Code > 0 AndAlso Code < hex.Length Then
+                Return hex.Substring(0, Code)
+            End If
+            Return hex
         End Using
 
     End Function
@@ -397,7 +406,7 @@ Partial Public Class Utils
                                 ' value.
                                 Dim values As String() = nvc.GetValues(key)
 
-                                If values.Length = 1 Then
+                                If values IsNot Nothing AndAlso values.Length = 1 Then
 
                                     d.Add(key, values(0))
 
