@@ -102,9 +102,10 @@ Partial Public Class Utils
         Try
             ' OpenSubKey returns Nothing when the key is missing. The resulting exception is
             ' swallowed, leaving the settings unchanged.
-            Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Internet Settings", True)
-            key.SetValue("ProxyEnable", 0)
-            key.SetValue("ProxyServer", "")
+            Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Internet Settings", True)
+                key.SetValue("ProxyEnable", 0)
+                key.SetValue("ProxyServer", "")
+            End Using
         Catch ex As Exception
         End Try
     End Sub
