@@ -75,7 +75,7 @@ Partial Public Class Utils
 
                 MyDelegate.ErrorMessageStr = New StringBuilder
 
-                Dim processFirst As New Process
+                Using processFirst As New Process
                 Dim psi As ProcessStartInfo
                 ' 7-Zip "x" extracts with full paths, "-y" answers yes to every prompt so nothing
                 ' waits for input, and "-o" takes the output folder with no space after it.
@@ -110,6 +110,7 @@ Partial Public Class Utils
                     errorMsg = MyDelegate.ErrorMessageStr.ToString
                     Return False
                 End If
+                End Using
             End If
 
         Catch ex As Exception
@@ -141,7 +142,15 @@ Partial Public Class Utils
                         ' written; a stream longer than Integer.MaxValue makes CInt throw and the
                         ' method returns False.
                         Dim bytes(CInt(stream.Length - 1)) As Byte
-                        stream.Read(bytes, 0, CInt(stream.Length))
+                        stream.Position = 0
+                        Dim offset As Integer = 0
+                        Do While offset < bytes.Length
+                            Dim count As Integer = stream.Read(bytes, offset, bytes.Length - offset)
+                            If count = 0 Then
+                                Throw New EndOfStreamException()
+                            End If
+                            offset += count
+                        Loop
                         System.IO.File.WriteAllBytes(file, bytes)
                         bSuc = True
                         Return bSuc
@@ -169,7 +178,11 @@ Partial Public Class Utils
             End If
             alwaysPackKey = appSubKey
             ' Always stored as a REG_SZ string value.
-            alwaysPackKey.SetValue(Key, CStr(Value), RegistryValueKind.String)
+            Try
+                alwaysPackKey.SetValue(Key, CStr(Value), RegistryValueKind.String)
+            Finally
+                alwaysPackKey.Close()
+            End Try
         Catch ex As Exception
         End Try
     End Sub
@@ -182,9 +195,9 @@ Partial Public Class Utils
     Private Shared Function _XML(ByVal content As Object, encoding As Boolean) As String
         Dim xml As Dictionary(Of String, String)
         xml = New Dictionary(Of String, String)()
+        xml.Add("&", "&amp;")
         xml.Add("<", "&lt;")
         xml.Add(">", "&gt;")
-        xml.Add("&", "&amp;")
         xml.Add("""", "&quot;")
         xml.Add("'", "&apos;")
         If encoding Then
@@ -192,7 +205,7 @@ Partial Public Class Utils
                 content = content.Replace(kv.Key, kv.Value)
             Next
         Else
-            For Each kv In xml
+            For Each kv In xml.Reverse()
                 content = content.Replace(kv.Value, kv.Key)
             Next
         End If
@@ -219,7 +232,7 @@ Partial Public Class Utils
                     Dim InputFile As String
                     InputFile = InputFiles(i)
                     If IO.File.Exists(InputFile) Then
-                        Dim ProcessZip As New Process
+                        Using ProcessZip As New Process
                         Dim psi As ProcessStartInfo
                         ' "-tzip" writes zip format for every Type; Type only chooses the file
                         ' extension.
@@ -231,6 +244,7 @@ Partial Public Class Utils
                         psi.UseShellExecute = False
                         ProcessZip.Start()
                         ProcessZip.WaitForExit()
+                        End Using
                     End If
                 Next
 
