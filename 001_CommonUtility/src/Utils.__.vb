@@ -49,6 +49,7 @@ Partial Public Class Utils
     Public Shared Function Base10To36(input As Long) As String
         Dim result As String = Nothing
         Try
+            If input = 0 Then Return "0"
             If input > 0 Then
                 Const Base36 As String = "0123456789abcdefghijklmnopqrstuvwxyz"
                 Dim chars As Char() = Base36.ToCharArray()
@@ -143,8 +144,8 @@ Partial Public Class Utils
 
         If Not IsNullOrWhiteSpace(ver1) AndAlso Not IsNullOrWhiteSpace(ver2) Then
 
-            Dim v1 As New Version(ver1)
-            Dim v2 As New Version(ver2)
+            Dim v1 As New Version(If(ver1.Contains("."), ver1, ver1 & ".0"))
+            Dim v2 As New Version(If(ver2.Contains("."), ver2, ver2 & ".0"))
 
             If v1 > v2 Then
                 result = 1
