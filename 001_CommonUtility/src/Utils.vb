@@ -50,7 +50,7 @@ Partial Public Class Utils
 
 		Dim oParamList() As Object = {Separator, Date.Now.Year, Date.Now.Month, Date.Now.Day, Date.Now.Hour, Date.Now.Minute, Date.Now.Second}
 
-		sResult = String.Format("{0:4}{0}{1:00}{0}{2:00}{0}{3:00}{0}{4:00}{0}{5:00}", oParamList)
+		sResult = String.Format("{1:0000}{0}{2:00}{0}{3:00}{0}{4:00}{0}{5:00}{0}{6:00}", oParamList)
 
 		If IncludeMilliseconds = True Then
 			' Milliseconds are not padded, so 7 ms is appended as "7", not "007".
@@ -230,7 +230,7 @@ Partial Public Class Utils
 				' An empty keys array skips the loop and returns the input's own ToString().
 				For Each current_key As String In keys
 					' Stop when the current value is not of the expected type.
-					If json.GetType().Name <> "String" Then
+					If json.GetType().Name <> "JObject" Then
 						Result = CType(default_value, String)
 						Return Result
 					End If
