@@ -18,6 +18,7 @@ Public Class XFormMsgBox
         msgBoxForm.Text = Title
         ' Blocks until the form is closed.
         msgBoxForm.ShowDialog()
+        msgBoxForm.Dispose()
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
