@@ -17,6 +17,7 @@ Public Class XmlHelper
 
 			xmlDocument.Save(path)
 		Catch ex As Exception
+			Throw
 		End Try
 	End Sub
 	#End Region
@@ -48,6 +49,7 @@ Public Class XmlHelper
 
 			xmlDocument.Save(path)
 		Catch ex As Exception
+			Throw
 		End Try
 	End Sub
 	#End Region
@@ -88,6 +90,7 @@ Public Class XmlHelper
 
 			xmlDocument.Save(path)
 		Catch ex As Exception
+			Throw
 		End Try
 	End Sub
 	#End Region
