@@ -23,12 +23,12 @@ Public Module HotkeyHelper
     Public Function GetFailedKeyNames() As String
         Dim failedKeyNamesResult As String = ""
         Dim count As Integer = 0
-        Do
+        Do While count < failedKeyNames.Count
             failedKeyNamesResult += My.Resources.FailedKeyPrefix
             failedKeyNamesResult += failedKeyNames(count)
             failedKeyNamesResult += My.Resources.FailedKeySeparator
             count += 1
-        Loop While count < failedKeyNames.Count
+        Loop
 
         Return failedKeyNamesResult
     End Function
