@@ -36,6 +36,9 @@ public class UpdateTests
 				File.WriteAllText(xml, template.Replace("<Version>8.8.6.3</Version>", "<Version>8.10.0.0</Version>"));
 				Assert.True((bool)downInfo.Invoke(null, null));
 				Assert.Equal("8.10.0.0", AutoUpdate.UpInfo.DownloadVersion);
+
+				File.WriteAllText(xml, template.Replace("<Version>8.8.6.3</Version>", "<Version>9</Version>"));
+				Assert.True((bool)downInfo.Invoke(null, null));
 			}
 			finally
 			{

@@ -77,7 +77,7 @@ Public Class AutoUpdate
                     newVer = productNode.InnerText.Replace("v", "").ToString().Trim()
                     oldVer = AppInfo.Version.Replace("v", "").ToString().Trim()
 
-                    isValid5 = New Version(oldVer) < New Version(newVer)
+                    isValid5 = Utils.CompaireVersion(oldVer, newVer) < 0
                     If isValid5 Then
                         isValid = True
                     End If
