@@ -502,7 +502,7 @@ Partial Public Class ImageUtility
                 Dim icis As ImageCodecInfo() = ImageCodecInfo.GetImageEncoders()
                 Dim ici As ImageCodecInfo = Nothing
                 For Each codec As ImageCodecInfo In icis
-                    If codec.MimeType = "image/jpeg" OrElse codec.MimeType = "image/bmp" OrElse codec.MimeType = "image/png" OrElse codec.MimeType = "image/gif" Then
+                    If codec.MimeType = "image/jpeg" Then
                         ici = codec
                     End If
                 Next
@@ -527,6 +527,8 @@ Partial Public Class ImageUtility
                 templateG.Clear(Color.White)
                 templateG.DrawImage(initImage, New Rectangle(0, 0, maxWidth, maxHeight), New Rectangle(0, 0, initImage.Width, initImage.Height), GraphicsUnit.Pixel)
                 templateImage.Save(fileSaveUrl, ImageFormat.Jpeg)
+                templateG.Dispose()
+                templateImage.Dispose()
             End If
         Else
             ' Images no larger than the template are re-encoded as JPEG at their own size and
@@ -562,6 +564,7 @@ Partial Public Class ImageUtility
             ' When both sides are within side, the image is saved at its original size as JPEG
             ' without the quality setting, so the result is not side x side.
             initImage.Save(fileSaveUrl, ImageFormat.Jpeg)
+            initImage.Dispose()
         Else
             ' 原始图片的宽、高
             Dim initWidth As Integer = initImage.Width
@@ -603,6 +606,7 @@ Partial Public Class ImageUtility
                 End If
 
                 ' 用裁剪后的图片替换原图
+                initImage.Dispose()
                 initImage = CType(pickedImage.Clone(), Image)
 
                 pickedG.Dispose()
@@ -621,11 +625,11 @@ Partial Public Class ImageUtility
 
             ' 选择编码器
             Dim icis As ImageCodecInfo() = ImageCodecInfo.GetImageEncoders()
-            ' As in the other crop methods, the last of the four matching encoders wins, so the
-            ' output format follows the order GetImageEncoders returns them in.
+            ' As in the other crop methods, only the JPEG encoder matches, so the output is JPEG
+            ' at the given quality.
             Dim ici As ImageCodecInfo = Nothing
             For Each codec As ImageCodecInfo In icis
-                If codec.MimeType = "image/jpeg" OrElse codec.MimeType = "image/bmp" OrElse codec.MimeType = "image/png" OrElse codec.MimeType = "image/gif" Then
+                If codec.MimeType = "image/jpeg" Then
                     ici = codec
                 End If
             Next
@@ -662,6 +666,7 @@ Partial Public Class ImageUtility
         ' 原图宽高均不大于边长时直接保存
         If initImage.Width <= side AndAlso initImage.Height <= side Then
             initImage.Save(fileSaveUrl, ImageFormat.Jpeg)
+            initImage.Dispose()
         Else
             ' 原始图片的宽、高
             Dim initWidth As Integer = initImage.Width
@@ -699,6 +704,7 @@ Partial Public Class ImageUtility
                 End If
 
                 ' 用裁剪后的图片替换原图
+                initImage.Dispose()
                 initImage = CType(pickedImage.Clone(), Image)
 
                 pickedG.Dispose()
@@ -715,11 +721,11 @@ Partial Public Class ImageUtility
 
             ' 选择编码器
             Dim icis As ImageCodecInfo() = ImageCodecInfo.GetImageEncoders()
-            ' The last of the four matching encoders wins, so the output format follows the order
-            ' GetImageEncoders returns them in.
+            ' Only the JPEG encoder matches, so the output is JPEG at the given quality, whatever
+            ' order GetImageEncoders returns the encoders in.
             Dim ici As ImageCodecInfo = Nothing
             For Each codec As ImageCodecInfo In icis
-                If codec.MimeType = "image/jpeg" OrElse codec.MimeType = "image/bmp" OrElse codec.MimeType = "image/png" OrElse codec.MimeType = "image/gif" Then
+                If codec.MimeType = "image/jpeg" Then
                     ici = codec
                 End If
             Next
@@ -841,6 +847,8 @@ Partial Public Class ImageUtility
                 templateG.Clear(Color.White)
                 templateG.DrawImage(initImage, New Rectangle(0, 0, templateWidth, templateHeight), New Rectangle(0, 0, initImage.Width, initImage.Height), GraphicsUnit.Pixel)
                 templateImage.Save(fileSaveUrl, ImageFormat.Jpeg)
+                templateG.Dispose()
+                templateImage.Dispose()
             End If
         Else
             initImage.Save(fileSaveUrl, ImageFormat.Jpeg)
@@ -880,6 +888,8 @@ Partial Public Class ImageUtility
                     Dim fontWater As New Font("Verdana", 10)
                     Dim brushWater As Brush = New SolidBrush(Color.White)
                     gWater.DrawString(watermarkText, fontWater, brushWater, 10, 10)
+                    brushWater.Dispose()
+                    fontWater.Dispose()
                     gWater.Dispose()
                 End Using
             End If
@@ -915,6 +925,7 @@ Partial Public Class ImageUtility
             End If
 
             initImage.Save(savePath, ImageFormat.Jpeg)
+            initImage.Dispose()
         Else
             ' 缩略图宽、高
             Dim newWidth As Double = initImage.Width
@@ -948,6 +959,8 @@ Partial Public Class ImageUtility
                     Dim fontWater As New Font("Verdana", 10)
                     Dim brushWater As Brush = New SolidBrush(Color.White)
                     gWater.DrawString(watermarkText, fontWater, brushWater, 10, 10)
+                    brushWater.Dispose()
+                    fontWater.Dispose()
                     gWater.Dispose()
                 End Using
             End If
