@@ -7,8 +7,7 @@ Public Module FileDirectoryHelper
     ''' 创建文件目录
     '''</summary>
     Public Sub CreateDirForFilePath(filePath As String)
-        Dim b = String.IsNullOrEmpty(filePath)
-        If Not b Then
+        If Not String.IsNullOrEmpty(filePath) Then
             Dim path = System.IO.Path.GetDirectoryName(filePath)
             ' GetDirectoryName gives "" for a bare name like "a.txt" and Nothing for a root, so
             ' nothing is created then.

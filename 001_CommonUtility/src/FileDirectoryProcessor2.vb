@@ -65,9 +65,8 @@ Public Module FileDirectoryProcessor2
 
         Dim pos As Integer = fullPath.LastIndexOf("\"c)
         'neu tim thay ki tu \ trong filePath thi giu lai thu muc, nguoc lai chi giu lai ten file
-        Dim blnNotFoundSlash As Boolean = (pos = -1)
         ' Forward slashes are only looked for when the path has no backslash at all.
-        If (blnNotFoundSlash) Then
+        If (pos = -1) Then
             pos = fullPath.LastIndexOf("/"c)
         End If
 
@@ -80,8 +79,7 @@ Public Module FileDirectoryProcessor2
 
         ' A trailing separator makes the whole path the folder with an empty name, so "C:\out\"
         ' gives dir "C:\out\" and name "".
-        Dim isFoundLastPos As Boolean = (pos = fullPath.Length - 1)
-        If isFoundLastPos Then
+        If pos = fullPath.Length - 1 Then
             dir = fullPath
         Else
             ' The folder keeps its separator, so "C:\out\a.txt" gives "C:\out\" and "a.txt".
@@ -94,8 +92,7 @@ Public Module FileDirectoryProcessor2
         Dim dir As String = Nothing, name As String = Nothing, title As String
         GetFileDirAndName(fullPath, dir, name)
         title = ""
-        Dim cond As Boolean = Not String.IsNullOrEmpty(name)
-        If (cond) Then
+        If Not String.IsNullOrEmpty(name) Then
             Dim pos As Integer = name.LastIndexOf("."c)
             If (pos <> -1) Then
                 If (pos = name.Length - 1) Then
@@ -153,8 +150,7 @@ Public Module FileDirectoryProcessor2
     End Sub
 
     Public Function IsValidDir(path As String) As Boolean
-        Dim b As Boolean = String.IsNullOrEmpty(path)
-        If b Then
+        If String.IsNullOrEmpty(path) Then
             Return False
         End If
         Return Directory.Exists(path)
@@ -176,8 +172,7 @@ Public Module FileDirectoryProcessor2
                 Process.Start("explorer.exe", [String].Format("/select,""{0}""", targetFile))
             Else
                 ' When neither the file nor the folder exists, nothing opens.
-                Dim existed As Boolean = Directory.Exists(dirPath)
-                If (existed) Then
+                If Directory.Exists(dirPath) Then
                     Process.Start("explorer.exe", [String].Format("""{0}""", dirPath))
                 End If
             End If
