@@ -34,9 +34,7 @@ Public Class ImageHelper
 
             ' This is an exact Double comparison, so any ratio difference at all, however tiny,
             ' takes the crop path.
-            Dim needToFill As Boolean = Desired_Scale <> Original_Scale
-
-            If needToFill Then
+            If Desired_Scale <> Original_Scale Then
 
                 Dim cutBitmap As System.Drawing.Image = Nothing
                 Dim g As Graphics = Nothing

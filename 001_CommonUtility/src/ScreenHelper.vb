@@ -42,19 +42,16 @@ Public Module ScreenHelper
             screenBounds = System.Windows.Forms.Screen.PrimaryScreen.Bounds
         End If
 
-        Dim isScreenSpace As Boolean = Not client
-        If isScreenSpace Then
+        If Not client Then
             Return screenBounds
         End If
         Return AllScreenToClient(screenBounds)
     End Function
 
     Public Function GetScreenByDeviceName(deviceName As String) As Screen
-        Dim findDeviceName As Boolean = Not String.IsNullOrEmpty(deviceName)
-        If findDeviceName Then
+        If Not String.IsNullOrEmpty(deviceName) Then
             For Each ss In Screen.AllScreens
-                Dim isMatch As Boolean = ss.DeviceName = deviceName
-                If isMatch Then
+                If ss.DeviceName = deviceName Then
                     Return ss
                 End If
             Next

@@ -64,9 +64,8 @@ Public MustInherit Class RoundedRectangle
         _brushPath.StartFigure()
 
         ' Top left
-        Dim tlSquare As Boolean = Not ((corners And RectangleCorners.TopLeft) = RectangleCorners.TopLeft)
         ' A corner is square when its flag is absent. None gives a plain rectangle.
-        If tlSquare Then
+        If (corners And RectangleCorners.TopLeft) <> RectangleCorners.TopLeft Then
             ' A square corner goes out to the corner point and back in. It ends at the same inner
             ' point an arc would, so the next edge line starts there either way.
             _brushPath.AddLine(x, topInner, x, y)
@@ -81,8 +80,7 @@ Public MustInherit Class RoundedRectangle
         _brushPath.AddLine(leftInner, y, rightInner, y)
 
         ' Top right
-        Dim trSquare As Boolean = Not ((corners And RectangleCorners.TopRight) = RectangleCorners.TopRight)
-        If trSquare Then
+        If (corners And RectangleCorners.TopRight) <> RectangleCorners.TopRight Then
             _brushPath.AddLine(rightInner, y, right, y)
             _brushPath.AddLine(right, y, right, topInner)
         Else
@@ -91,8 +89,7 @@ Public MustInherit Class RoundedRectangle
         _brushPath.AddLine(right, topInner, right, bottomInner)
 
         ' Bottom right
-        Dim brSquare As Boolean = Not ((corners And RectangleCorners.BottomRight) = RectangleCorners.BottomRight)
-        If brSquare Then
+        If (corners And RectangleCorners.BottomRight) <> RectangleCorners.BottomRight Then
             _brushPath.AddLine(right, bottomInner, right, bottom)
             _brushPath.AddLine(right, bottom, rightInner, bottom)
         Else
@@ -101,8 +98,7 @@ Public MustInherit Class RoundedRectangle
         _brushPath.AddLine(rightInner, bottom, leftInner, bottom)
 
         ' Bottom left
-        Dim blSquare As Boolean = Not ((corners And RectangleCorners.BottomLeft) = RectangleCorners.BottomLeft)
-        If blSquare Then
+        If (corners And RectangleCorners.BottomLeft) <> RectangleCorners.BottomLeft Then
             _brushPath.AddLine(leftInner, bottom, x, bottom)
             _brushPath.AddLine(x, bottom, x, bottomInner)
         Else
