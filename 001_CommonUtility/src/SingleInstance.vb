@@ -30,8 +30,7 @@ Public Module SingleInstance
     End Sub
     Public Sub ReleaseMutex()
         Try
-            Dim hasMutex As Boolean = (g_mutex IsNot Nothing)
-            If hasMutex Then
+            If g_mutex IsNot Nothing Then
                 g_mutex.Close()
             End If
         Catch

@@ -38,8 +38,7 @@ Public Class LangInfo
     Public Function Compare(x As LangInfo, y As LangInfo) As Integer Implements IComparer(Of LangInfo).Compare
         Dim result As Integer
         ' String order here follows the Option Compare setting in effect for this file.
-        Dim isLess As Boolean = x.DisplayName < y.DisplayName
-        If isLess Then
+        If x.DisplayName < y.DisplayName Then
             result = -1
         ElseIf x.DisplayName > y.DisplayName Then
             result = 1

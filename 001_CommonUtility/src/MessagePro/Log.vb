@@ -17,8 +17,7 @@ Public Class Log
         Dim strBit As String
         strBit = "Win32"
 
-        Dim bIs64 As Boolean = Utils.Is64BitOperatingSystem()
-        If bIs64 Then
+        If Utils.Is64BitOperatingSystem() Then
             strBit = "Win64"
         End If
 
@@ -53,8 +52,7 @@ Public Class Log
             ' itself, not its own caller. Constructors yield a ConstructorInfo, which the TryCast
             ' turns into Nothing.
             Dim info As MethodInfo = TryCast(trace.GetFrames()(1).GetMethod(), MethodInfo)
-            Dim bIsNotNull As Boolean = (info IsNot Nothing)
-            If bIsNotNull Then
+            If info IsNot Nothing Then
                 funcName = info.Name
                 className = info.DeclaringType.Name
             End If
@@ -73,8 +71,7 @@ Public Class Log
 
     Public Sub e(ByVal ex As Exception)
         ' Passing Nothing writes no entry at all.
-        Dim IsNotNull As Boolean = (ex IsNot Nothing)
-        If Not IsNotNull Then
+        If ex Is Nothing Then
             Return
         End If
 
@@ -84,8 +81,7 @@ Public Class Log
         Try
             Dim trace As New StackTrace()
             Dim info As MethodInfo = TryCast(trace.GetFrames()(1).GetMethod(), MethodInfo)
-            Dim bIsNotNull As Boolean = (info IsNot Nothing)
-            If bIsNotNull Then
+            If info IsNot Nothing Then
                 funcName = info.Name
                 className = info.DeclaringType.Name
             End If
@@ -111,8 +107,7 @@ Public Class Log
         Try
             Dim trace As New StackTrace()
             Dim info As MethodInfo = TryCast(trace.GetFrames()(1).GetMethod(), MethodInfo)
-            Dim bIsNotNull As Boolean = (info IsNot Nothing)
-            If bIsNotNull Then
+            If info IsNot Nothing Then
                 funcName = info.Name
                 className = info.DeclaringType.Name
             End If
@@ -134,8 +129,7 @@ Public Class Log
     Private Sub WriteLog(ByVal typeName As String, ByVal content As String)
         Try
             ' An empty LogFile turns off all writing.
-            Dim flag As Boolean = Not String.IsNullOrEmpty(LogFile)
-            If Not flag Then
+            If String.IsNullOrEmpty(LogFile) Then
                 Return
             End If
 
@@ -176,8 +170,7 @@ Public Class Log
         Try
             Dim trace As New StackTrace()
             Dim info As MethodInfo = TryCast(trace.GetFrames()(1).GetMethod(), MethodInfo)
-            Dim bIsNotNull As Boolean = (info IsNot Nothing)
-            If bIsNotNull Then
+            If info IsNot Nothing Then
                 funcName = info.Name
                 className = info.DeclaringType.Name
             End If
