@@ -174,13 +174,11 @@ Partial Public Class Utils
 
     Public Shared Sub CreateDirectory(dir As String, Optional defaultDir As String = "")
 
-        Dim flag1 As Boolean = IsNullOrWhiteSpace(dir)
-        If flag1 Then
+        If IsNullOrWhiteSpace(dir) Then
             dir = defaultDir
         End If
 
-        Dim flag2 As Boolean = Not IsNullOrWhiteSpace(dir) AndAlso Not Directory.Exists(dir)
-        If flag2 = False Then
+        If IsNullOrWhiteSpace(dir) OrElse Directory.Exists(dir) Then
             Return
         End If
 
@@ -210,8 +208,7 @@ Partial Public Class Utils
 
         Try
 
-            Dim flag = IsNullOrWhiteSpace(EncryptString) = False
-            If flag = True Then
+            If Not IsNullOrWhiteSpace(EncryptString) Then
                 ' 密钥必须是8位,
                 result = DESDecode(EncryptString, Password)
                 Return result
@@ -245,8 +242,7 @@ Partial Public Class Utils
 
                 Dim value As String = array(i)
                 Dim arg As String = LCase(Replace(New FileInfo(value).Extension, ".", ""))
-                Dim flag1 As Boolean = extensionName = arg OrElse extensionName = ("." & arg)
-                If flag1 = True Then
+                If extensionName = arg OrElse extensionName = ("." & arg) Then
 
                     DeleteFile(value)
 
@@ -263,8 +259,7 @@ Partial Public Class Utils
 
     Public Shared Sub DeleteFile(file As String)
 
-        Dim flag = Not IsNullOrWhiteSpace(file) AndAlso System.IO.File.Exists(file)
-        If flag = False Then
+        If IsNullOrWhiteSpace(file) OrElse Not System.IO.File.Exists(file) Then
             Return
         End If
 

@@ -202,8 +202,7 @@ Partial Public Class Utils
                 result = DefaultValue
             Else
                 Dim val As Object = rKey.GetValue(Key)
-                Dim bo As Boolean = (val Is Nothing)
-                If Not bo Then
+                If val IsNot Nothing Then
                     result = val.ToString
                 Else
                     result = DefaultValue

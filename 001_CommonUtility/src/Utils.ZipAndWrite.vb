@@ -102,8 +102,7 @@ Partial Public Class Utils
 
                 ' Only exit code 0 counts as success; any other code is appended after the
                 ' captured output.
-                Dim isSuc As Boolean = iResult = 0
-                If isSuc Then
+                If iResult = 0 Then
                     Return True
                 Else
                     MyDelegate.ErrorMessageStr.AppendLine("Exit code: " & iResult)
@@ -217,9 +216,8 @@ Partial Public Class Utils
             Dim SevenZipExe As String
             SevenZipExe = SevenZipDllPath
             If IO.File.Exists(SevenZipExe) Then
-                Dim V7Zip As Boolean = Type = enumZipType.Zip7
                 Dim TmpDir As String = "abl"
-                If V7Zip Then
+                If Type = enumZipType.Zip7 Then
                     TmpDir = "7z"
                 End If
                 If String.IsNullOrEmpty(DestFile) Then

@@ -68,14 +68,11 @@ Partial Public Class Utils
 		Try
 			If String.IsNullOrEmpty(Filename) = False AndAlso File.Exists(Filename) = True Then
 				Dim fvi As FileVersionInfo = FileVersionInfo.GetVersionInfo(Filename)
-				Dim bIsFileExist As Boolean = (fvi IsNot Nothing)
 
-				If bIsFileExist = True Then
+				If fvi IsNot Nothing Then
 					sResult = String.Format("{0}.{1}.{2}", fvi.FileMajorPart, fvi.FileMinorPart, fvi.FileBuildPart)
 
-					Dim bIsValidFileVersion As Boolean = (fvi.FilePrivatePart > 0)
-
-					If bIsValidFileVersion = True Then
+					If fvi.FilePrivatePart > 0 Then
 						sResult = String.Format("{0}.{1}.{2}.{3}", fvi.FileMajorPart, fvi.FileMinorPart, fvi.FileBuildPart, fvi.FilePrivatePart)
 					End If
 				End If
