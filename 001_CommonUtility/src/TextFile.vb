@@ -8,10 +8,9 @@ Public Module TextFile
 		Dim text2 As String
 		text2 = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
 		Dim fileInfo As New FileInfo(TempFilePath(text2, user))
-		Dim flag As Boolean = fileInfo.Exists
 		Dim obj As Object = Nothing
 		Dim content As String
-		If flag Then
+		If fileInfo.Exists Then
 			Dim streamReader As New StreamReader(New FileStream(fileInfo.ToString(), FileMode.Open))
 			content = streamReader.ReadToEnd()
 			streamReader.Close()
@@ -53,8 +52,7 @@ Public Module TextFile
 		Dim path As String
 		text = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
 		path = TempFilePath(text, user)
-		Dim flag As Boolean = Not File.Exists(path)
-		If flag Then
+		If Not File.Exists(path) Then
 			File.Create(path).Close()
 		End If
 

@@ -8,8 +8,7 @@ Public Class XmlHelper
 			xmlDocument.Load(path)
 			Dim xmlNode As XmlNode = xmlDocument.SelectSingleNode(node)
 			Dim xmlElement As XmlElement = DirectCast(xmlNode, XmlElement)
-			Dim flag As Boolean = Not attribute.Equals("")
-			If flag Then
+			If Not attribute.Equals("") Then
 				xmlElement.RemoveAttribute(attribute)
 			Else
 				xmlNode.ParentNode.RemoveChild(xmlNode)
@@ -28,11 +27,9 @@ Public Class XmlHelper
 			Dim xmlDocument As New XmlDocument()
 			xmlDocument.Load(path)
 			Dim xmlNode As XmlNode = xmlDocument.SelectSingleNode(node)
-			Dim flag As Boolean = Not element.Equals("")
-			If flag Then
+			If Not element.Equals("") Then
 				Dim xmlElement As XmlElement = xmlDocument.CreateElement(element)
-				Dim flag2 As Boolean = Not attribute.Equals("")
-				If flag2 Then
+				If Not attribute.Equals("") Then
 					xmlElement.SetAttribute(attribute, value)
 				Else
 					xmlElement.InnerText = value
@@ -40,8 +37,7 @@ Public Class XmlHelper
 
 				xmlNode.AppendChild(xmlElement)
 			Else
-				Dim flag3 As Boolean = Not attribute.Equals("")
-				If flag3 Then
+				If Not attribute.Equals("") Then
 					Dim xmlElement As XmlElement = DirectCast(xmlNode, XmlElement)
 					xmlElement.SetAttribute(attribute, value)
 				End If
@@ -62,8 +58,7 @@ Public Class XmlHelper
 			Dim xmlDocument As New XmlDocument()
 			xmlDocument.Load(path)
 			Dim xmlNode As XmlNode = xmlDocument.SelectSingleNode(node)
-			Dim flag As Boolean = Not attribute.Equals("")
-			If flag Then
+			If Not attribute.Equals("") Then
 				text = xmlNode.Attributes(attribute).Value
 			Else
 				text = xmlNode.InnerText
@@ -81,8 +76,7 @@ Public Class XmlHelper
 			Dim xmlDocument As New XmlDocument()
 			xmlDocument.Load(path)
 			Dim xmlElement As XmlElement = DirectCast(xmlDocument.SelectSingleNode(node), XmlElement)
-			Dim flag As Boolean = Not attribute.Equals("")
-			If flag Then
+			If Not attribute.Equals("") Then
 				xmlElement.SetAttribute(attribute, value)
 			Else
 				xmlElement.InnerText = value
