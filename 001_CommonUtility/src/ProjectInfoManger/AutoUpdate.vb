@@ -61,8 +61,7 @@ Public Class AutoUpdate
         Dim newVer As String
         Dim oldVer As String
         Dim productNode As XmlNode
-        Dim isValid5 As Boolean
-        Dim isVaildUpdate2 As Boolean
+        Dim isNewer As Boolean
 
         isValid = False
         webClient = New WebClient
@@ -77,13 +76,12 @@ Public Class AutoUpdate
                     newVer = productNode.InnerText.Replace("v", "").ToString().Trim()
                     oldVer = AppInfo.Version.Replace("v", "").ToString().Trim()
 
-                    isValid5 = Utils.CompaireVersion(oldVer, newVer) < 0
-                    If isValid5 Then
+                    isNewer = Utils.CompaireVersion(oldVer, newVer) < 0
+                    If isNewer Then
                         isValid = True
                     End If
 
-                    isVaildUpdate2 = isValid
-                    If isVaildUpdate2 Then
+                    If isValid Then
                         UpInfo = New UpdateInfo
                         Dim node As XmlNode
 
@@ -174,10 +172,10 @@ Public Class AutoUpdate
     Private Shared Sub TimeFunc2(ByVal sender As Object, ByVal e As EventArgs)
 
         Dim isComplete As Boolean
-        Dim sender2 As Windows.Forms.Timer
+        Dim timer As Windows.Forms.Timer
         Dim isTimer As Boolean
-        Dim isValidToo As Boolean
-        Dim isStop2 As Boolean
+        Dim hasUpdate As Boolean
+        Dim isManualCheck As Boolean
         Dim fileName As String
         Dim isNotExists As Boolean
         Dim arguments As String
@@ -185,17 +183,17 @@ Public Class AutoUpdate
         isComplete = isGetUpComplete
         If Not isComplete Then Return
 
-        sender2 = TryCast(sender, Windows.Forms.Timer)
-        isTimer = sender2 IsNot Nothing
+        timer = TryCast(sender, Windows.Forms.Timer)
+        isTimer = timer IsNot Nothing
         If isTimer Then
-            sender2.Stop()
-            sender2.Dispose()
+            timer.Stop()
+            timer.Dispose()
         End If
 
-        isValidToo = isHaveupdate
-        If Not isValidToo Then
-            isStop2 = Not isAutoUpdate
-            If isStop2 Then
+        hasUpdate = isHaveupdate
+        If Not hasUpdate Then
+            isManualCheck = Not isAutoUpdate
+            If isManualCheck Then
                 XFormMsgBox.ShowWindow(LangHelper.GetLang("NoNewVersion", "无法检测到新版本！"), ImgManager.Taskbar, LangHelper.GetLang("提示", "提示"))
             End If
             Return
