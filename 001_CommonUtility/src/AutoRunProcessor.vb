@@ -26,9 +26,9 @@ Public Class AutoRunProcessor
 
             ' This is the per-user Run key, so it affects only the current user's logon. A missing
             ' key or a missing value makes the call throw, and the method returns False.
-            Using rk5 As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run", True)
+            Using runKey As RegistryKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run", True)
 
-            rk5.DeleteValue(RegRunName)
+            runKey.DeleteValue(RegRunName)
             End Using
 
             isSuccess = True
@@ -58,10 +58,10 @@ Public Class AutoRunProcessor
         Try
 
             ' Created where it is missing, as in a fresh Mono registry; Windows always has it.
-            Using rk5 As RegistryKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run")
+            Using runKey As RegistryKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run")
 
             ' An existing entry with the same name is overwritten with this executable path.
-            rk5.SetValue(RegRunName, Application.ExecutablePath)
+            runKey.SetValue(RegRunName, Application.ExecutablePath)
             End Using
 
             isSuccess = True
