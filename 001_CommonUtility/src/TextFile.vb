@@ -5,17 +5,17 @@ Public Module TextFile
 	Public Function ReadTemp(ByVal user As String) As String
 		Dim result As String
 		Dim text As String = Nothing
-		Dim text2 As String
-		text2 = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
-		Dim fileInfo As New FileInfo(TempFilePath(text2, user))
-		Dim obj As Object = Nothing
+		Dim commonAppData As String
+		commonAppData = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
+		Dim fileInfo As New FileInfo(TempFilePath(commonAppData, user))
+		Dim noFileContent As Object = Nothing
 		Dim content As String
 		If fileInfo.Exists Then
 			Dim streamReader As New StreamReader(New FileStream(fileInfo.ToString(), FileMode.Open))
 			content = streamReader.ReadToEnd()
 			streamReader.Close()
 		Else
-			content = CStr(obj)
+			content = CStr(noFileContent)
 		End If
 		text = content
 		result = text
@@ -25,9 +25,9 @@ Public Module TextFile
 	Public Function WriteLog(ByVal _LogFile As String, ByVal Msg As String) As Boolean
 		Dim result As Boolean
 		Dim streamWriter As StreamWriter = Nothing
-		Dim bflag As Boolean
+		Dim written As Boolean
 		Try
-			bflag = False
+			written = False
 			If File.Exists(_LogFile) Then
 				streamWriter = File.AppendText(_LogFile)
 			Else
@@ -36,22 +36,22 @@ Public Module TextFile
 
 			Dim now As DateTime = DateTime.Now
 			streamWriter.WriteLine(String.Concat("", now.ToString(), "  ==>   ", Msg))
-			bflag = True
+			written = True
 		Catch ex As Exception
 		End Try
 
 		If streamWriter IsNot Nothing Then
 			streamWriter.Close()
 		End If
-		result = bflag
+		result = written
 		Return result
 	End Function
 
 	Public Sub WriteTemp(ByVal user As String, ByVal password As String)
-		Dim text As String
+		Dim commonAppData As String
 		Dim path As String
-		text = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
-		path = TempFilePath(text, user)
+		commonAppData = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
+		path = TempFilePath(commonAppData, user)
 		If Not File.Exists(path) Then
 			File.Create(path).Close()
 		End If
