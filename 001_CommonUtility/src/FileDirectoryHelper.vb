@@ -137,19 +137,19 @@ Public Module FileDirectoryHelper
     ''' 测试盘符是否存在 不传入文件将测试盘符，传入文件将测试文件所在盘符
     '''</summary>
     Public Function DriveOfPathExist(path As String) As Boolean
-        Dim b As Boolean
+        Dim found As Boolean
         Dim driveNum As Integer
-        Dim drivenum1 As Integer
+        Dim lastDriveIndex As Integer
         Dim drive As System.IO.DriveInfo
         Dim driveName As String
         If String.IsNullOrEmpty(path) Then
-            b = False
+            found = False
         Else
             Try
                 Dim driveList As System.IO.DriveInfo() = System.IO.DriveInfo.GetDrives()
-                drivenum1 = driveList.Length - 1
+                lastDriveIndex = driveList.Length - 1
                 driveNum = 0
-                While driveNum <= drivenum1
+                While driveNum <= lastDriveIndex
                     drive = driveList(driveNum)
                     ' Only ready fixed or removable drives count. Network and CD drives give
                     ' False.
@@ -157,8 +157,8 @@ Public Module FileDirectoryHelper
                         driveName = drive.RootDirectory.FullName
                         ' Only the first character is compared, so "C:\x" matches the root "C:\".
                         If Not String.IsNullOrEmpty(driveName) AndAlso Char.ToUpperInvariant(driveName(0)) = Char.ToUpperInvariant(path(0)) Then
-                            b = True
-                            Return b
+                            found = True
+                            Return found
                         End If
                     End If
                     driveNum = driveNum + 1
@@ -168,8 +168,8 @@ Public Module FileDirectoryHelper
             End Try
             ' This is reached when no drive matches or when enumeration throws. Both cases count
             ' as absent.
-            b = False
+            found = False
         End If
-        Return b
+        Return found
     End Function
 End Module
