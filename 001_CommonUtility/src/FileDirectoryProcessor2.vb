@@ -51,7 +51,6 @@ Public Module FileDirectoryProcessor2
                 End If
             Next
         Catch ex As Exception
-            Dim dfd = ex
         End Try
         Return False
     End Function
@@ -177,7 +176,6 @@ Public Module FileDirectoryProcessor2
                 End If
             End If
         Catch ex As Exception
-            Dim s = ex
         End Try
     End Sub
 End Module
