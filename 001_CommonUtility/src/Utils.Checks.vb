@@ -69,10 +69,10 @@ Partial Public Class Utils
 
 #Region "Check Up an array have a object?"
     Public Shared Function InArray(obj As Object, array As Array) As Boolean
-        Dim flag As Boolean = False
+        Dim found As Boolean = False
         ' Nothing for either argument gives False.
         If ((obj Is Nothing) Or (array Is Nothing)) Then
-            Return flag
+            Return found
         End If
         Dim enumerator As IEnumerator = Nothing
         Try
@@ -82,7 +82,7 @@ Partial Public Class Utils
                 If current Is Nothing OrElse Not ((current = obj) OrElse current.Equals(obj)) Then
                     Continue While
                 End If
-                flag = True
+                found = True
                 Exit While
             End While
         Finally
@@ -92,7 +92,7 @@ Partial Public Class Utils
                 TryCast(enumerator, IDisposable).Dispose()
             End If
         End Try
-        Return flag
+        Return found
     End Function
 #End Region
 

@@ -141,11 +141,11 @@ Namespace ProjectInfoManger
         End Sub
 
         Private Shared Sub Do_Share(strSubject As Object, strBody As Object)
-            Dim num As Integer = (New MAPI()).SendMailPopup(DirectCast(strSubject, String), DirectCast(strBody, String))
+            Dim mapiResult As Integer = (New MAPI()).SendMailPopup(DirectCast(strSubject, String), DirectCast(strBody, String))
 
             ' Return values 0 and 1 are not logged. Anything larger is logged as a warning.
-            If num > 1 Then
-                log.Warn("Shared:" & num.ToString())
+            If mapiResult > 1 Then
+                log.Warn("Shared:" & mapiResult.ToString())
             End If
 
         End Sub
