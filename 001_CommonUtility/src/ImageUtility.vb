@@ -499,13 +499,7 @@ Partial Public Class ImageUtility
                 templateG.DrawImage(pickedImage, New Rectangle(0, 0, maxWidth, maxHeight), New Rectangle(0, 0, pickedImage.Width, pickedImage.Height), GraphicsUnit.Pixel)
 
                 ' 选择编码器
-                Dim icis As ImageCodecInfo() = ImageCodecInfo.GetImageEncoders()
-                Dim ici As ImageCodecInfo = Nothing
-                For Each codec As ImageCodecInfo In icis
-                    If codec.MimeType = "image/jpeg" Then
-                        ici = codec
-                    End If
-                Next
+                Dim ici As ImageCodecInfo = GetCodecInfo("image/jpeg")
 
                 Dim ep As New EncoderParameters(1)
                 ' The quality argument applies only in this branch. The other two branches save
@@ -624,15 +618,9 @@ Partial Public Class ImageUtility
             resultG.DrawImage(initImage, New Rectangle(0, 0, side, side), New Rectangle(0, 0, initWidth, initHeight), GraphicsUnit.Pixel)
 
             ' 选择编码器
-            Dim icis As ImageCodecInfo() = ImageCodecInfo.GetImageEncoders()
-            ' As in the other crop methods, only the JPEG encoder matches, so the output is JPEG
-            ' at the given quality.
-            Dim ici As ImageCodecInfo = Nothing
-            For Each codec As ImageCodecInfo In icis
-                If codec.MimeType = "image/jpeg" Then
-                    ici = codec
-                End If
-            Next
+            ' As in the other crop methods, the JPEG encoder is used, so the output is JPEG at the
+            ' given quality.
+            Dim ici As ImageCodecInfo = GetCodecInfo("image/jpeg")
 
             Dim ep As New EncoderParameters(1)
             ep.Param(0) = New EncoderParameter(System.Drawing.Imaging.Encoder.Quality, CLng(quality))
@@ -720,15 +708,9 @@ Partial Public Class ImageUtility
             resultG.DrawImage(initImage, New Rectangle(0, 0, side, side), New Rectangle(0, 0, initWidth, initHeight), GraphicsUnit.Pixel)
 
             ' 选择编码器
-            Dim icis As ImageCodecInfo() = ImageCodecInfo.GetImageEncoders()
-            ' Only the JPEG encoder matches, so the output is JPEG at the given quality, whatever
-            ' order GetImageEncoders returns the encoders in.
-            Dim ici As ImageCodecInfo = Nothing
-            For Each codec As ImageCodecInfo In icis
-                If codec.MimeType = "image/jpeg" Then
-                    ici = codec
-                End If
-            Next
+            ' As in the other crop methods, the JPEG encoder is used, so the output is JPEG at the
+            ' given quality.
+            Dim ici As ImageCodecInfo = GetCodecInfo("image/jpeg")
 
             Dim ep As New EncoderParameters(1)
             ep.Param(0) = New EncoderParameter(System.Drawing.Imaging.Encoder.Quality, CLng(quality))
