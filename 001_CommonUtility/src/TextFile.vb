@@ -8,14 +8,13 @@ Public Module TextFile
 		Dim commonAppData As String
 		commonAppData = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
 		Dim fileInfo As New FileInfo(TempFilePath(commonAppData, user))
-		Dim noFileContent As Object = Nothing
 		Dim content As String
 		If fileInfo.Exists Then
 			Dim streamReader As New StreamReader(New FileStream(fileInfo.ToString(), FileMode.Open))
 			content = streamReader.ReadToEnd()
 			streamReader.Close()
 		Else
-			content = CStr(noFileContent)
+			content = Nothing
 		End If
 		text = content
 		result = text

@@ -61,7 +61,6 @@ Public Class AutoUpdate
         Dim newVer As String
         Dim oldVer As String
         Dim productNode As XmlNode
-        Dim isNewer As Boolean
 
         isValid = False
         webClient = New WebClient
@@ -76,8 +75,7 @@ Public Class AutoUpdate
                     newVer = productNode.InnerText.Replace("v", "").ToString().Trim()
                     oldVer = AppInfo.Version.Replace("v", "").ToString().Trim()
 
-                    isNewer = Utils.CompaireVersion(oldVer, newVer) < 0
-                    If isNewer Then
+                    If Utils.CompaireVersion(oldVer, newVer) < 0 Then
                         isValid = True
                     End If
 
@@ -174,8 +172,6 @@ Public Class AutoUpdate
         Dim isComplete As Boolean
         Dim timer As Windows.Forms.Timer
         Dim isTimer As Boolean
-        Dim hasUpdate As Boolean
-        Dim isManualCheck As Boolean
         Dim fileName As String
         Dim isNotExists As Boolean
         Dim arguments As String
@@ -190,10 +186,8 @@ Public Class AutoUpdate
             timer.Dispose()
         End If
 
-        hasUpdate = isHaveupdate
-        If Not hasUpdate Then
-            isManualCheck = Not isAutoUpdate
-            If isManualCheck Then
+        If Not isHaveupdate Then
+            If Not isAutoUpdate Then
                 XFormMsgBox.ShowWindow(LangHelper.GetLang("NoNewVersion", "无法检测到新版本！"), ImgManager.Taskbar, LangHelper.GetLang("提示", "提示"))
             End If
             Return
