@@ -154,6 +154,33 @@ public class TrimTests
 		}
 	}
 
+	/// <summary>Closing asks first: No keeps the dialog open, and Yes after Cancel closes it without the trim.</summary>
+	[Fact]
+	public void CancelClosesWithoutTheTrimOnlyAfterYes()
+	{
+		Clips.UseLoopContext();
+		TaskItem item = Clips.Item(Clips.NewFolder());
+		TimeSpan untrimmed = item.OutDuration;
+		bool keptOpen = false;
+		using (var form = new FormTrim(item))
+		{
+			TestApp.WhenShown<FormTrim>(trim =>
+			{
+				var player = TestApp.Find<PicturePlayer>(trim);
+				Clips.Pump(() => player.VPCls != null && player.VPCls.sdl_init_done);
+				AddRanges(trim);
+				TestApp.WhenShown<FormMsgBox>(box => ((IButtonControl)box.btnCancel).PerformClick());
+				trim.Close();
+				keptOpen = trim.Visible;
+				TestApp.WhenShown<FormMsgBox>(box => ((IButtonControl)box.btnOK).PerformClick());
+				TestApp.Raise(trim, "btnCancel_Click", null, EventArgs.Empty);
+			});
+			form.ShowDialog();
+		}
+		Assert.True(keptOpen);
+		Assert.Equal(untrimmed, item.OutDuration);
+	}
+
 	// 2-4 s and 6-7 s, in the track bar's milliseconds.
 	private static void AddRanges(FormTrim form)
 	{

@@ -162,10 +162,10 @@ namespace VideoConverter
                 return;
 
             DialogResult dialogResult = FormMsgBox.Show(this, "提示", "确认要关闭吗？", MessageBoxButtons.YesNo, MessageBoxIcon.Question);
-            if (dialogResult == DialogResult.Cancel)
+            if (dialogResult != DialogResult.Yes)
                 e.Cancel = true;
-            else if (dialogResult == DialogResult.Yes)
-                DialogResult = DialogResult.OK;
+            else
+                DialogResult = DialogResult.Cancel;
         }
 
         protected override void OnFormClosed(FormClosedEventArgs e)
