@@ -29,7 +29,16 @@ public class ConvertTests
 		using (var form = new Form())
 		{
 			ConverterPage page = Show(form);
-			Assert.Equal(DragDropEffects.Copy, Drop(page, plain, tracks, text));
+			// As a debugger has it: a control touched off its own thread throws.
+			Control.CheckForIllegalCrossThreadCalls = true;
+			try
+			{
+				Assert.Equal(DragDropEffects.Copy, Drop(page, plain, tracks, text));
+			}
+			finally
+			{
+				Control.CheckForIllegalCrossThreadCalls = false;
+			}
 
 			var rows = page.ConvertPage.ItemsList.Select(i => i.TaskItem_).ToList();
 			Assert.Equal(new[] { plain, tracks }, rows.Select(r => r.FileInfo.FullName));

@@ -34,7 +34,7 @@ namespace VideoConverter
                 {
                     if (formProgress != null)
                     {
-                        formProgress.fileName = System.IO.Path.GetFileName(System.IO.Path.GetFileName(fileName));
+                        this.Invoke(new Action(() => formProgress.fileName = System.IO.Path.GetFileName(System.IO.Path.GetFileName(fileName))));
                         Application.DoEvents();
                     }
 
@@ -59,14 +59,18 @@ namespace VideoConverter
 
                 try
                 {
-                    if (formProgress != null)
+                    // The dialog belongs to the UI thread, which checks and closes it once its modal loop runs.
+                    this.Invoke(new Action(() =>
                     {
-                        if (formProgress.Visible == true && workerThreads.Count <= 0)
+                        if (formProgress != null)
                         {
-                            formProgress.Close();
-                            formProgress = null;
+                            if (formProgress.Visible == true && workerThreads.Count <= 0)
+                            {
+                                formProgress.Close();
+                                formProgress = null;
+                            }
                         }
-                    }
+                    }));
                 }
                 catch (Exception)
                 {
