@@ -404,9 +404,9 @@ namespace VideoConverter
 	            //启动进度
                 if(ckForm==null)
                     ckForm = new FormProgress();
-                // The progress dialog is shown modally on a worker task, while ContactFiles blocks
-                // this thread until the join ends. The dialog is then closed from here.
-                Task.Factory.StartNew(gp);
+                // The progress dialog is shown modally on the UI thread, while ContactFiles blocks
+                // this thread until the join ends. The dialog is then closed on the UI thread too.
+                converterPage.BeginInvoke(new Action(gp));
 
                 Application.DoEvents();
                 CommonClass.ContactFiles(mergeFile, outfiles);
@@ -414,7 +414,7 @@ namespace VideoConverter
                 {
                     if (ckForm != null)
                     {
-                        ckForm.Close();
+                        converterPage.Invoke(new Action(ckForm.Close));
                         ckForm = null;
                     }
                 }
