@@ -200,7 +200,11 @@ namespace VideoConverter
         /// <param name="e"></param>
         private void TrackBar_ValueChanged(object sender, EventArgs e)
         {
-            UpdateEffectValue();
+            // The sliders' values go to the edited settings, the inverse of UpdateEffectValue.
+            FFMpegConvertTask.brightness = tbBrightness.Value;
+            FFMpegConvertTask.contrast = tbContrast.Value;
+            FFMpegConvertTask.saturation = tbSaturation.Value;
+            FFMpegConvertTask.pts_rate = 1d + (double)tbSpeed.Value / (tbSpeed.Value < 0 ? 4000 : 2000);
             ParameterChanged();
         }
 
@@ -218,7 +222,7 @@ namespace VideoConverter
         /// <param name="e"></param>
         private void TbVolume_ValueChanged(object sender, EventArgs e)
         {
-            UpdateVolumeValue();
+            FFMpegConvertTask.volume = tbVolume.Value;
             ParameterChanged();
         }
 
