@@ -39,7 +39,7 @@ namespace VideoConverter
 				return;
 			}
 			object stateText = (this.TaskItem_.ConvertState == TaskItem.TaskState.Waiting) ? GetString(3740) : GetString(3716);
-			GetLocalizedText(stateText, "");
+			SetLabelText(this.lbstate, GetLocalizedText(stateText, ""));
 			// The percentage is recomputed from the bar rather than from taskItem.Progress, so it
 			// reflects whatever value the bar holds after the assignment above.
 			int progressbarValue = checked((int)this.progressbar.Value);
