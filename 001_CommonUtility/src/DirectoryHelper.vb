@@ -101,6 +101,7 @@ Public Class DirectoryHelper
                     DeleteFolders(getfilepath)
                 End If
             Next
+            Directory.Delete(dir)
         Catch ex As Exception
             Throw
         End Try
