@@ -37,4 +37,23 @@ Public Class RulesTests
         MessagePro.Logger.w("a warning")
         Assert.True(File.Exists(Config.CommUtilitiesLogFile))
     End Sub
+
+    <Fact>
+    Public Sub DeleteFoldersRemovesTheWholeTree()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(dir, "sub"))
+        File.WriteAllText(Path.Combine(dir, "sub", "a.txt"), "a")
+        DirectoryHelper.DeleteFolders(dir)
+        Assert.False(Directory.Exists(dir))
+    End Sub
+
+    <Fact>
+    Public Sub AThumbnailThatCannotBeSavedIsReported()
+        Using picture As New System.Drawing.Bitmap(40, 30), stream As New MemoryStream()
+            picture.Save(stream, System.Drawing.Imaging.ImageFormat.Png)
+            stream.Position = 0
+            Dim target As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"), "thumb.jpg")
+            Assert.ThrowsAny(Of Exception)(Sub() ImageUtility.ThumbAsJPG(stream, target, 20, 20))
+        End Using
+    End Sub
 End Class

@@ -361,9 +361,8 @@ Public Class ImageHelper
     ''' <param name = "watermarkText">水印文字（为空时不设置）</param>
     ''' <param name = "watermarkImage">水印图片，完整物理路径（为空时不设置）</param>
     Public Shared Sub ZoomAuto(ByVal postedFile As HttpPostedFile, ByVal savePath As String, ByVal targetWidth As Double, ByVal targetHeight As Double, ByVal watermarkText As String, ByVal watermarkImage As String)
-        ' Only one side is fitted to its target: an image strictly taller than wide is fitted to
-        ' targetHeight, and any other image to targetWidth. The other side follows the ratio, so
-        ' 2000×1000 into 500×500 gives 500×250.
+        ' The side that exceeds its target by the larger ratio is fitted to it, and the other side
+        ' follows the ratio, so 2000×1000 into 500×500 gives 500×250.
         Dim strExt As String
         Dim originalImage As Image
         Dim o_width As Double
@@ -441,7 +440,7 @@ Public Class ImageHelper
             o_height = originalImage.Height
 
             '对原始图进行等比缩放计算 
-            If originalImage.Width <= originalImage.Height AndAlso originalImage.Width <> originalImage.Height Then
+            If originalImage.Width / targetWidth < originalImage.Height / targetHeight Then
                 If originalImage.Height > targetHeight Then
                     '根据目标图片高度进行等比缩放 
                     o_height = targetHeight

@@ -46,10 +46,10 @@ Partial Public Class ImageUtility
 
         Try
             ' CompressAsJPG already disposes bitmap, so the second Dispose in Finally has no
-            ' further effect. Any exception from saving is caught and dropped, so the caller
-            ' cannot tell whether the file was written.
+            ' further effect. An exception from saving reaches the caller.
             CompressAsJPG(bitmap, saveFilePath, 80)
         Catch ex As Exception
+            Throw
         Finally
             bitmap.Dispose()
             img.Dispose()
@@ -111,14 +111,15 @@ Partial Public Class ImageUtility
         graphic.DrawImage(img, 0, 0, img.Width, img.Height)
 
         ' A missing watermark file throws inside DrawPic, which runs before the Try, so that error
-        ' reaches the caller. Save errors below do not.
+        ' reaches the caller. Save errors below reach it as well.
         DrawPic(graphic, watermarkPath, mp, img.Width, img.Height)
 
         Try
-            ' Save failures are caught and dropped here as well, and CompressAsJPG has already
+            ' Save failures reach the caller here as well, and CompressAsJPG has already
             ' disposed bitmap.
             CompressAsJPG(bitmap, saveFilePath, 80)
         Catch ex As Exception
+            Throw
         Finally
             bitmap.Dispose()
             img.Dispose()
@@ -321,7 +322,9 @@ Partial Public Class ImageUtility
         Dim graphic As Graphics
 
         If img.Width = width AndAlso img.Height = height Then
-            CompressAsJPG(inputStream, saveFilePath, 80)
+            CompressAsJPG(New Bitmap(img), saveFilePath, 80)
+            img.Dispose()
+            Return
         End If
 
         ' Target height over width, as a Double. If the image is relatively taller than the
@@ -352,9 +355,10 @@ Partial Public Class ImageUtility
         img.Dispose()
 
         Try
-            ' CompressAsJPG disposes bitmap, and save errors are caught and dropped.
+            ' CompressAsJPG disposes bitmap, and save errors reach the caller.
             CompressAsJPG(bitmap, saveFilePath, 80)
         Catch ex As Exception
+            Throw
         Finally
             bitmap.Dispose()
             graphic.Dispose()
@@ -913,8 +917,8 @@ Partial Public Class ImageUtility
             Dim newWidth As Double = initImage.Width
             Dim newHeight As Double = initImage.Height
 
-            ' 宽大于高或宽等于高时按宽度缩放，否则按高度缩放
-            If initImage.Width > initImage.Height OrElse initImage.Width = initImage.Height Then
+            ' 宽超出目标的比例不小于高超出的比例时按宽度缩放，否则按高度缩放
+            If initImage.Width / targetWidth >= initImage.Height / targetHeight Then
                 If initImage.Width > targetWidth Then
                     newWidth = targetWidth
                     newHeight = initImage.Height * (targetWidth / initImage.Width)
