@@ -24,7 +24,7 @@ namespace VideoConverter
                 while (formProgress == null)
                 {
                     Thread.Sleep(100);
-                    Application.DoEvents();
+                    this.Invoke(new Action(Application.DoEvents));
                 }
 
                 Thread.Sleep(2000);
@@ -35,7 +35,7 @@ namespace VideoConverter
                     if (formProgress != null)
                     {
                         this.Invoke(new Action(() => formProgress.fileName = System.IO.Path.GetFileName(System.IO.Path.GetFileName(fileName))));
-                        Application.DoEvents();
+                        this.Invoke(new Action(Application.DoEvents));
                     }
 
                     if (!this.InvokeRequired)
